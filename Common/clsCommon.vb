@@ -1,0 +1,59 @@
+Public Class clsCommon
+
+    ''' <summary>
+    ''' The settings of the running system, filled once by the program that opens the forms.
+    ''' </summary>
+    Public Shared SystemSettings As New Settings
+
+    Public Class Settings
+        Public DataSourcePassword As String = ""
+        Public CurentLanguage As Utilities.clsLanguage.Language = Utilities.clsLanguage.Language.Arabic
+        Public Firm As String = ""
+        Public FirmEn As String = ""
+        Public CurrentDate As Date = Today
+        Public FuturesMarkets As Integer
+        Public FutureClosureByBroker As Boolean
+        Public CanOpenClosedDay As Boolean
+        Public HasVirtualFuturePosting As Boolean
+        Public DefaultMarketID As Integer
+        Public FuturesSystemType As FuturesSystemTypes
+        Public Broker_Num As Integer
+        Public GroupInternationalInvoices As Boolean
+        Public CurrentMarketSettings As CurrentMarket
+        Public FollowUpChqsAndInvoices As InvoicesDeliveryStatus
+        Public FuturesImportingMode As FututesImportfingMode
+        Public FutureClosingPriceChangePercent As Double
+    End Class
+
+    Public Enum FuturesSystemTypes
+        PaperTrade = 0
+        Acceptance = 1
+    End Enum
+
+    Public Enum FututesImportfingMode
+        Mode1 = 1
+        Mode2 = 2
+        Mode3 = 3
+    End Enum
+
+    Public Enum AddingTradingBalanceType
+        None = 0
+    End Enum
+
+    Public Enum SystemStatus
+        [ReadOnly] = 2
+    End Enum
+
+    Public Enum Category
+        FutursPostingType = 1
+    End Enum
+
+    Public Enum InvoicesDeliveryStatus
+        TrackByDays = 1
+    End Enum
+
+    Public Enum CurrentMarket
+        RegularMarket = 0
+    End Enum
+
+End Class

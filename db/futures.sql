@@ -1,0 +1,293 @@
+-- The futures database in MariaDB's own dialect: tables, procedures and the lookup rows every run
+-- needs. Names are spelled as the code spells them. Loaded by run.sh into an empty database.
+
+-- Markets, exchanges and currencies
+CREATE TABLE prtMarkets (
+  market INT AUTO_INCREMENT PRIMARY KEY,
+  marketAr VARCHAR(50),
+  marketEn VARCHAR(50),
+  Region INT,
+  BrokerageMarket BOOLEAN NOT NULL DEFAULT 0,
+  ReferenceMarket BOOLEAN NOT NULL DEFAULT 0
+);
+
+CREATE TABLE cmnInternationalMarkets (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  Market INT
+);
+
+CREATE TABLE cmnInternationalAccountTypes (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  AccountNumber INT,
+  AccountNameAr VARCHAR(100),
+  AccountNameEn VARCHAR(100),
+  Node INT,
+  Marginable BOOLEAN NOT NULL DEFAULT 0,
+  ShortSelling BOOLEAN NOT NULL DEFAULT 0,
+  Market INT,
+  CommissionAccount INT NULL,
+  SellingCommissionAccount INT NULL
+);
+
+CREATE TABLE cmnInterantionalMarketsBrokers (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  Market INT,
+  Broker INT,
+  CommissionAccount INT NULL,
+  SellingCommissionAccount INT NULL
+);
+
+CREATE TABLE cmnCurrencies (
+  Currency INT PRIMARY KEY,
+  NameAr VARCHAR(50),
+  NameEn VARCHAR(50),
+  NumberOfDigits INT NOT NULL DEFAULT 2,
+  Symbol VARCHAR(10)
+);
+
+CREATE TABLE cmnFuturesExchanges (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  Market INT,
+  Exchange VARCHAR(256)
+);
+
+-- Products, months and contracts
+CREATE TABLE cmnMonthCalendar (
+  Month INT PRIMARY KEY,
+  NameAr VARCHAR(50),
+  NameEn VARCHAR(50),
+  Code VARCHAR(1)
+);
+
+CREATE TABLE cmnFuturesProducts (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  Name VARCHAR(256),
+  Ticker VARCHAR(50) UNIQUE,
+  PIP DOUBLE,
+  ContractSize DOUBLE,
+  DefaultMargin DOUBLE,
+  DefaultCommission DOUBLE,
+  MinCommssion DOUBLE,
+  MaxCommission DOUBLE,
+  DefaultBrokerCommission DOUBLE,
+  Currency INT,
+  Exchange INT,
+  PriceFactor DOUBLE
+);
+
+CREATE TABLE cmnFuturesMonths (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  FutureProductID INT,
+  Month INT
+);
+
+CREATE TABLE cmnFutures (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  Ticker VARCHAR(50) UNIQUE,
+  FutureID INT,
+  Month INT,
+  Year INT,
+  DeliveryDate DATETIME
+);
+
+-- Customers, brokers and portfolios
+CREATE TABLE brkCustomers (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  AccountNumber INT,
+  CustomerNameAr VARCHAR(256),
+  CustomerNameEn VARCHAR(256),
+  POBox VARCHAR(50),
+  PostalCode VARCHAR(50),
+  Address VARCHAR(256)
+);
+
+CREATE TABLE cmnInternationalMarketCustomers (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  Customer INT
+);
+
+CREATE TABLE cmnInternationalMarketCustomersDetails (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  Customer INT,
+  AccountType INT,
+  InternalBroker INT NULL
+);
+
+CREATE TABLE cmnFuturesCustomersLink (
+  TradeNumber VARCHAR(50) PRIMARY KEY,
+  CustomerID INT
+);
+
+CREATE TABLE cmnFuturesCustomerDetails (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  FutureID INT,
+  CustomerCommissionID INT,
+  ClosureType INT NOT NULL DEFAULT 1
+);
+
+CREATE TABLE cmnFuturesAccountDetails (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  AccountType INT,
+  PipAccount INT NULL
+);
+
+CREATE TABLE cmnBrokers (
+  Broker INT AUTO_INCREMENT PRIMARY KEY,
+  AccountNumber INT,
+  BrokerNameAr VARCHAR(256),
+  BrokerNameEn VARCHAR(256),
+  InternationalBroker BOOLEAN NOT NULL DEFAULT 1
+);
+
+CREATE TABLE brkInternalBrokers (
+  AccountNumber INT PRIMARY KEY,
+  IntBrokerNameAr VARCHAR(256)
+);
+
+CREATE TABLE prtPortfolios (
+  Portfolio INT PRIMARY KEY,
+  PortfolioNameAr VARCHAR(256),
+  PortfolioNameEn VARCHAR(256)
+);
+
+CREATE TABLE cmnTransactionTypes (
+  Item INT PRIMARY KEY,
+  DescriptionAr VARCHAR(50),
+  DescriptionEn VARCHAR(50)
+);
+
+CREATE TABLE cmnOptionsPositionTypes (
+  ID INT PRIMARY KEY,
+  NameAr VARCHAR(50),
+  NameEn VARCHAR(50)
+);
+
+-- Deals, closures, evaluations and prices
+CREATE TABLE prtFuturesPortfolioTransactions (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  OrderID VARCHAR(50) UNIQUE,
+  Date DATETIME,
+  TradeDate DATETIME,
+  DueDate DATETIME,
+  FutureID INT,
+  OrderType INT,
+  positionType INT,
+  Quantity INT,
+  Price DOUBLE,
+  Account INT,
+  Exchange VARCHAR(50),
+  Commission DOUBLE,
+  Amount DOUBLE,
+  Status INT NOT NULL DEFAULT 0,
+  Broker INT,
+  BrokerCommission DOUBLE,
+  BrokerPrice DOUBLE,
+  BrokerAmount DOUBLE,
+  RefID VARCHAR(50)
+);
+
+CREATE TABLE prtFuturesDealsClosure (
+  id INT AUTO_INCREMENT PRIMARY KEY,
+  date DATETIME,
+  status INT NOT NULL DEFAULT 0
+);
+
+CREATE TABLE prtFuturesDealsClosureDetails (
+  id INT AUTO_INCREMENT PRIMARY KEY,
+  closureId INT,
+  openDeal INT,
+  openContracts INT,
+  closeDeal INT NOT NULL DEFAULT 0,
+  closeContracts INT NOT NULL DEFAULT 0
+);
+
+CREATE TABLE prtFuturesDealsClosureDetailsTemp (
+  id INT PRIMARY KEY,
+  closureId INT,
+  openDeal INT,
+  openContracts INT,
+  closeDeal INT,
+  closeContracts INT
+);
+
+CREATE TABLE prtFuturesDealsEvaluation (
+  dealId INT PRIMARY KEY,
+  contracts INT,
+  lastClosingDate DATETIME,
+  lastClosingPrice DOUBLE,
+  LastMargin DOUBLE
+);
+
+CREATE TABLE prtFuturesEvaluation (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  Date DATETIME,
+  DueDate DATETIME,
+  Account INT,
+  FuturesAccout INT,
+  VariationMargin DOUBLE,
+  Margin DOUBLE
+);
+
+CREATE TABLE prtFuturesClosingPrices (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  Future INT,
+  Date DATETIME,
+  Price DOUBLE,
+  UNIQUE (Future, Date)
+);
+
+CREATE TABLE PrtFuturesTransactionsTemp (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  OrderID INT, St VARCHAR(50), Exchange VARCHAR(50), Commodity VARCHAR(50),
+  ContractDate VARCHAR(50), OrderSide VARCHAR(50), OrderType VARCHAR(50), Lots INT,
+  Price DOUBLE, Price2 DOUBLE, FW VARCHAR(50), FilledLots INT, Num INT, AvgPrice DOUBLE,
+  Account VARCHAR(50), User VARCHAR(50), Seq INT, GoodTillDate VARCHAR(50), Reference INT,
+  Reason VARCHAR(256), Amount VARCHAR(50), EntryTime VARCHAR(50), Priority VARCHAR(50),
+  ESAReference VARCHAR(50), ExecutionID VARCHAR(50), TrigerTime VARCHAR(50),
+  OpenClose VARCHAR(50), APIMCode VARCHAR(50), TradeDate DATETIME
+);
+
+CREATE TABLE cmnInternationalDeliveredInvoices (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  InvoiceID INT,
+  Region INT,
+  DeliveringStatus INT NOT NULL DEFAULT 0
+);
+
+-- Accounting vouchers
+CREATE TABLE accTransactionHeader (
+  transId INT AUTO_INCREMENT PRIMARY KEY,
+  VoucherDate DATETIME,
+  Status INT NOT NULL DEFAULT 0,
+  SysID INT
+);
+
+CREATE TABLE accTransactionDetails (
+  id INT AUTO_INCREMENT PRIMARY KEY,
+  transId INT
+);
+
+-- Lookup rows
+INSERT INTO cmnMonthCalendar (Month, NameAr, NameEn, Code) VALUES
+  (1, 'يناير', 'January', 'F'), (2, 'فبراير', 'February', 'G'), (3, 'مارس', 'March', 'H'),
+  (4, 'أبريل', 'April', 'J'), (5, 'مايو', 'May', 'K'), (6, 'يونيو', 'June', 'M'),
+  (7, 'يوليو', 'July', 'N'), (8, 'أغسطس', 'August', 'Q'), (9, 'سبتمبر', 'September', 'U'),
+  (10, 'أكتوبر', 'October', 'V'), (11, 'نوفمبر', 'November', 'X'), (12, 'ديسمبر', 'December', 'Z');
+
+INSERT INTO cmnTransactionTypes (Item, DescriptionAr, DescriptionEn) VALUES
+  (0, 'شراء', 'Buy'), (1, 'بيع', 'Sell');
+
+INSERT INTO cmnOptionsPositionTypes (ID, NameAr, NameEn) VALUES
+  (0, 'فتح مركز', 'Open'), (1, 'إغلاق مركز', 'Close');
+
+INSERT INTO prtMarkets (market, marketAr, marketEn, Region) VALUES
+  (1, 'الأسواق الأمريكية للعقود الآجلة', 'US futures markets', 2),
+  (2, 'الأسواق الأوروبية للعقود الآجلة', 'European futures markets', 2);
+
+INSERT INTO cmnInternationalMarkets (ID, Market) VALUES (1, 1), (2, 2);
+
+INSERT INTO cmnInternationalAccountTypes (ID, AccountNumber, AccountNameAr, AccountNameEn, Node, Marginable, ShortSelling, Market) VALUES
+  (1, 1, 'محفظة العقود الآجلة', 'Futures portfolio', 1, 1, 1, 1);
+
+INSERT INTO cmnCurrencies (Currency, NameAr, NameEn, NumberOfDigits, Symbol) VALUES
+  (1, 'دولار أمريكي', 'US Dollar', 2, '$');
