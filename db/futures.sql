@@ -122,7 +122,19 @@ CREATE TABLE cmnFuturesCustomerDetails (
   ID INT AUTO_INCREMENT PRIMARY KEY,
   FutureID INT,
   CustomerCommissionID INT,
-  ClosureType INT NOT NULL DEFAULT 1
+  ClosureType INT NOT NULL DEFAULT 1,
+  Margin DOUBLE,
+  Commission DOUBLE,
+  AdditionalCommission DOUBLE NOT NULL DEFAULT 0,
+  MinCommission DOUBLE NOT NULL DEFAULT 0
+);
+
+CREATE TABLE cmnFuturesBrokerDetails (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  Broker INT,
+  FutureID INT,
+  Commission DOUBLE,
+  MinCommission DOUBLE NOT NULL DEFAULT 0
 );
 
 CREATE TABLE cmnFuturesAccountDetails (
@@ -291,3 +303,175 @@ INSERT INTO cmnInternationalAccountTypes (ID, AccountNumber, AccountNameAr, Acco
 
 INSERT INTO cmnCurrencies (Currency, NameAr, NameEn, NumberOfDigits, Symbol) VALUES
   (1, 'دولار أمريكي', 'US Dollar', 2, '$');
+
+-- Data-entry procedures: Select, Insert, Update, Delete and the Move* that return the
+-- neighbouring id. Columns are always qualified, since a bare name is the parameter.
+DELIMITER //
+
+CREATE PROCEDURE cmnFuturesExchanges_Select(ID INT)
+BEGIN
+  SELECT e.ID, e.Market, e.Exchange FROM cmnFuturesExchanges e WHERE e.ID = ID;
+END //
+CREATE PROCEDURE cmnFuturesExchanges_Insert(Market INT, Exchange VARCHAR(256))
+BEGIN
+  INSERT INTO cmnFuturesExchanges (Market, Exchange) VALUES (Market, Exchange);
+  CALL cmnFuturesExchanges_Select(LAST_INSERT_ID());
+END //
+CREATE PROCEDURE cmnFuturesExchanges_Update(Market INT, Exchange VARCHAR(256), Original_ID INT,
+  Original_Exchange VARCHAR(256), Original_Market INT, ID INT)
+BEGIN
+  UPDATE cmnFuturesExchanges e SET e.Market = Market, e.Exchange = Exchange WHERE e.ID = Original_ID;
+  CALL cmnFuturesExchanges_Select(ID);
+END //
+CREATE PROCEDURE cmnFuturesExchanges_Delete(Original_ID INT, Original_Exchange VARCHAR(256), Original_Market INT)
+BEGIN
+  DELETE FROM cmnFuturesExchanges WHERE cmnFuturesExchanges.ID = Original_ID;
+END //
+CREATE PROCEDURE cmnFuturesExchanges_MoveFirst()
+BEGIN
+  SELECT e.ID FROM cmnFuturesExchanges e ORDER BY e.ID LIMIT 1;
+END //
+CREATE PROCEDURE cmnFuturesExchanges_MoveNext(ID INT)
+BEGIN
+  SELECT e.ID FROM cmnFuturesExchanges e WHERE e.ID > ID ORDER BY e.ID LIMIT 1;
+END //
+CREATE PROCEDURE cmnFuturesExchanges_MovePrevious(ID INT)
+BEGIN
+  SELECT e.ID FROM cmnFuturesExchanges e WHERE e.ID < ID ORDER BY e.ID DESC LIMIT 1;
+END //
+CREATE PROCEDURE cmnFuturesExchanges_MoveLast()
+BEGIN
+  SELECT e.ID FROM cmnFuturesExchanges e ORDER BY e.ID DESC LIMIT 1;
+END //
+
+CREATE PROCEDURE cmnFuturesProducts_Select(ID INT)
+BEGIN
+  SELECT p.ID, p.Name, p.Ticker, p.PIP, p.ContractSize, p.DefaultMargin, p.DefaultCommission, p.MinCommssion,
+    p.MaxCommission, p.DefaultBrokerCommission, p.Currency, p.Exchange, p.PriceFactor
+  FROM cmnFuturesProducts p WHERE p.ID = ID;
+END //
+CREATE PROCEDURE cmnFuturesProducts_Insert(Name VARCHAR(256), Ticker VARCHAR(50), PIP DOUBLE, ContractSize DOUBLE,
+  DefaultMargin DOUBLE, DefaultCommission DOUBLE, MinCommssion DOUBLE, MaxCommission DOUBLE,
+  DefaultBrokerCommission DOUBLE, Currency INT, Exchange INT, PriceFactor DOUBLE)
+BEGIN
+  INSERT INTO cmnFuturesProducts (Name, Ticker, PIP, ContractSize, DefaultMargin, DefaultCommission, MinCommssion,
+    MaxCommission, DefaultBrokerCommission, Currency, Exchange, PriceFactor)
+  VALUES (Name, Ticker, PIP, ContractSize, DefaultMargin, DefaultCommission, MinCommssion,
+    MaxCommission, DefaultBrokerCommission, Currency, Exchange, PriceFactor);
+  CALL cmnFuturesProducts_Select(LAST_INSERT_ID());
+END //
+CREATE PROCEDURE cmnFuturesProducts_Update(Name VARCHAR(256), Ticker VARCHAR(50), PIP DOUBLE, ContractSize DOUBLE,
+  DefaultMargin DOUBLE, DefaultCommission DOUBLE, MinCommssion DOUBLE, MaxCommission DOUBLE,
+  DefaultBrokerCommission DOUBLE, Currency INT, Exchange INT, PriceFactor DOUBLE, Original_ID INT,
+  Original_ContractSize DOUBLE, Original_Currency INT, Original_DefaultBrokerCommission DOUBLE,
+  Original_DefaultCommission DOUBLE, Original_DefaultMargin DOUBLE, Original_Exchange INT,
+  Original_MaxCommission DOUBLE, Original_MinCommssion DOUBLE, Original_Name VARCHAR(256), Original_PIP DOUBLE,
+  Original_PriceFactor DOUBLE, Original_Ticker VARCHAR(50), ID INT)
+BEGIN
+  UPDATE cmnFuturesProducts p SET p.Name = Name, p.Ticker = Ticker, p.PIP = PIP, p.ContractSize = ContractSize,
+    p.DefaultMargin = DefaultMargin, p.DefaultCommission = DefaultCommission, p.MinCommssion = MinCommssion,
+    p.MaxCommission = MaxCommission, p.DefaultBrokerCommission = DefaultBrokerCommission, p.Currency = Currency,
+    p.Exchange = Exchange, p.PriceFactor = PriceFactor
+  WHERE p.ID = Original_ID;
+  CALL cmnFuturesProducts_Select(ID);
+END //
+CREATE PROCEDURE cmnFuturesProducts_Delete(Original_ID INT, Original_ContractSize DOUBLE, Original_Currency INT,
+  Original_DefaultBrokerCommission DOUBLE, Original_DefaultCommission DOUBLE, Original_DefaultMargin DOUBLE,
+  Original_Exchange INT, Original_MaxCommission DOUBLE, Original_MinCommssion DOUBLE, Original_Name VARCHAR(256),
+  Original_PIP DOUBLE, Original_PriceFactor DOUBLE, Original_Ticker VARCHAR(50))
+BEGIN
+  DELETE FROM cmnFuturesProducts WHERE cmnFuturesProducts.ID = Original_ID;
+END //
+CREATE PROCEDURE cmnFuturesProducts_MoveFirst()
+BEGIN
+  SELECT p.ID FROM cmnFuturesProducts p ORDER BY p.ID LIMIT 1;
+END //
+CREATE PROCEDURE cmnFuturesProducts_MoveNext(ID INT)
+BEGIN
+  SELECT p.ID FROM cmnFuturesProducts p WHERE p.ID > ID ORDER BY p.ID LIMIT 1;
+END //
+CREATE PROCEDURE cmnFuturesProducts_MovePrevious(ID INT)
+BEGIN
+  SELECT p.ID FROM cmnFuturesProducts p WHERE p.ID < ID ORDER BY p.ID DESC LIMIT 1;
+END //
+CREATE PROCEDURE cmnFuturesProducts_MoveLast()
+BEGIN
+  SELECT p.ID FROM cmnFuturesProducts p ORDER BY p.ID DESC LIMIT 1;
+END //
+
+CREATE PROCEDURE cmnFuturesMonths_Select(ID INT)
+BEGIN
+  SELECT m.ID, m.FutureProductID, m.Month FROM cmnFuturesMonths m WHERE m.ID = ID;
+END //
+CREATE PROCEDURE cmnFuturesMonths_Insert(FutureProductID INT, Month INT)
+BEGIN
+  INSERT INTO cmnFuturesMonths (FutureProductID, Month) VALUES (FutureProductID, Month);
+  CALL cmnFuturesMonths_Select(LAST_INSERT_ID());
+END //
+CREATE PROCEDURE cmnFuturesMonths_Update(FutureProductID INT, Month INT, Original_ID INT, Original_FutureProductID INT,
+  Original_Month INT, ID INT)
+BEGIN
+  UPDATE cmnFuturesMonths m SET m.FutureProductID = FutureProductID, m.Month = Month WHERE m.ID = Original_ID;
+  CALL cmnFuturesMonths_Select(ID);
+END //
+CREATE PROCEDURE cmnFuturesMonths_Delete(Original_ID INT, Original_FutureProductID INT, Original_Month INT)
+BEGIN
+  DELETE FROM cmnFuturesMonths WHERE cmnFuturesMonths.ID = Original_ID;
+END //
+CREATE PROCEDURE cmnFuturesMonths_MoveFirst(IDD INT)
+BEGIN
+  SELECT m.ID FROM cmnFuturesMonths m WHERE m.FutureProductID = IDD ORDER BY m.ID LIMIT 1;
+END //
+CREATE PROCEDURE cmnFuturesMonths_MoveNext(ID INT, IDD INT)
+BEGIN
+  SELECT m.ID FROM cmnFuturesMonths m WHERE m.FutureProductID = IDD AND m.ID > ID ORDER BY m.ID LIMIT 1;
+END //
+CREATE PROCEDURE cmnFuturesMonths_MovePrevious(ID INT, IDD INT)
+BEGIN
+  SELECT m.ID FROM cmnFuturesMonths m WHERE m.FutureProductID = IDD AND m.ID < ID ORDER BY m.ID DESC LIMIT 1;
+END //
+CREATE PROCEDURE cmnFuturesMonths_MoveLast(IDD INT)
+BEGIN
+  SELECT m.ID FROM cmnFuturesMonths m WHERE m.FutureProductID = IDD ORDER BY m.ID DESC LIMIT 1;
+END //
+
+CREATE PROCEDURE cmnFutures_Select(ID INT)
+BEGIN
+  SELECT f.ID, f.Ticker, f.FutureID, f.Month, f.Year, f.DeliveryDate FROM cmnFutures f WHERE f.ID = ID;
+END //
+CREATE PROCEDURE cmnFutures_Insert(Ticker VARCHAR(50), FutureID INT, Month INT, Year INT, DeliveryDate DATETIME)
+BEGIN
+  INSERT INTO cmnFutures (Ticker, FutureID, Month, Year, DeliveryDate) VALUES (Ticker, FutureID, Month, Year, DeliveryDate);
+  CALL cmnFutures_Select(LAST_INSERT_ID());
+END //
+CREATE PROCEDURE cmnFutures_Update(Ticker VARCHAR(50), FutureID INT, Month INT, Year INT, DeliveryDate DATETIME,
+  Original_ID INT, Original_DeliveryDate DATETIME, Original_FutureID INT, Original_Month INT,
+  Original_Ticker VARCHAR(50), Original_Year INT, ID INT)
+BEGIN
+  UPDATE cmnFutures f SET f.Ticker = Ticker, f.FutureID = FutureID, f.Month = Month, f.Year = Year,
+    f.DeliveryDate = DeliveryDate WHERE f.ID = Original_ID;
+  CALL cmnFutures_Select(ID);
+END //
+CREATE PROCEDURE cmnFutures_Delete(Original_ID INT, Original_DeliveryDate DATETIME, Original_FutureID INT,
+  Original_Month INT, Original_Ticker VARCHAR(50), Original_Year INT)
+BEGIN
+  DELETE FROM cmnFutures WHERE cmnFutures.ID = Original_ID;
+END //
+CREATE PROCEDURE cmnFutures_MoveFirst(IDD INT)
+BEGIN
+  SELECT f.ID FROM cmnFutures f WHERE f.FutureID = IDD ORDER BY f.ID LIMIT 1;
+END //
+CREATE PROCEDURE cmnFutures_MoveNext(ID INT, IDD INT)
+BEGIN
+  SELECT f.ID FROM cmnFutures f WHERE f.FutureID = IDD AND f.ID > ID ORDER BY f.ID LIMIT 1;
+END //
+CREATE PROCEDURE cmnFutures_MovePrevious(ID INT, IDD INT)
+BEGIN
+  SELECT f.ID FROM cmnFutures f WHERE f.FutureID = IDD AND f.ID < ID ORDER BY f.ID DESC LIMIT 1;
+END //
+CREATE PROCEDURE cmnFutures_MoveLast(IDD INT)
+BEGIN
+  SELECT f.ID FROM cmnFutures f WHERE f.FutureID = IDD ORDER BY f.ID DESC LIMIT 1;
+END //
+
+DELIMITER ;

@@ -1,0 +1,62 @@
+Imports System.Data.SqlClient
+
+''' <summary>
+''' The international markets: their customers' and brokers' futures commission files.
+''' </summary>
+Public Class clsInternationalMarkets
+
+    Private m_Connection As SqlConnection
+
+    Public WriteOnly Property Connection() As SqlConnection
+        Set(ByVal Value As SqlConnection)
+            m_Connection = Value
+        End Set
+    End Property
+
+#Region "Product commission files"
+
+    ''' <summary>Gives every international broker a commission file for the new product.</summary>
+    Public Function AddFuturesPoductBrokerCommission(ByVal productId As Integer, ByVal exchange As Integer, ByVal currency As Integer, ByVal brokerCommission As Double, Optional ByVal Transaction As SqlTransaction = Nothing) As Boolean
+        Return Run(Transaction, "INSERT INTO cmnFuturesBrokerDetails (Broker, FutureID, Commission, MinCommission) " &
+            "SELECT Broker, @Product, @Commission, 0 FROM cmnBrokers WHERE InternationalBroker = 1",
+            "@Product", productId, "@Commission", brokerCommission)
+    End Function
+
+    ''' <summary>
+    ''' Gives every customer account of the exchange's market a margin and commission file for
+    ''' the new product, with the product's minimum commission.
+    ''' </summary>
+    Public Function AddFuturesPoductCommission(ByVal productId As Integer, ByVal exchange As Integer, ByVal currency As Integer, ByVal margin As Double, ByVal commission As Double, Optional ByVal Transaction As SqlTransaction = Nothing) As Boolean
+        Return Run(Transaction, "INSERT INTO cmnFuturesCustomerDetails (FutureID, CustomerCommissionID, Margin, Commission, AdditionalCommission, MinCommission, ClosureType) " &
+            "SELECT p.ID, d.ID, @Margin, @Commission, 0, p.MinCommssion, 1 " &
+            "FROM cmnInternationalMarketCustomersDetails d INNER JOIN cmnInternationalAccountTypes t ON d.AccountType = t.ID " &
+            "INNER JOIN cmnInternationalMarkets m ON t.Market = m.ID INNER JOIN cmnFuturesExchanges e ON e.Market = m.Market " &
+            "INNER JOIN cmnFuturesProducts p ON p.ID = @Product WHERE e.ID = @Exchange",
+            "@Product", productId, "@Exchange", exchange, "@Margin", margin, "@Commission", commission)
+    End Function
+
+    Public Function UpdateCustomerFuturesMargin(ByVal productId As Integer, ByVal margin As Double, Optional ByVal Transaction As SqlTransaction = Nothing) As Boolean
+        Return Run(Transaction, "UPDATE cmnFuturesCustomerDetails SET Margin = @Margin WHERE FutureID = @Product", "@Product", productId, "@Margin", margin)
+    End Function
+
+    Public Function UpdateCustomerFuturesCommission(ByVal productId As Integer, ByVal commission As Double, Optional ByVal Transaction As SqlTransaction = Nothing) As Boolean
+        Return Run(Transaction, "UPDATE cmnFuturesCustomerDetails SET Commission = @Commission WHERE FutureID = @Product", "@Product", productId, "@Commission", commission)
+    End Function
+
+    Public Function UpdateBrokerFuturesCommission(ByVal productId As Integer, ByVal commission As Double, Optional ByVal Transaction As SqlTransaction = Nothing) As Boolean
+        Return Run(Transaction, "UPDATE cmnFuturesBrokerDetails SET Commission = @Commission WHERE FutureID = @Product", "@Product", productId, "@Commission", commission)
+    End Function
+
+    Private Function Run(ByVal Transaction As SqlTransaction, ByVal sql As String, ByVal ParamArray values() As Object) As Boolean
+        Try
+            Execute(m_Connection, Transaction, sql, values)
+            Return True
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+            Return False
+        End Try
+    End Function
+
+#End Region
+
+End Class

@@ -1,0 +1,87 @@
+''' <summary>
+''' Drives the forms as a user does: opens them through the start, types, clicks, answers the
+''' dialogs they open, and reads the database through the SQL Server stand-in.
+''' </summary>
+Friend Module FormDriver
+
+    ''' <summary>Opens the form as the start does; a message box while it loads fails the test.</summary>
+    Public Function Open(ByVal name As String) As Form
+        Dim frm As Form = FuturesExample.Program.OpenForm(name)
+        Dim shown As List(Of String) = Answering(AddressOf frm.Show, {})
+        Assert.True(shown.Count = 0, String.Join(vbLf, shown))
+        Return frm
+    End Function
+
+    ''' <summary>A control or component of the form, by its field name.</summary>
+    Public Function Part(Of T)(ByVal frm As Object, ByVal name As String) As T
+        Dim type As Type = frm.GetType()
+        Do
+            Dim field As Reflection.FieldInfo = type.GetField("_" & name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+            If field Is Nothing Then field = type.GetField(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public)
+            If field IsNot Nothing Then Return CType(field.GetValue(frm), T)
+            type = type.BaseType
+        Loop
+    End Function
+
+    Public Sub Click(ByVal frm As Form, ByVal name As String)
+        Part(Of Button)(frm, name).PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    Public Sub Type(ByVal frm As Form, ByVal name As String, ByVal text As String)
+        Dim box As Control = Part(Of Control)(frm, name)
+        box.Focus()
+        box.Text = text
+    End Sub
+
+    ''' <summary>
+    ''' Runs the action; each message box it shows is answered with the next answer (OK when none
+    ''' is left), and each dialog form of a type in dialogs is handed to its handler. Returns the
+    ''' texts of the message boxes.
+    ''' </summary>
+    Public Function Answering(ByVal action As Action, ByVal answers() As DialogResult, Optional ByVal dialogs As Dictionary(Of Type, Action(Of Form)) = Nothing, Optional ByVal pump As Boolean = True) As List(Of String)
+        Dim shown As New List(Of String)
+        Dim queue As New Queue(Of DialogResult)(answers)
+        Dim handled As New HashSet(Of Form)
+        Dim timer As New Timer With {.Interval = 100}
+        AddHandler timer.Tick, Sub()
+                                   For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                       If handled.Contains(frm) OrElse Not frm.Visible Then Continue For
+                                       If frm.GetType().Name = "MessageBoxForm" Then
+                                           handled.Add(frm)
+                                           shown.Add(CStr(frm.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(frm)))
+                                           frm.DialogResult = If(queue.Count > 0, queue.Dequeue(), DialogResult.OK)
+                                       ElseIf dialogs IsNot Nothing AndAlso dialogs.ContainsKey(frm.GetType()) Then
+                                           handled.Add(frm)
+                                           Dim dialog As Form = frm
+                                           shown.AddRange(Answering(Sub() dialogs(dialog.GetType())(dialog), {}, Nothing, False))
+                                       End If
+                                   Next
+                               End Sub
+        timer.Start()
+        Try
+            action()
+            If pump Then Application.DoEvents()
+        Finally
+            timer.Stop()
+        End Try
+        Return shown
+    End Function
+
+    Private ReadOnly ConnectionString As String = Configuration.ConfigurationManager.AppSettings("cnPririnor.ConnectionString") &
+        ";password=" & Configuration.ConfigurationManager.AppSettings("DataSourcePassword")
+
+    ''' <summary>The rows of a query on the database the forms use.</summary>
+    Public Function Rows(ByVal sql As String, ByVal ParamArray values() As Object) As DataTable
+        Using cn As New System.Data.SqlClient.SqlConnection(ConnectionString)
+            Dim da As New System.Data.SqlClient.SqlDataAdapter(sql, cn)
+            For i As Integer = 0 To values.Length - 1 Step 2
+                da.SelectCommand.Parameters.AddWithValue(CStr(values(i)), values(i + 1))
+            Next
+            Dim table As New DataTable
+            da.Fill(table)
+            Return table
+        End Using
+    End Function
+
+End Module
