@@ -1,4 +1,12 @@
+Imports System.Data.SqlClient
+
 Public Class clsCommon
+    Inherits DataAccess
+
+    ''' <summary>The status of the system on that day (0 open, 2 read only).</summary>
+    Public Function GetSystemCurrentStatus(ByVal day As Date, Optional ByVal Transaction As SqlTransaction = Nothing) As SystemStatus
+        Return CType(If(GetValue(Transaction, "SELECT Status FROM cmnSystemStatus WHERE Date = @Date", "@Date", day.Date), 0), SystemStatus)
+    End Function
 
     ''' <summary>
     ''' The settings of the running system, filled once by the program that opens the forms.

@@ -4,14 +4,24 @@ Imports System.Data.SqlClient
 ''' The international markets: their customers' and brokers' futures commission files.
 ''' </summary>
 Public Class clsInternationalMarkets
+    Inherits DataAccess
 
-    Private m_Connection As SqlConnection
+#Region "Brokers"
 
-    Public WriteOnly Property Connection() As SqlConnection
-        Set(ByVal Value As SqlConnection)
-            m_Connection = Value
-        End Set
-    End Property
+    ''' <summary>The id of the international broker with that account number, 0 when there is none.</summary>
+    Public Function GetInternationalBrokerID(ByVal accountNumber As Integer, Optional ByVal Transaction As SqlTransaction = Nothing) As Integer
+        Return CInt(If(GetValue(Transaction, "SELECT Broker FROM cmnBrokers WHERE AccountNumber = @Number AND InternationalBroker = 1", "@Number", accountNumber), 0))
+    End Function
+
+    Public Function GetInternationalBrokerName(ByVal brokerId As Integer, Optional ByVal Transaction As SqlTransaction = Nothing) As String
+        Return CStr(If(GetValue(Transaction, "SELECT BrokerNameAr FROM cmnBrokers WHERE Broker = @Broker", "@Broker", brokerId), ""))
+    End Function
+
+    Public Function GetInternationalBrokerAcountNumber(ByVal brokerId As Integer, Optional ByVal Transaction As SqlTransaction = Nothing) As String
+        Return CStr(If(GetValue(Transaction, "SELECT AccountNumber FROM cmnBrokers WHERE Broker = @Broker", "@Broker", brokerId), ""))
+    End Function
+
+#End Region
 
 #Region "Product commission files"
 
@@ -49,7 +59,7 @@ Public Class clsInternationalMarkets
 
     Private Function Run(ByVal Transaction As SqlTransaction, ByVal sql As String, ByVal ParamArray values() As Object) As Boolean
         Try
-            Execute(m_Connection, Transaction, sql, values)
+            Execute(Transaction, sql, values)
             Return True
         Catch ex As Exception
             MessageBox.Show(ex.Message)

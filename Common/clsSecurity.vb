@@ -1,7 +1,10 @@
+Imports System.Data.SqlClient
+
 ''' <summary>
 ''' The logged-in user; each form receives it through its CurrentUser property.
 ''' </summary>
 Public Class clsSecurity
+    Inherits DataAccess
 
     Private m_UserId As Integer
 
@@ -13,5 +16,11 @@ Public Class clsSecurity
             m_UserId = Value
         End Set
     End Property
+
+    ''' <summary>Whether the user holds the right of that type on the procedure.</summary>
+    Public Function PassProcedure(ByVal procedure As Integer, ByVal rightType As Integer, ByVal parameter As String, ByVal value As Integer, Optional ByVal Transaction As SqlTransaction = Nothing) As Boolean
+        Return GetValue(Transaction, "SELECT 1 FROM cmnUserRights WHERE UserID = @User AND ProcedureID = @Procedure AND RightType = @RightType",
+            "@User", m_UserId, "@Procedure", procedure, "@RightType", rightType) IsNot Nothing
+    End Function
 
 End Class

@@ -475,3 +475,79 @@ BEGIN
 END //
 
 DELIMITER ;
+
+-- The day status (2 = read only) and the users' rights on procedures
+CREATE TABLE cmnSystemStatus (
+  Date DATETIME PRIMARY KEY,
+  Status INT NOT NULL DEFAULT 0
+);
+
+CREATE TABLE cmnUserRights (
+  UserID INT,
+  ProcedureID INT,
+  RightType INT,
+  PRIMARY KEY (UserID, ProcedureID, RightType)
+);
+
+DELIMITER //
+
+CREATE PROCEDURE prtFuturesPortfolioTransactions_Select(ID INT)
+BEGIN
+  SELECT t.ID, t.OrderID, t.Date, t.TradeDate, t.DueDate, t.FutureID, t.OrderType, t.positionType, t.Quantity, t.Price,
+    t.Account, t.Exchange, t.Commission, t.Amount, t.Status, t.Broker, t.BrokerCommission, t.BrokerPrice, t.BrokerAmount
+  FROM prtFuturesPortfolioTransactions t WHERE t.ID = ID;
+END //
+CREATE PROCEDURE prtFuturesPortfolioTransactions_Insert(OrderID VARCHAR(50), Date DATETIME, TradeDate DATETIME,
+  DueDate DATETIME, FutureID INT, OrderType INT, positionType INT, Quantity INT, Price DOUBLE, Account INT,
+  Exchange VARCHAR(50), Commission DOUBLE, Amount DOUBLE, Status INT, Broker INT, BrokerCommission DOUBLE,
+  BrokerPrice DOUBLE, BrokerAmount DOUBLE)
+BEGIN
+  INSERT INTO prtFuturesPortfolioTransactions (OrderID, Date, TradeDate, DueDate, FutureID, OrderType, positionType,
+    Quantity, Price, Account, Exchange, Commission, Amount, Status, Broker, BrokerCommission, BrokerPrice, BrokerAmount)
+  VALUES (OrderID, Date, TradeDate, DueDate, FutureID, OrderType, positionType, Quantity, Price, Account, Exchange,
+    Commission, Amount, IFNULL(Status, 0), Broker, BrokerCommission, BrokerPrice, BrokerAmount);
+  CALL prtFuturesPortfolioTransactions_Select(LAST_INSERT_ID());
+END //
+CREATE PROCEDURE prtFuturesPortfolioTransactions_Update(OrderID VARCHAR(50), Date DATETIME, TradeDate DATETIME,
+  DueDate DATETIME, FutureID INT, OrderType INT, positionType INT, Quantity INT, Price DOUBLE, Account INT,
+  Exchange VARCHAR(50), Commission DOUBLE, Amount DOUBLE, Status INT, Broker INT, BrokerCommission DOUBLE,
+  BrokerPrice DOUBLE, BrokerAmount DOUBLE, Original_ID INT, Original_Account INT, Original_Amount DOUBLE,
+  Original_Broker INT, Original_BrokerAmount DOUBLE, Original_BrokerCommission DOUBLE, Original_BrokerPrice DOUBLE,
+  Original_Commission DOUBLE, Original_Date DATETIME, Original_DueDate DATETIME, Original_Exchange VARCHAR(50),
+  Original_FutureID INT, Original_OrderID VARCHAR(50), Original_OrderType INT, Original_Price DOUBLE,
+  Original_Quantity INT, Original_Status INT, Original_TradeDate DATETIME, Original_positionType INT, ID INT)
+BEGIN
+  UPDATE prtFuturesPortfolioTransactions t SET t.OrderID = OrderID, t.Date = Date, t.TradeDate = TradeDate,
+    t.DueDate = DueDate, t.FutureID = FutureID, t.OrderType = OrderType, t.positionType = positionType,
+    t.Quantity = Quantity, t.Price = Price, t.Account = Account, t.Exchange = Exchange, t.Commission = Commission,
+    t.Amount = Amount, t.Status = IFNULL(Status, 0), t.Broker = Broker, t.BrokerCommission = BrokerCommission,
+    t.BrokerPrice = BrokerPrice, t.BrokerAmount = BrokerAmount
+  WHERE t.ID = Original_ID;
+  CALL prtFuturesPortfolioTransactions_Select(ID);
+END //
+CREATE PROCEDURE prtFuturesPortfolioTransactions_Delete(Original_ID INT, Original_Account INT, Original_Amount DOUBLE,
+  Original_Broker INT, Original_BrokerAmount DOUBLE, Original_BrokerCommission DOUBLE, Original_BrokerPrice DOUBLE,
+  Original_Commission DOUBLE, Original_Date DATETIME, Original_DueDate DATETIME, Original_Exchange VARCHAR(50),
+  Original_FutureID INT, Original_OrderID VARCHAR(50), Original_OrderType INT, Original_Price DOUBLE,
+  Original_Quantity INT, Original_Status INT, Original_TradeDate DATETIME, Original_positionType INT)
+BEGIN
+  DELETE FROM prtFuturesPortfolioTransactions WHERE prtFuturesPortfolioTransactions.ID = Original_ID;
+END //
+CREATE PROCEDURE prtFuturesPortfolioTransactions_MoveFirst()
+BEGIN
+  SELECT t.ID FROM prtFuturesPortfolioTransactions t ORDER BY t.ID LIMIT 1;
+END //
+CREATE PROCEDURE prtFuturesPortfolioTransactions_MoveNext(ID INT)
+BEGIN
+  SELECT t.ID FROM prtFuturesPortfolioTransactions t WHERE t.ID > ID ORDER BY t.ID LIMIT 1;
+END //
+CREATE PROCEDURE prtFuturesPortfolioTransactions_MovePrevious(ID INT)
+BEGIN
+  SELECT t.ID FROM prtFuturesPortfolioTransactions t WHERE t.ID < ID ORDER BY t.ID DESC LIMIT 1;
+END //
+CREATE PROCEDURE prtFuturesPortfolioTransactions_MoveLast()
+BEGIN
+  SELECT t.ID FROM prtFuturesPortfolioTransactions t ORDER BY t.ID DESC LIMIT 1;
+END //
+
+DELIMITER ;

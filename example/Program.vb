@@ -32,12 +32,15 @@ Public Module Program
     End Sub
 
     ''' <summary>
-    ''' Creates FuturesLibrary.NAME and hands it the user where the form has CurrentUser.
+    ''' Creates FuturesLibrary.NAME and hands it the user (on the forms' database) where the form
+    ''' has CurrentUser.
     ''' </summary>
     Public Function OpenForm(ByVal name As String) As Form
         LoadSettings()
         Dim user As New Common.clsSecurity
         user.UserId = CInt(Configuration.ConfigurationManager.AppSettings("UserId"))
+        user.Connection = New Data.SqlClient.SqlConnection(Configuration.ConfigurationManager.AppSettings("cnPririnor.ConnectionString") &
+            ";password=" & Common.clsCommon.SystemSettings.DataSourcePassword)
         Dim formType As Type = Reflection.Assembly.Load("FuturesLibrary").GetType("FuturesLibrary." & name, True, True)
         Dim frm As Form = CType(Activator.CreateInstance(formType), Form)
         Dim userProperty As Reflection.PropertyInfo = formType.GetProperty("CurrentUser")

@@ -1,5 +1,4 @@
 Imports Common
-Imports Utilities
 Imports Utilities.clsLanguage
 ''' <summary>
 ''' Data-entry form over frmDataEntry. The ticker, broker and customer boxes are not bound. Each is

@@ -34,6 +34,13 @@ Friend Module FormDriver
         box.Text = text
     End Sub
 
+    ''' <summary>Types into the box and leaves it for the next one, as the Tab key does.</summary>
+    Public Sub Enter(ByVal frm As Form, ByVal name As String, ByVal text As String)
+        Type(frm, name, text)
+        Dim shown As List(Of String) = Answering(Sub() frm.SelectNextControl(Part(Of Control)(frm, name), True, True, True, True), {})
+        Assert.True(shown.Count = 0, String.Join(vbLf, shown))
+    End Sub
+
     ''' <summary>
     ''' Runs the action; each message box it shows is answered with the next answer (OK when none
     ''' is left), and each dialog form of a type in dialogs is handed to its handler. Returns the
@@ -70,6 +77,11 @@ Friend Module FormDriver
 
     Private ReadOnly ConnectionString As String = Configuration.ConfigurationManager.AppSettings("cnPririnor.ConnectionString") &
         ";password=" & Configuration.ConfigurationManager.AppSettings("DataSourcePassword")
+
+    ''' <summary>Runs an INSERT and returns the id it gave.</summary>
+    Public Function Insert(ByVal sql As String, ByVal ParamArray values() As Object) As Integer
+        Return CInt(Rows(sql & "; SELECT @@IDENTITY", values).Rows(0)(0))
+    End Function
 
     ''' <summary>The rows of a query on the database the forms use.</summary>
     Public Function Rows(ByVal sql As String, ByVal ParamArray values() As Object) As DataTable

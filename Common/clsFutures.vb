@@ -1,0 +1,67 @@
+Imports System.Data.SqlClient
+
+''' <summary>
+''' Futures contracts and products, and the customers' and brokers' futures commission files.
+''' </summary>
+Public Class clsFutures
+    Inherits DataAccess
+
+    ''' <summary>The contract's id, 0 when no contract has the ticker.</summary>
+    Public Function GetFutureID(ByVal ticker As String, Optional ByVal Transaction As SqlTransaction = Nothing) As Integer
+        Return CInt(If(GetValue(Transaction, "SELECT ID FROM cmnFutures WHERE Ticker = @Ticker", "@Ticker", ticker), 0))
+    End Function
+
+    ''' <summary>The name of the contract's product, "" when no contract has the ticker.</summary>
+    Public Function GetFutureName(ByVal ticker As String, Optional ByVal Transaction As SqlTransaction = Nothing) As String
+        Return CStr(If(GetValue(Transaction, "SELECT p.Name FROM cmnFutures f INNER JOIN cmnFuturesProducts p ON f.FutureID = p.ID WHERE f.Ticker = @Ticker", "@Ticker", ticker), ""))
+    End Function
+
+    Public Function GetFutureTicker(ByVal futureId As Integer, Optional ByVal Transaction As SqlTransaction = Nothing) As String
+        Return CStr(If(GetValue(Transaction, "SELECT Ticker FROM cmnFutures WHERE ID = @ID", "@ID", futureId), ""))
+    End Function
+
+    Public Function GetFutureProductIDByFutureID(ByVal futureId As Integer, Optional ByVal Transaction As SqlTransaction = Nothing) As Integer
+        Return CInt(If(GetValue(Transaction, "SELECT FutureID FROM cmnFutures WHERE ID = @ID", "@ID", futureId), 0))
+    End Function
+
+    ''' <summary>
+    ''' The name of the customer with that account number, and in account the id of the customer's
+    ''' account of the given account type (0 when there is none).
+    ''' </summary>
+    Public Function GetFurureCustomerName(ByVal customerNumber As Integer, ByVal accountType As Integer, ByRef account As Integer, Optional ByVal Transaction As SqlTransaction = Nothing) As String
+        Dim customer As DataTable = GetTable(Transaction, "SELECT b.CustomerNameAr, d.ID FROM brkCustomers b " &
+            "INNER JOIN cmnInternationalMarketCustomers c ON c.Customer = b.ID " &
+            "INNER JOIN cmnInternationalMarketCustomersDetails d ON d.Customer = c.ID AND d.AccountType = @AccountType " &
+            "WHERE b.AccountNumber = @Number", "@Number", customerNumber, "@AccountType", accountType)
+        If customer.Rows.Count = 0 Then Return ""
+        account = CInt(customer.Rows(0)("ID"))
+        Return CStr(customer.Rows(0)("CustomerNameAr"))
+    End Function
+
+    ''' <summary>The customer number, name and account type of an account.</summary>
+    Public Function GetFurureCustomerDetails(ByVal account As Integer, Optional ByVal Transaction As SqlTransaction = Nothing) As DataTable
+        Return GetTable(Transaction, "SELECT b.AccountNumber, b.CustomerNameAr, d.AccountType FROM cmnInternationalMarketCustomersDetails d " &
+            "INNER JOIN cmnInternationalMarketCustomers c ON d.Customer = c.ID INNER JOIN brkCustomers b ON c.Customer = b.ID " &
+            "WHERE d.ID = @Account", "@Account", account)
+    End Function
+
+    ''' <summary>
+    ''' The account's commission file for the product: Commission (per lot), AdditionalCommission,
+    ''' MinCommission, the account as ID and its type as AccType. No row when it has none.
+    ''' </summary>
+    Public Function CheckCustomerCommission(ByVal account As Integer, ByVal productId As Integer, ByVal accountType As Integer, ByVal market As Integer, ByVal byAccountType As Boolean) As DataTable
+        Return GetTable(Nothing, "SELECT c.Commission, c.AdditionalCommission, c.MinCommission, c.CustomerCommissionID AS ID, d.AccountType AS AccType " &
+            "FROM cmnFuturesCustomerDetails c INNER JOIN cmnInternationalMarketCustomersDetails d ON c.CustomerCommissionID = d.ID " &
+            "WHERE c.FutureID = @Product AND d.ID = @Account", "@Product", productId, "@Account", account)
+    End Function
+
+    ''' <summary>The broker's commission per lot for the product, -1 when it has no file; minCommission gets its minimum.</summary>
+    Public Function GetFutureBrokerCommission(ByVal accountType As Integer, ByRef minCommission As Double, ByVal brokerId As Integer, ByVal productId As Integer, Optional ByVal Transaction As SqlTransaction = Nothing, Optional ByVal market As Integer = 0) As Double
+        Dim file As DataTable = GetTable(Transaction, "SELECT Commission, MinCommission FROM cmnFuturesBrokerDetails WHERE Broker = @Broker AND FutureID = @Product",
+            "@Broker", brokerId, "@Product", productId)
+        If file.Rows.Count = 0 Then Return -1
+        minCommission = CDbl(file.Rows(0)("MinCommission"))
+        Return CDbl(file.Rows(0)("Commission"))
+    End Function
+
+End Class
