@@ -55,6 +55,16 @@ Public Class clsFutures
             "WHERE c.FutureID = @Product AND d.ID = @Account", "@Product", productId, "@Account", account)
     End Function
 
+    ''' <summary>
+    ''' Futures customers (all, or the one with that account number when it is not 0) that have no
+    ''' trade number linked to them: AccountNumber, CustomerNameAr.
+    ''' </summary>
+    Public Function GetUndefinedCustomerLink(ByVal futuresCustomers As Boolean, ByVal accountNumber As Integer, Optional ByVal Transaction As SqlTransaction = Nothing) As DataTable
+        Return GetTable(Transaction, "SELECT DISTINCT b.AccountNumber, b.CustomerNameAr FROM brkCustomers b " &
+            "INNER JOIN cmnInternationalMarketCustomers c ON c.Customer = b.ID INNER JOIN cmnInternationalMarketCustomersDetails d ON d.Customer = c.ID " &
+            "WHERE c.ID NOT IN (SELECT CustomerID FROM cmnFuturesCustomersLink) AND (@Number = 0 OR b.AccountNumber = @Number)", "@Number", accountNumber)
+    End Function
+
     ''' <summary>The broker's commission per lot for the product, -1 when it has no file; minCommission gets its minimum.</summary>
     Public Function GetFutureBrokerCommission(ByVal accountType As Integer, ByRef minCommission As Double, ByVal brokerId As Integer, ByVal productId As Integer, Optional ByVal Transaction As SqlTransaction = Nothing, Optional ByVal market As Integer = 0) As Double
         Dim file As DataTable = GetTable(Transaction, "SELECT Commission, MinCommission FROM cmnFuturesBrokerDetails WHERE Broker = @Broker AND FutureID = @Product",

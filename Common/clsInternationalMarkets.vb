@@ -6,6 +6,24 @@ Imports System.Data.SqlClient
 Public Class clsInternationalMarkets
     Inherits DataAccess
 
+#Region "Futures"
+
+    ''' <summary>The name of the contract's product; futureId gets the contract's id (0 when there is none).</summary>
+    Public Function GetFutureName(ByVal ticker As String, ByRef futureId As Integer, Optional ByVal Transaction As SqlTransaction = Nothing) As String
+        Dim future As DataTable = GetTable(Transaction, "SELECT f.ID, p.Name FROM cmnFutures f INNER JOIN cmnFuturesProducts p ON f.FutureID = p.ID WHERE f.Ticker = @Ticker", "@Ticker", ticker)
+        futureId = If(future.Rows.Count = 0, 0, CInt(future.Rows(0)("ID")))
+        Return If(future.Rows.Count = 0, "", CStr(future.Rows(0)("Name")))
+    End Function
+
+    ''' <summary>The name of the product with that ticker; productId gets its id (0 when there is none).</summary>
+    Public Function GetFutureProductName(ByVal ticker As String, ByRef productId As Integer, Optional ByVal Transaction As SqlTransaction = Nothing) As String
+        Dim product As DataTable = GetTable(Transaction, "SELECT ID, Name FROM cmnFuturesProducts WHERE Ticker = @Ticker", "@Ticker", ticker)
+        productId = If(product.Rows.Count = 0, 0, CInt(product.Rows(0)("ID")))
+        Return If(product.Rows.Count = 0, "", CStr(product.Rows(0)("Name")))
+    End Function
+
+#End Region
+
 #Region "Brokers"
 
     ''' <summary>The id of the international broker with that account number, 0 when there is none.</summary>

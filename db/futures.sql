@@ -551,3 +551,23 @@ BEGIN
 END //
 
 DELIMITER ;
+
+DELIMITER //
+
+-- Open contracts (closure rows not closed yet) of contracts delivered on or before the date.
+CREATE PROCEDURE GetExpiredOpenContracts(Date DATETIME)
+BEGIN
+  SELECT t.ID, t.OrderID, t.TradeDate, t.OrderType, t.Price, b.AccountNumber, b.CustomerNameAr, f.Ticker, p.Name,
+    f.DeliveryDate, SUM(d.openContracts) AS openContracts
+  FROM prtFuturesDealsClosureDetails d
+    INNER JOIN prtFuturesPortfolioTransactions t ON d.openDeal = t.ID
+    INNER JOIN cmnFutures f ON t.FutureID = f.ID
+    INNER JOIN cmnFuturesProducts p ON f.FutureID = p.ID
+    INNER JOIN cmnInternationalMarketCustomersDetails a ON t.Account = a.ID
+    INNER JOIN cmnInternationalMarketCustomers c ON a.Customer = c.ID
+    INNER JOIN brkCustomers b ON c.Customer = b.ID
+  WHERE d.closeDeal = 0 AND f.DeliveryDate <= Date
+  GROUP BY t.ID, t.OrderID, t.TradeDate, t.OrderType, t.Price, b.AccountNumber, b.CustomerNameAr, f.Ticker, p.Name, f.DeliveryDate;
+END //
+
+DELIMITER ;

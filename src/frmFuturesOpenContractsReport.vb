@@ -43,6 +43,7 @@ Public Class frmFuturesOpenContractsReport
             End With
             clsInt.Connection = cnPririnor
             clsCust.Connection = cnPririnor
+            clsBrk.Connection = cnPririnor
             With daPortfolioType.SelectCommand
                 .CommandText = "SELECT cmnInternationalAccountTypes.AccountNumber, cmnInternationalAccountTypes.AccountNameAr, cmnInternationalAccountTypes.AccountNameEn,"
                 cmd = daPortfolioType.SelectCommand
@@ -243,7 +244,7 @@ Public Class frmFuturesOpenContractsReport
             Dim frmBrowse As New Common.frmBrowser
             Dim ColWidth() As Integer = {60, 60, 200}
             Dim ComboStr As String = ""
-            BrowseItem.BrowserDataSource = "SELECT ID, cmnFuturesCustomersLink.TradeNumber as [رقم التداول]," _
+            BrowseItem.BrowserDataSource = "SELECT brkCustomers.ID, cmnFuturesCustomersLink.TradeNumber as [رقم التداول]," _
                         & "convert(nvarchar,AccountNumber) as [رقم المحفظة]," _
                         & "CustomerNameAr As [اسم المحفظة] FROM  brkCustomers "
             With BrowseItem
@@ -360,5 +361,10 @@ Public Class frmFuturesOpenContractsReport
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
+    End Sub
+    Private Sub chkFilter_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkCustomer.CheckedChanged, chkTicker.CheckedChanged, chkInternalBroker.CheckedChanged
+        txtPortfolio.Enabled = chkCustomer.Checked
+        txtTicker.Enabled = chkTicker.Checked
+        txtInternalBroker.Enabled = chkInternalBroker.Checked
     End Sub
 End Class
