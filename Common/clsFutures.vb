@@ -24,6 +24,18 @@ Public Class clsFutures
         Return CInt(If(GetValue(Transaction, "SELECT FutureID FROM cmnFutures WHERE ID = @ID", "@ID", futureId), 0))
     End Function
 
+    ''' <summary>The product of the contract: ID, Name, Ticker, ContractSize, DefaultMargin, Currency, PriceFactor.</summary>
+    Public Function GetFutureProductDetails(ByVal futureId As Integer, Optional ByVal Transaction As SqlTransaction = Nothing) As DataTable
+        Return GetTable(Transaction, "SELECT p.ID, p.Name, p.Ticker, p.ContractSize, p.DefaultMargin, p.Currency, p.PriceFactor FROM cmnFutures f " &
+            "INNER JOIN cmnFuturesProducts p ON f.FutureID = p.ID WHERE f.ID = @ID", "@ID", futureId)
+    End Function
+
+    ''' <summary>The trade number linked to the account's customer, "" when there is none.</summary>
+    Public Function GetFutureTradingNumber(ByVal account As Integer, Optional ByVal Transaction As SqlTransaction = Nothing) As String
+        Return CStr(If(GetValue(Transaction, "SELECT l.TradeNumber FROM cmnInternationalMarketCustomersDetails d INNER JOIN cmnFuturesCustomersLink l ON l.CustomerID = d.Customer WHERE d.ID = @Account",
+            "@Account", account), ""))
+    End Function
+
     ''' <summary>
     ''' The name of the customer with that account number, and in account the id of the customer's
     ''' account of the given account type (0 when there is none).

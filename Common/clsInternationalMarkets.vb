@@ -6,6 +6,64 @@ Imports System.Data.SqlClient
 Public Class clsInternationalMarkets
     Inherits DataAccess
 
+    Public Enum PortfolioParameters
+        TenVariation = 0
+        VariationMargin = 1
+        VariationMarginReports = 2
+        MarginDepositsReport = 3
+        Equity = 4
+    End Enum
+
+#Region "Portfolios"
+
+    ''' <summary>The id of the customer's account of that portfolio type, 0 when there is none.</summary>
+    Public Function GetCustomerDetailsID(ByVal portfolio As Integer, ByVal portfolioType As Integer, Optional ByVal Transaction As SqlTransaction = Nothing, Optional ByVal byAccountNumber As Boolean = False) As Integer
+        Return CInt(If(GetValue(Transaction, "SELECT d.ID FROM cmnInternationalMarketCustomersDetails d INNER JOIN cmnInternationalMarketCustomers c ON d.Customer = c.ID " &
+            "INNER JOIN brkCustomers b ON c.Customer = b.ID WHERE b.AccountNumber = @Portfolio AND d.AccountType = @Type", "@Portfolio", portfolio, "@Type", portfolioType), 0))
+    End Function
+
+    ''' <summary>The customer account's account in the ledger (column FuturesAccount, MarginAccount …), 0 when it has none.</summary>
+    Private Function GetLedgerAccount(ByVal customerDetailsId As Integer, ByVal column As String, ByVal Transaction As SqlTransaction) As Integer
+        Return CInt(If(GetValue(Transaction, "SELECT " & column & " FROM cmnInternationalMarketCustomersDetails WHERE ID = @ID", "@ID", customerDetailsId), 0))
+    End Function
+
+    Public Function GetFutureCustomerAccount(ByVal customerDetailsId As Integer, Optional ByVal Transaction As SqlTransaction = Nothing) As Integer
+        Return GetLedgerAccount(customerDetailsId, "FuturesAccount", Transaction)
+    End Function
+
+    Public Function GetFutureCustomerMarginAccount(ByVal customerDetailsId As Integer, Optional ByVal Transaction As SqlTransaction = Nothing) As Integer
+        Return GetLedgerAccount(customerDetailsId, "MarginAccount", Transaction)
+    End Function
+
+    Public Function GetFutureCustomerVariationMarginAccount(ByVal customerDetailsId As Integer, Optional ByVal Transaction As SqlTransaction = Nothing) As Integer
+        Return GetLedgerAccount(customerDetailsId, "VariationMarginAccount", Transaction)
+    End Function
+
+    Public Function GetFutureCustomerVariationMarginAccountLoss(ByVal customerDetailsId As Integer, Optional ByVal Transaction As SqlTransaction = Nothing) As Integer
+        Return GetLedgerAccount(customerDetailsId, "VariationMarginAccountLoss", Transaction)
+    End Function
+
+    ''' <summary>The ledger account of the portfolio under the node, 0 when there is none.</summary>
+    Public Function GetAccoutID(ByVal node As Integer, ByVal portfolio As String, Optional ByVal Transaction As SqlTransaction = Nothing) As Integer
+        Return CInt(If(GetValue(Transaction, "SELECT ID FROM accAccounts WHERE Node = @Node AND AccountNumber = @Portfolio", "@Node", node, "@Portfolio", portfolio), 0))
+    End Function
+
+    ''' <summary>
+    ''' A figure of the portfolio from the balances of its accounts: the customer's balance (im) and
+    ''' the day before (dm), the margin (mm), variation margin gains (vm) and losses (vml).
+    ''' </summary>
+    Public Function GetFuturesPortfolioParameters(ByVal im As Double, ByVal dm As Double, ByVal mm As Double, ByVal vm As Double, ByVal vml As Double, ByVal parameter As PortfolioParameters) As Double
+        Select Case parameter
+            Case PortfolioParameters.TenVariation : Return mm * 0.1
+            Case PortfolioParameters.VariationMargin : Return im - dm
+            Case PortfolioParameters.VariationMarginReports : Return vm - vml
+            Case PortfolioParameters.MarginDepositsReport : Return mm
+            Case Else : Return im + mm + vm - vml
+        End Select
+    End Function
+
+#End Region
+
 #Region "Futures"
 
     ''' <summary>The name of the contract's product; futureId gets the contract's id (0 when there is none).</summary>

@@ -110,7 +110,11 @@ CREATE TABLE cmnInternationalMarketCustomersDetails (
   ID INT AUTO_INCREMENT PRIMARY KEY,
   Customer INT,
   AccountType INT,
-  InternalBroker INT NULL
+  InternalBroker INT NULL,
+  FuturesAccount INT NULL,
+  MarginAccount INT NULL,
+  VariationMarginAccount INT NULL,
+  VariationMarginAccountLoss INT NULL
 );
 
 CREATE TABLE cmnFuturesCustomersLink (
@@ -266,17 +270,28 @@ CREATE TABLE cmnInternationalDeliveredInvoices (
   DeliveringStatus INT NOT NULL DEFAULT 0
 );
 
--- Accounting vouchers
+-- Accounting: the ledger accounts and the vouchers (Status 2 = posted)
+CREATE TABLE accAccounts (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  Node INT,
+  AccountNumber INT,
+  NameAr VARCHAR(256)
+);
+
 CREATE TABLE accTransactionHeader (
   transId INT AUTO_INCREMENT PRIMARY KEY,
   VoucherDate DATETIME,
+  DueDate DATETIME,
   Status INT NOT NULL DEFAULT 0,
   SysID INT
 );
 
 CREATE TABLE accTransactionDetails (
   id INT AUTO_INCREMENT PRIMARY KEY,
-  transId INT
+  transId INT,
+  AccountID INT,
+  Debit DOUBLE NOT NULL DEFAULT 0,
+  Credit DOUBLE NOT NULL DEFAULT 0
 );
 
 -- Lookup rows
@@ -568,6 +583,123 @@ BEGIN
     INNER JOIN brkCustomers b ON c.Customer = b.ID
   WHERE d.closeDeal = 0 AND f.DeliveryDate <= Date
   GROUP BY t.ID, t.OrderID, t.TradeDate, t.OrderType, t.Price, b.AccountNumber, b.CustomerNameAr, f.Ticker, p.Name, f.DeliveryDate;
+END //
+
+DELIMITER ;
+
+-- Evaluation of a position: one account in one contract as of a date. Posted deals (Status 2)
+-- count; the _Virtual procedures also count deals not posted yet (Status below 2).
+DELIMITER //
+
+-- The contracts of a deal still open on the date: its closure rows not closed by a deal of that
+-- date or before, or its whole quantity when no closure row names it yet.
+CREATE FUNCTION FuturesOpenContracts(deal INT, asOf DATETIME) RETURNS INT READS SQL DATA
+BEGIN
+  IF NOT EXISTS (SELECT 1 FROM prtFuturesDealsClosureDetails d WHERE d.openDeal = deal OR d.closeDeal = deal) THEN
+    RETURN (SELECT t.Quantity FROM prtFuturesPortfolioTransactions t WHERE t.ID = deal);
+  END IF;
+  RETURN (SELECT IFNULL(SUM(d.openContracts), 0) FROM prtFuturesDealsClosureDetails d
+    LEFT JOIN prtFuturesPortfolioTransactions c ON d.closeDeal = c.ID
+    WHERE d.openDeal = deal AND (d.closeDeal = 0 OR c.TradeDate > asOf));
+END //
+
+-- Cost of the open contracts (buys positive, sells negative) per unit of the contract.
+CREATE PROCEDURE FuturesCost(account INT, future INT, asOf DATETIME, isVirtual INT, broker INT)
+BEGIN
+  SELECT IFNULL(SUM(CASE WHEN t.OrderType = 0 THEN 1 ELSE -1 END * FuturesOpenContracts(t.ID, asOf) * t.Price), 0) AS TotalCost
+  FROM prtFuturesPortfolioTransactions t
+  WHERE t.Account = account AND t.FutureID = future AND t.Date <= asOf
+    AND (t.Status = 2 OR (isVirtual = 1 AND t.Status < 2)) AND (broker IS NULL OR t.Broker = broker);
+END //
+
+-- Profit or loss of the closed contracts per unit of the contract: closed by a deal of the date or before.
+CREATE PROCEDURE FuturesRealizedPL(account INT, future INT, asOf DATETIME, broker INT)
+BEGIN
+  SELECT IFNULL(SUM(d.closeContracts * CASE WHEN o.OrderType = 0 THEN c.Price - o.Price ELSE o.Price - c.Price END), 0) AS PL
+  FROM prtFuturesDealsClosureDetails d
+    INNER JOIN prtFuturesPortfolioTransactions o ON d.openDeal = o.ID
+    INNER JOIN prtFuturesPortfolioTransactions c ON d.closeDeal = c.ID
+  WHERE o.Account = account AND o.FutureID = future AND c.TradeDate <= asOf AND (broker IS NULL OR o.Broker = broker);
+END //
+
+CREATE PROCEDURE FuturesPositionEvaluation(account INT, future INT, asOf DATETIME, isVirtual INT, broker INT)
+BEGIN
+  SELECT SUM(CASE WHEN t.OrderType = 0 THEN t.Quantity ELSE -t.Quantity END) AS quantity,
+    p.Name, p.ContractSize, cur.NumberOfDigits, f.Month, f.Year, f.DeliveryDate, f.Ticker,
+    (SELECT cp.Price FROM prtFuturesClosingPrices cp WHERE cp.Future = future AND cp.Date <= asOf ORDER BY cp.Date DESC LIMIT 1) AS Price,
+    (SELECT MAX(cp.Date) FROM prtFuturesClosingPrices cp WHERE cp.Future = future AND cp.Date <= asOf) AS Date,
+    SUM(t.Commission) AS Commission, SUM(t.BrokerCommission) AS BrokerCommission,
+    SUM(CASE WHEN t.OrderType = 0 THEN 1 ELSE -1 END * FuturesOpenContracts(t.ID, asOf) * t.Price) * p.ContractSize AS Cost,
+    (SELECT IFNULL(SUM(d.closeContracts * CASE WHEN o.OrderType = 0 THEN c.Price - o.Price ELSE o.Price - c.Price END), 0)
+     FROM prtFuturesDealsClosureDetails d INNER JOIN prtFuturesPortfolioTransactions o ON d.openDeal = o.ID
+       INNER JOIN prtFuturesPortfolioTransactions c ON d.closeDeal = c.ID
+     WHERE o.Account = account AND o.FutureID = future AND c.TradeDate <= asOf AND (broker IS NULL OR o.Broker = broker)) * p.ContractSize AS RealizedPL,
+    p.DefaultMargin,
+    IFNULL((SELECT cd.Margin FROM cmnFuturesCustomerDetails cd WHERE cd.CustomerCommissionID = account AND cd.FutureID = p.ID LIMIT 1), p.DefaultMargin) AS Margin
+  FROM prtFuturesPortfolioTransactions t
+    INNER JOIN cmnFutures f ON t.FutureID = f.ID
+    INNER JOIN cmnFuturesProducts p ON f.FutureID = p.ID
+    LEFT JOIN cmnCurrencies cur ON p.Currency = cur.Currency
+  WHERE t.Account = account AND t.FutureID = future AND t.Date <= asOf
+    AND (t.Status = 2 OR (isVirtual = 1 AND t.Status < 2)) AND (broker IS NULL OR t.Broker = broker)
+  GROUP BY p.ID, p.Name, p.ContractSize, cur.NumberOfDigits, f.Month, f.Year, f.DeliveryDate, f.Ticker, p.DefaultMargin;
+END //
+
+CREATE PROCEDURE rptFuturesPortfolioEvaluation(account INT, future INT, Date DATETIME)
+BEGIN
+  CALL FuturesPositionEvaluation(account, future, Date, 0, NULL);
+END //
+CREATE PROCEDURE rptFuturesPortfolioEvaluation_Virtual(account INT, future INT, Date DATETIME)
+BEGIN
+  CALL FuturesPositionEvaluation(account, future, Date, 1, NULL);
+END //
+CREATE PROCEDURE rptFuturesBrokerPortfolioEvaluation(account INT, future INT, Date DATETIME, Broker INT)
+BEGIN
+  CALL FuturesPositionEvaluation(account, future, Date, 0, Broker);
+END //
+CREATE PROCEDURE rptFuturesBrokerPortfolioEvaluation_Virtual(account INT, future INT, Date DATETIME, Broker INT)
+BEGIN
+  CALL FuturesPositionEvaluation(account, future, Date, 1, Broker);
+END //
+CREATE PROCEDURE rptFutureCost(future INT, account INT, date DATETIME)
+BEGIN
+  CALL FuturesCost(account, future, date, 0, NULL);
+END //
+CREATE PROCEDURE rptFutureCost_Virtual(future INT, account INT, date DATETIME)
+BEGIN
+  CALL FuturesCost(account, future, date, 1, NULL);
+END //
+CREATE PROCEDURE rptFutureRealizedPL(future INT, account INT, date DATETIME)
+BEGIN
+  CALL FuturesRealizedPL(account, future, date, NULL);
+END //
+CREATE PROCEDURE rptFutureRealizedPL_Virtual(future INT, account INT, date DATETIME)
+BEGIN
+  CALL FuturesRealizedPL(account, future, date, NULL);
+END //
+
+-- The open and close legs of a customer's deals in a contract traded between the dates.
+CREATE PROCEDURE rptFuturesPortfolioDetails(PortfolioType INT, Date DATETIME, ToDate DATETIME, Future INT, Portfolio VARCHAR(50))
+BEGIN
+  SELECT o.OrderID, d.openDeal, d.openContracts, d.closeDeal, d.closeContracts, o.Amount, c.Amount AS CloseAmount,
+    o.OrderType, c.OrderType AS CloseOrderType, p.Ticker AS ProductTicker, p.Name, f.DeliveryDate, p.ContractSize,
+    o.Commission, o.BrokerCommission, c.Commission AS CloseCommission, c.BrokerCommission AS ColseBrokerCommission,
+    o.TradeDate, c.TradeDate AS CloseTradeDate, h.date, ot.DescriptionAr, ct.DescriptionAr AS ClosedTypeDescription,
+    o.Quantity, c.Quantity AS ColseQuantity, o.Price, c.Price AS ClosingPrice, c.ID AS CloseID
+  FROM prtFuturesDealsClosureDetails d
+    INNER JOIN prtFuturesPortfolioTransactions o ON d.openDeal = o.ID
+    LEFT JOIN prtFuturesPortfolioTransactions c ON d.closeDeal = c.ID
+    LEFT JOIN prtFuturesDealsClosure h ON d.closureId = h.id
+    INNER JOIN cmnFutures f ON o.FutureID = f.ID
+    INNER JOIN cmnFuturesProducts p ON f.FutureID = p.ID
+    INNER JOIN cmnTransactionTypes ot ON o.OrderType = ot.Item
+    LEFT JOIN cmnTransactionTypes ct ON c.OrderType = ct.Item
+    INNER JOIN cmnInternationalMarketCustomersDetails a ON o.Account = a.ID
+    INNER JOIN cmnInternationalAccountTypes ty ON a.AccountType = ty.ID
+    INNER JOIN cmnInternationalMarketCustomers mc ON a.Customer = mc.ID
+    INNER JOIN brkCustomers b ON mc.Customer = b.ID
+  WHERE b.AccountNumber = Portfolio AND ty.AccountNumber = PortfolioType AND o.FutureID = Future
+    AND o.TradeDate BETWEEN Date AND ToDate;
 END //
 
 DELIMITER ;

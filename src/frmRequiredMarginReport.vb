@@ -83,11 +83,11 @@ Public Class frmRequiredMarginReport
                 ' dt is reused across customers, so the previous customer's contracts are removed
                 ' before the next Fill.
                 dt.Clear()
-                StrCommand = "SELECT cmnFutures.FutureID FROM prtFuturesPortfolioTransactions INNER JOIN cmnFutures ON prtFuturesPortfolioTransactions.FutureID = cmnFutures.ID INNER JOIN "
+                StrCommand = "SELECT cmnFutures.ID AS FutureID FROM prtFuturesPortfolioTransactions INNER JOIN cmnFutures ON prtFuturesPortfolioTransactions.FutureID = cmnFutures.ID INNER JOIN "
                 StrCommand &= "cmnInternationalMarketCustomersDetails ON prtFuturesPortfolioTransactions.Account = cmnInternationalMarketCustomersDetails.ID INNER JOIN "
                 StrCommand &= "cmnInternationalMarketCustomers ON cmnInternationalMarketCustomersDetails.Customer = cmnInternationalMarketCustomers.ID INNER JOIN "
                 StrCommand &= "brkCustomers ON cmnInternationalMarketCustomers.Customer = brkCustomers.ID INNER JOIN cmnInternationalAccountTypes ON cmnInternationalMarketCustomersDetails.AccountType = cmnInternationalAccountTypes.ID "
-                StrCommand &= "WHERE (cmnInternationalAccountTypes.ID = @PortfolioType) AND (brkCustomers.AccountNumber = @Portfolio) AND (prtFuturesPortfolioTransactions.[Date] <= @Date) Group by cmnFutures.FutureID"
+                StrCommand &= "WHERE (cmnInternationalAccountTypes.ID = @PortfolioType) AND (brkCustomers.AccountNumber = @Portfolio) AND (prtFuturesPortfolioTransactions.[Date] <= @Date) Group by cmnFutures.ID"
                 KnCommand.CommandText = StrCommand
                 ' The same command object serves every customer, so the old parameters must go
                 ' before new ones are added.
