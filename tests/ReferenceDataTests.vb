@@ -30,8 +30,8 @@ Public Class ReferenceDataTests
 
     ''' <summary>A product saved directly in the database, shown last in frmFuturesProducts.</summary>
     Private Shared Function NewProduct(ByVal ticker As String) As Integer
-        Return CInt(Rows("INSERT INTO cmnFuturesProducts (Name, Ticker, ContractSize, DefaultMargin, PriceFactor, Currency, Exchange) " &
-            "VALUES (@Ticker, @Ticker, 1000, 2000, 1, 1, NULL); SELECT @@IDENTITY", "@Ticker", ticker).Rows(0)(0))
+        Return Insert("INSERT INTO cmnFuturesProducts (Name, Ticker, ContractSize, DefaultMargin, PriceFactor, Currency, Exchange) " &
+            "VALUES (@Ticker, @Ticker, 1000, 2000, 1, 1, NULL)", "@Ticker", ticker)
     End Function
 
     ''' <summary>Opens frmFuturesProducts on its last product and hands the dialog its button opens to the handler.</summary>
@@ -45,9 +45,10 @@ Public Class ReferenceDataTests
 
     <Fact>
     Public Sub ProductIsSavedWithBrokerAndCustomerCommissionFiles()
-        Dim exchange As Integer = CInt(Rows("INSERT INTO cmnFuturesExchanges (Market, Exchange) VALUES (1, 'NYMEX'); SELECT @@IDENTITY").Rows(0)(0))
-        Dim broker As Integer = CInt(Rows("INSERT INTO cmnBrokers (AccountNumber, BrokerNameAr, InternationalBroker) VALUES (501, 'وسيط', 1); SELECT @@IDENTITY").Rows(0)(0))
-        Dim account As Integer = CInt(Rows("INSERT INTO cmnInternationalMarketCustomersDetails (Customer, AccountType) VALUES (1, 1); SELECT @@IDENTITY").Rows(0)(0))
+        Dim exchange As Integer = Insert("INSERT INTO cmnFuturesExchanges (Market, Exchange) VALUES (1, 'NYMEX')")
+        Dim broker As Integer = Insert("INSERT INTO cmnBrokers (AccountNumber, BrokerNameAr, InternationalBroker) VALUES (501, 'وسيط', 1)")
+        Dim customer As Integer = Insert("INSERT INTO cmnInternationalMarketCustomers (Customer) VALUES (@C)", "@C", Insert("INSERT INTO brkCustomers (AccountNumber) VALUES (601)"))
+        Dim account As Integer = Insert("INSERT INTO cmnInternationalMarketCustomersDetails (Customer, AccountType) VALUES (@C, 1)", "@C", customer)
         Dim frm As Form = Open("frmFuturesProducts")
         Click(frm, "btnNew")
         Type(frm, "txtTicker", "CL")
@@ -83,7 +84,7 @@ Public Class ReferenceDataTests
     <Fact>
     Public Sub MonthsAreAddedAndSteppedWithinTheirProduct()
         Dim other As Integer = NewProduct("OTHER")
-        Rows("INSERT INTO cmnFuturesMonths (FutureProductID, Month) VALUES (@P, 1); SELECT 1", "@P", other)
+        Insert("INSERT INTO cmnFuturesMonths (FutureProductID, Month) VALUES (@P, 1)", "@P", other)
         Dim product As Integer = NewProduct("GC")
         Dim months As New List(Of Object)
         OpenFromLastProduct("btnMonth", GetType(FuturesLibrary.frmFutureMonths),
@@ -109,7 +110,7 @@ Public Class ReferenceDataTests
     <Fact>
     Public Sub ContractIsSavedAndANegativeYearIsRefused()
         Dim product As Integer = NewProduct("SI")
-        Rows("INSERT INTO cmnFuturesMonths (FutureProductID, Month) VALUES (@P, 9); SELECT 1", "@P", product)
+        Insert("INSERT INTO cmnFuturesMonths (FutureProductID, Month) VALUES (@P, 9)", "@P", product)
         Dim yearError As String = Nothing
         OpenFromLastProduct("btnFutures", GetType(FuturesLibrary.frmFutures),
             Sub(dialog)
