@@ -61,7 +61,14 @@ case "${1:-}" in
     start_mariadb
     load_db
     start_sqlserver
-    xvfb-run -a mono ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe \
+    # A display of its own for the forms: the first free number from 90, no access control.
+    display=90
+    while [ -e /tmp/.X$display-lock ]; do display=$((display + 1)); done
+    Xvfb :$display -screen 0 1280x1024x24 -ac -nolisten tcp >"$DATA/xvfb.log" 2>&1 &
+    xvfb=$!
+    trap 'kill $xvfb 2>/dev/null' EXIT
+    for _ in $(seq 50); do [ -S /tmp/.X11-unix/X$display ] && break; sleep 0.2; done
+    DISPLAY=:$display mono ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe \
       tests/bin/Debug/FuturesLibrary.Tests.dll -xml "$DATA/test-results.xml" -parallel none
     ;;
   start)

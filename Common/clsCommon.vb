@@ -3,6 +3,17 @@ Imports System.Data.SqlClient
 Public Class clsCommon
     Inherits DataAccess
 
+    ''' <summary>The settings of a system and market in a category: their Value.</summary>
+    Public Function GetSettings(ByVal systemId As Integer, ByVal marketId As Integer, ByVal settingsCategory As Category) As DataTable
+        Return GetTable(Nothing, "SELECT Value FROM cmnSettings WHERE SystemID = @System AND MarketID = @Market AND Category = @Category",
+            "@System", systemId, "@Market", marketId, "@Category", CInt(settingsCategory))
+    End Function
+
+    ''' <summary>Whether a key may go into a number box: digits, editing keys and, when allowed, one decimal point.</summary>
+    Public Function CheckNumbersKey(ByVal key As Char, ByVal allowDecimal As Boolean, ByVal text As String) As Boolean
+        Return Char.IsDigit(key) OrElse Char.IsControl(key) OrElse (allowDecimal AndAlso key = "."c AndAlso Not text.Contains("."))
+    End Function
+
     ''' <summary>The status of the system on that day (0 open, 2 read only).</summary>
     Public Function GetSystemCurrentStatus(ByVal day As Date, Optional ByVal Transaction As SqlTransaction = Nothing) As SystemStatus
         Return CType(If(GetValue(Transaction, "SELECT Status FROM cmnSystemStatus WHERE Date = @Date", "@Date", day.Date), 0), SystemStatus)

@@ -6,6 +6,14 @@ Imports System.Data.SqlClient
 Public Class clsSecurity
     Inherits DataAccess
 
+    Public Enum Rights
+        CanPostInClosedDay = 1048576
+    End Enum
+
+    Public Enum RightsType
+        Add = 2
+    End Enum
+
     Private m_UserId As Integer
 
     Public Property UserId() As Integer
@@ -21,6 +29,10 @@ Public Class clsSecurity
     Public Function PassProcedure(ByVal procedure As Integer, ByVal rightType As Integer, ByVal parameter As String, ByVal value As Integer, Optional ByVal Transaction As SqlTransaction = Nothing) As Boolean
         Return GetValue(Transaction, "SELECT 1 FROM cmnUserRights WHERE UserID = @User AND ProcedureID = @Procedure AND RightType = @RightType",
             "@User", m_UserId, "@Procedure", procedure, "@RightType", rightType) IsNot Nothing
+    End Function
+
+    Public Function PassLevel(ByVal right As Rights, ByVal rightType As RightsType) As Boolean
+        Return PassProcedure(right, rightType, "", 0)
     End Function
 
 End Class

@@ -703,3 +703,137 @@ BEGIN
 END //
 
 DELIMITER ;
+
+-- Closing: a deal's closure rows hold the contracts it opened (closeDeal 0 while open) and,
+-- once closed, the deal that closed them. A deal is fully closed when its closed rows and the
+-- contracts it closed add up to its quantity.
+CREATE TABLE cmnSettings (
+  SystemID INT,
+  MarketID INT,
+  Category INT,
+  Value VARCHAR(256),
+  PRIMARY KEY (SystemID, MarketID, Category)
+);
+
+-- The posting type (FututrsPostingType: 0 Normal) of the futures market
+INSERT INTO cmnSettings (SystemID, MarketID, Category, Value) VALUES (1, 1, 1, '0');
+
+DELIMITER //
+
+CREATE FUNCTION FuturesClosedContracts(deal INT) RETURNS INT READS SQL DATA
+BEGIN
+  RETURN (SELECT IFNULL(SUM(d.openContracts), 0) FROM prtFuturesDealsClosureDetails d WHERE d.openDeal = deal AND d.closeContracts <> 0)
+    + (SELECT IFNULL(SUM(d.closeContracts), 0) FROM prtFuturesDealsClosureDetails d WHERE d.closeDeal = deal);
+END //
+
+-- Deals not fully closed, oldest first; openContracts 0 when no open row is recorded yet.
+CREATE PROCEDURE GetFuturesOpenDeals()
+BEGIN
+  SELECT t.ID, t.FutureID AS futureID, t.Account AS account, t.RefID, t.OrderType AS orderType,
+    (SELECT IFNULL(SUM(d.openContracts), 0) FROM prtFuturesDealsClosureDetails d WHERE d.openDeal = t.ID AND d.closeDeal = 0) AS openContracts,
+    t.Quantity
+  FROM prtFuturesPortfolioTransactions t
+  WHERE t.Status <> 4 AND FuturesClosedContracts(t.ID) < t.Quantity
+  ORDER BY t.TradeDate, t.ID;
+END //
+
+CREATE PROCEDURE GetFuturesOpenDeals_ManualList(customer VARCHAR(50))
+BEGIN
+  SELECT t.OrderID, t.TradeDate, b.AccountNumber, b.CustomerNameAr, f.Ticker, t.OrderType, t.Quantity, t.Price,
+    ty.AccountNameAr, t.ID, t.Account, t.FutureID,
+    (SELECT IFNULL(SUM(d.openContracts), 0) FROM prtFuturesDealsClosureDetails d WHERE d.openDeal = t.ID AND d.closeDeal = 0) AS openContracts,
+    t.RefID
+  FROM prtFuturesPortfolioTransactions t
+    INNER JOIN cmnFutures f ON t.FutureID = f.ID
+    INNER JOIN cmnInternationalMarketCustomersDetails a ON t.Account = a.ID
+    INNER JOIN cmnInternationalAccountTypes ty ON a.AccountType = ty.ID
+    INNER JOIN cmnInternationalMarketCustomers c ON a.Customer = c.ID
+    INNER JOIN brkCustomers b ON c.Customer = b.ID
+  WHERE t.Status <> 4 AND FuturesClosedContracts(t.ID) < t.Quantity AND (customer IS NULL OR b.AccountNumber = customer)
+  ORDER BY t.TradeDate, t.ID;
+END //
+CREATE PROCEDURE GetFuturesOpenDeals_Manual()
+BEGIN
+  CALL GetFuturesOpenDeals_ManualList(NULL);
+END //
+CREATE PROCEDURE GetFuturesOpenDeals_Manual_ForCustomer(Customer VARCHAR(50))
+BEGIN
+  CALL GetFuturesOpenDeals_ManualList(Customer);
+END //
+
+-- The opposite deals of an account in a contract that a deal can close: each open row, or the
+-- whole deal (closureId 0) when it has no closure row yet; FIFO oldest first, LIFO newest first.
+CREATE PROCEDURE FuturesDealsToClose(account INT, future INT, orderType INT, broker VARCHAR(50), lifo INT, exceptDeal INT)
+BEGIN
+  SELECT t.OrderID, t.TradeDate, f.Ticker, t.Quantity, t.Price, t.ID, IFNULL(d.openContracts, 0) AS OpenContracts,
+    IFNULL(d.id, 0) AS closureId, IFNULL(d.openDeal, 0) AS dealId
+  FROM prtFuturesPortfolioTransactions t
+    INNER JOIN cmnFutures f ON t.FutureID = f.ID
+    LEFT JOIN prtFuturesDealsClosureDetails d ON d.openDeal = t.ID AND d.closeDeal = 0
+  WHERE t.Account = account AND t.FutureID = future AND t.OrderType = orderType AND t.Status <> 4
+    AND (broker IS NULL OR t.RefID = broker) AND (exceptDeal IS NULL OR t.ID <> exceptDeal)
+    AND (d.id IS NOT NULL OR NOT EXISTS (SELECT 1 FROM prtFuturesDealsClosureDetails x WHERE x.openDeal = t.ID OR x.closeDeal = t.ID))
+  ORDER BY CASE WHEN lifo = 1 THEN -TO_DAYS(t.TradeDate) ELSE TO_DAYS(t.TradeDate) END, CASE WHEN lifo = 1 THEN -t.ID ELSE t.ID END;
+END //
+CREATE PROCEDURE GetFuturesDealsToClose(future INT, account INT, orderType INT)
+BEGIN
+  CALL FuturesDealsToClose(account, future, orderType, NULL, 0, NULL);
+END //
+CREATE PROCEDURE GetFuturesDealsToClose_LIFO(future INT, account INT, orderType INT)
+BEGIN
+  CALL FuturesDealsToClose(account, future, orderType, NULL, 1, NULL);
+END //
+CREATE PROCEDURE GetFuturesDealsToClose_ByBroker(future INT, account INT, Broker VARCHAR(50), orderType INT)
+BEGIN
+  CALL FuturesDealsToClose(account, future, orderType, Broker, 0, NULL);
+END //
+CREATE PROCEDURE GetFuturesDealsToClose_LIFO_ByBroker(future INT, account INT, Broker VARCHAR(50), orderType INT)
+BEGIN
+  CALL FuturesDealsToClose(account, future, orderType, Broker, 1, NULL);
+END //
+CREATE PROCEDURE GetFuturesDealsToClose_Manual(account INT, orderType INT, future INT, id INT)
+BEGIN
+  CALL FuturesDealsToClose(account, future, orderType, NULL, 0, id);
+END //
+CREATE PROCEDURE GetFuturesDealsToClose_Manual_ByBroker(account INT, orderType INT, future INT, id INT, Broker VARCHAR(50))
+BEGIN
+  CALL FuturesDealsToClose(account, future, orderType, Broker, 0, id);
+END //
+
+CREATE PROCEDURE OpenFuturesPosition(closureId INT, openDeal INT, openContracts INT)
+BEGIN
+  INSERT INTO prtFuturesDealsClosureDetails (closureId, openDeal, openContracts, closeDeal, closeContracts)
+  VALUES (closureId, openDeal, openContracts, 0, 0);
+  SELECT LAST_INSERT_ID() AS id;
+END //
+
+-- Closes contracts of an open row; the row then holds just the contracts it closed.
+CREATE PROCEDURE CloseFuturesPosition(ID INT, closeDeal INT, closeContracts INT)
+BEGIN
+  UPDATE prtFuturesDealsClosureDetails d SET d.closeDeal = closeDeal, d.closeContracts = closeContracts,
+    d.openContracts = closeContracts WHERE d.id = ID;
+END //
+
+CREATE PROCEDURE prtFuturesDealsClosure_select(date DATETIME)
+BEGIN
+  SELECT h.id FROM prtFuturesDealsClosure h WHERE h.date = date AND h.status = 0;
+END //
+CREATE PROCEDURE prtFuturesDealsClosure_Insert(date DATETIME, status INT)
+BEGIN
+  INSERT INTO prtFuturesDealsClosure (date, status) VALUES (date, status);
+  SELECT LAST_INSERT_ID() AS id;
+END //
+
+-- Posted deals with contracts open on the date, with their margin per contract.
+CREATE PROCEDURE GetFuturesOpenDealsForEvaluation(Date DATETIME)
+BEGIN
+  SELECT t.ID AS dealId, t.Account, t.FutureID, t.OrderType, FuturesOpenContracts(t.ID, Date) AS OpenContracts, t.Price,
+    (SELECT cd.Margin FROM cmnFuturesCustomerDetails cd WHERE cd.CustomerCommissionID = t.Account AND cd.FutureID = f.FutureID LIMIT 1) AS margin,
+    p.DefaultMargin AS defaultMargin, p.ContractSize
+  FROM prtFuturesPortfolioTransactions t
+    INNER JOIN cmnFutures f ON t.FutureID = f.ID
+    INNER JOIN cmnFuturesProducts p ON f.FutureID = p.ID
+  WHERE t.Status = 2 AND t.Date <= Date AND FuturesOpenContracts(t.ID, Date) > 0;
+END //
+
+DELIMITER ;

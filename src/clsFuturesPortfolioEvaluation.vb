@@ -1913,4 +1913,141 @@ Partial Public Class clsFuturesPortfolioEvaluation
 
 #End Region
 
+#Region "Posting"
+
+    ''' <summary>
+    ''' Posts the day: marks to market every deal open after yesterday's posting (openDeals) and
+    ''' every deal not posted yet, at the day's closing prices. A deal's variation is its open
+    ''' contracts from the last evaluated price (its own price when new) to the closing price,
+    ''' plus the contracts closed in this posting to the closing deal's price, by the contract
+    ''' size (sells count the other way). Its margin is its open contracts by the customer's margin
+    ''' per contract (the product's default when the customer has none).
+    ''' Vouchers: a gain debits the account type's pip account and credits the customer's futures
+    ''' account (a loss the other way); a higher margin debits the futures account and credits the
+    ''' margin account (a lower one the other way). One voucher for the day (Normal), per customer
+    ''' account or per customer account and future, as postingType says; a final post writes them
+    ''' posted (Status 2) and keeps the evaluation for the next day, a virtual post writes them
+    ''' unposted (Status 0), and DeleteVirtual removes the day's unposted vouchers and closures.
+    ''' show lists the evaluation first; dontPost evaluates without writing vouchers.
+    ''' Returns False when there is nothing to post.
+    ''' </summary>
+    Public Function PostFuturesTransaction(ByVal postDate As Date, ByVal user As Common.clsSecurity, ByVal openDeals As DataTable, ByVal show As Boolean, ByVal dontPost As Boolean,
+                                           ByVal postingType As FututrsPostingType, Optional ByVal Transaction As SqlTransaction = Nothing, Optional ByVal post As PostType = PostType.FinalPost) As Boolean
+        If post = PostType.DeleteVirtual Then
+            Return DeleteFutureVouchers(postDate, Transaction) AndAlso DeleteClosureDetails(postDate, Transaction)
+        End If
+        Dim deals As New List(Of Integer)
+        For Each row As DataRow In openDeals.Rows
+            If Not deals.Contains(CInt(row("dealId"))) Then deals.Add(CInt(row("dealId")))
+        Next
+        Dim cmd As New SqlCommand("SELECT ID FROM prtFuturesPortfolioTransactions WHERE Status = 0 AND [Date] <= @Date", m_Connection, Transaction)
+        cmd.Parameters.Add("@Date", postDate)
+        Dim newDeals As New DataTable
+        Dim da As New SqlDataAdapter(cmd)
+        da.Fill(newDeals)
+        For Each row As DataRow In newDeals.Rows
+            If Not deals.Contains(CInt(row("ID"))) Then deals.Add(CInt(row("ID")))
+        Next
+        If deals.Count = 0 Then Return False
+
+        Dim lines As New DataTable
+        lines.Columns.Add("Account", GetType(Integer))
+        lines.Columns.Add("FutureID", GetType(Integer))
+        lines.Columns.Add("FuturesAccout", GetType(Integer))
+        lines.Columns.Add("MarginAccount", GetType(Integer))
+        lines.Columns.Add("PipAccount", GetType(Integer))
+        lines.Columns.Add("VariationMargin", GetType(Double))
+        lines.Columns.Add("Margin", GetType(Double))
+        Dim objInternational As New Common.clsInternationalMarkets
+        objInternational.Connection = m_Connection
+        cmd.CommandText = "SELECT t.Account, t.FutureID, t.OrderType, t.Price, d.AccountType, IFNULL(p.ContractSize, 0) AS ContractSize, FuturesOpenContracts(t.ID, @Date) AS OpenContracts, " &
+            "IFNULL((SELECT cd.Margin FROM cmnFuturesCustomerDetails cd WHERE cd.CustomerCommissionID = t.Account AND cd.FutureID = p.ID LIMIT 1), IFNULL(p.DefaultMargin, 0)) AS ContractMargin, " &
+            "(SELECT cp.Price FROM prtFuturesClosingPrices cp WHERE cp.Future = t.FutureID AND cp.[Date] <= @Date ORDER BY cp.[Date] DESC LIMIT 1) AS ClosingPrice, " &
+            "(SELECT IFNULL(SUM(r.closeContracts), 0) FROM prtFuturesDealsClosureDetails r INNER JOIN prtFuturesPortfolioTransactions c ON r.closeDeal = c.ID WHERE r.openDeal = t.ID AND c.Status = 0) AS ClosedContracts, " &
+            "(SELECT IFNULL(SUM(r.closeContracts * c.Price), 0) FROM prtFuturesDealsClosureDetails r INNER JOIN prtFuturesPortfolioTransactions c ON r.closeDeal = c.ID WHERE r.openDeal = t.ID AND c.Status = 0) AS ClosedValue " &
+            "FROM prtFuturesPortfolioTransactions t INNER JOIN cmnInternationalMarketCustomersDetails d ON t.Account = d.ID " &
+            "INNER JOIN cmnFutures f ON t.FutureID = f.ID INNER JOIN cmnFuturesProducts p ON f.FutureID = p.ID WHERE t.ID = @ID"
+        cmd.Parameters.Add("@ID", SqlDbType.Int)
+        Dim evaluations As New List(Of Object())
+        For Each id As Integer In deals
+            Dim deal As New DataTable
+            cmd.Parameters("@ID").Value = id
+            da.Fill(deal)
+            Dim d As DataRow = deal.Rows(0)
+            Dim last As DataTable = GetLastEvaluationDetails(id, Transaction)
+            Dim reference As Double = If(last.Rows.Count > 0, CDbl(last.Rows(0)("lastClosingPrice")), CDbl(d("Price")))
+            Dim lastMargin As Double = If(last.Rows.Count > 0, CDbl(last.Rows(0)("LastMargin")), 0)
+            Dim price As Double = If(IsDBNull(d("ClosingPrice")), reference, CDbl(d("ClosingPrice")))
+            Dim open As Integer = CInt(d("OpenContracts"))
+            Dim variation As Double = If(CInt(d("OrderType")) = 0, 1, -1) * CDbl(d("ContractSize")) *
+                (open * (price - reference) + CDbl(d("ClosedValue")) - CDbl(d("ClosedContracts")) * reference)
+            Dim margin As Double = open * CDbl(d("ContractMargin"))
+            Dim line As DataRow = lines.Select("Account = " & d("Account") & " AND FutureID = " & d("FutureID")).FirstOrDefault()
+            If line Is Nothing Then
+                line = lines.Rows.Add(d("Account"), d("FutureID"), objInternational.GetFutureCustomerAccount(CInt(d("Account")), Transaction),
+                    objInternational.GetFutureCustomerMarginAccount(CInt(d("Account")), Transaction), GetPipAccount(CInt(d("AccountType")), Transaction), 0, 0)
+            End If
+            line("VariationMargin") = CDbl(line("VariationMargin")) + variation
+            line("Margin") = CDbl(line("Margin")) + margin - lastMargin
+            evaluations.Add(New Object() {id, price, open, margin})
+        Next
+        If show Then
+            Dim frm As New Common.frmGridShow
+            frm.DataTable = lines
+            frm.ShowDialog()
+        End If
+        If Not dontPost Then WriteFuturesVouchers(postDate, lines, postingType, If(post = PostType.FinalPost, 2, 0), Transaction)
+        If post = PostType.FinalPost Then
+            For Each evaluation As Object() In evaluations
+                SetLastEvaluationDetails(CInt(evaluation(0)), postDate, CDbl(evaluation(1)), CInt(evaluation(2)), CDbl(evaluation(3)), Transaction)
+            Next
+            Dim accounts As DataTable = lines.DefaultView.ToTable(True, "Account", "FuturesAccout")
+            accounts.Columns.Add("VariationMargin", GetType(Double))
+            accounts.Columns.Add("Margin", GetType(Double))
+            For Each account As DataRow In accounts.Rows
+                account("VariationMargin") = lines.Compute("Sum(VariationMargin)", "Account = " & account("Account"))
+                account("Margin") = lines.Compute("Sum(Margin)", "Account = " & account("Account"))
+            Next
+            AddFutureEvaluation(accounts, postDate, postDate, Transaction)
+        End If
+        Return True
+    End Function
+
+    ''' <summary>Writes the evaluation lines as balanced vouchers of the day, grouped as postingType says.</summary>
+    Private Sub WriteFuturesVouchers(ByVal postDate As Date, ByVal lines As DataTable, ByVal postingType As FututrsPostingType, ByVal status As Integer, ByVal Transaction As SqlTransaction)
+        Dim header As New SqlCommand("INSERT INTO accTransactionHeader (VoucherDate, DueDate, Status, SysID) VALUES (@Date, @Date, @Status, @SysID); SELECT @@IDENTITY", m_Connection, Transaction)
+        header.Parameters.Add("@Date", postDate)
+        header.Parameters.Add("@Status", status)
+        header.Parameters.Add("@SysID", TransactionsSystemTyps.DealClosing)
+        Dim detail As New SqlCommand("INSERT INTO accTransactionDetails (transId, AccountID, Debit, Credit) VALUES (@TransID, @Account, @Debit, @Credit)", m_Connection, Transaction)
+        detail.Parameters.Add("@TransID", SqlDbType.Int)
+        detail.Parameters.Add("@Account", SqlDbType.Int)
+        detail.Parameters.Add("@Debit", SqlDbType.Float)
+        detail.Parameters.Add("@Credit", SqlDbType.Float)
+        Dim vouchers As New Dictionary(Of String, Integer)
+        For Each line As DataRow In lines.Rows
+            Dim entries As New List(Of Object())
+            Dim variation As Double = CDbl(line("VariationMargin"))
+            Dim margin As Double = CDbl(line("Margin"))
+            If variation > 0 Then entries.Add(New Object() {line("PipAccount"), line("FuturesAccout"), variation})
+            If variation < 0 Then entries.Add(New Object() {line("FuturesAccout"), line("PipAccount"), -variation})
+            If margin > 0 Then entries.Add(New Object() {line("FuturesAccout"), line("MarginAccount"), margin})
+            If margin < 0 Then entries.Add(New Object() {line("MarginAccount"), line("FuturesAccout"), -margin})
+            If entries.Count = 0 Then Continue For
+            Dim key As String = If(postingType = FututrsPostingType.Normal, "", CStr(line("Account")) & If(postingType = FututrsPostingType.OneVoucherForCustomerAndFuture, "/" & CStr(line("FutureID")), ""))
+            If Not vouchers.ContainsKey(key) Then vouchers(key) = CInt(header.ExecuteScalar())
+            detail.Parameters("@TransID").Value = vouchers(key)
+            For Each entry As Object() In entries
+                For side As Integer = 0 To 1
+                    detail.Parameters("@Account").Value = entry(side)
+                    detail.Parameters("@Debit").Value = If(side = 0, entry(2), 0)
+                    detail.Parameters("@Credit").Value = If(side = 1, entry(2), 0)
+                    detail.ExecuteNonQuery()
+                Next
+            Next
+        Next
+    End Sub
+
+#End Region
+
 End Class

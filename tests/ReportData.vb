@@ -23,6 +23,7 @@ Friend Module ReportData
             Dim link As Integer = Insert("INSERT INTO cmnInternationalMarketCustomers (Customer) VALUES (@C)", "@C", customer)
             Insert("INSERT INTO cmnFuturesCustomersLink (TradeNumber, CustomerID) VALUES (@T, @C)", "@T", "TR" & number, "@C", link)
             accounts.Add(Insert("INSERT INTO cmnInternationalMarketCustomersDetails (Customer, AccountType, InternalBroker) VALUES (@C, 1, @B)", "@C", link, "@B", If(number = 5001, 31, 0)))
+            Insert("INSERT INTO cmnFuturesCustomerDetails (FutureID, CustomerCommissionID, ClosureType) VALUES (@P, @A, 1)", "@P", product, "@A", accounts.Last())
         Next
         Dim deal As Func(Of String, Integer, Integer, Integer, Integer, Double, Double, String, Integer, Integer) =
             Function(order, account, future, type, quantity, price, brokerPrice, day, status) Insert(
