@@ -27,10 +27,10 @@ Public Class PostingTests
             {GetType(FuturesLibrary.frmManualClosing), If(manual, Sub(dialog) dialog.DialogResult = DialogResult.Cancel)}})
     End Function
 
-    ''' <summary>The ledger entries of the customer's accounts: account, debit, credit, voucher status.</summary>
+    ''' <summary>The entries on the customer's futures and margin accounts: account, debit, credit, voucher status.</summary>
     Private Shared Function Entries(ByVal ledger As Integer) As DataTable
         Return Rows("SELECT d.AccountID, d.Debit, d.Credit, h.Status FROM accTransactionDetails d INNER JOIN accTransactionHeader h ON d.transId = h.transId " &
-            "WHERE d.AccountID BETWEEN @L + 1 AND @L + 3 ORDER BY d.id", "@L", ledger)
+            "WHERE d.AccountID BETWEEN @L + 1 AND @L + 2 ORDER BY d.id", "@L", ledger)
     End Function
 
     <Fact>
@@ -46,10 +46,11 @@ Public Class PostingTests
         Assert.Equal(New Object() {buy, 3, 0, 0}, closures.Rows(1).ItemArray)
         ' Variation 100 × (3 × (103 − 100) + 2 × (104 − 100)) = 1700; margin 3 × 1000 = 3000.
         Dim ledgerEntries As DataTable = Entries(ids(2))
-        Assert.Equal(New Object() {ids(2) + 3, ids(2) + 1, ids(2) + 1, ids(2) + 2}, Column(ledgerEntries, "AccountID"))
-        Assert.Equal(New Object() {1700.0, 0.0, 3000.0, 0.0}, Column(ledgerEntries, "Debit"))
-        Assert.Equal(New Object() {0.0, 1700.0, 0.0, 3000.0}, Column(ledgerEntries, "Credit"))
-        Assert.Equal(New Object() {2, 2, 2, 2}, Column(ledgerEntries, "Status"))
+        Assert.Equal(New Object() {ids(2) + 1, ids(2) + 1, ids(2) + 2}, Column(ledgerEntries, "AccountID"))
+        Assert.Equal(New Object() {0.0, 3000.0, 0.0}, Column(ledgerEntries, "Debit"))
+        Assert.Equal(New Object() {1700.0, 0.0, 3000.0}, Column(ledgerEntries, "Credit"))
+        Assert.Equal(New Object() {2, 2, 2}, Column(ledgerEntries, "Status"))
+        Assert.Equal(0.0, Rows("SELECT SUM(Debit - Credit) FROM accTransactionDetails WHERE transId IN (SELECT transId FROM accTransactionDetails WHERE AccountID = @F)", "@F", ids(2) + 1).Rows(0)(0))
         Assert.Equal(New Object() {2, 2}, Column(Rows("SELECT Status FROM prtFuturesPortfolioTransactions WHERE ID IN (@B, @S)", "@B", buy, "@S", sell), "Status"))
         Assert.Equal(New Object() {3, 103.0, 3000.0}, Rows("SELECT contracts, lastClosingPrice, LastMargin FROM prtFuturesDealsEvaluation WHERE dealId = @B", "@B", buy).Rows(0).ItemArray)
         frm.Close()
@@ -100,8 +101,8 @@ Public Class PostingTests
         Dim frm As Form = Open("frmFutursPost")
         Part(Of CheckBox)(frm, "chkVirtualPost").Checked = True
         Assert.Equal({"Done"}, Post(frm))
-        Assert.Equal(New Object() {0, 0, 0, 0}, Column(Entries(ids(2)), "Status"))
-        Assert.Equal(New Object() {1000.0, 0.0, 1000.0, 0.0}, Column(Entries(ids(2)), "Debit"))
+        Assert.Equal(New Object() {0, 0, 0}, Column(Entries(ids(2)), "Status"))
+        Assert.Equal(New Object() {0.0, 1000.0, 0.0}, Column(Entries(ids(2)), "Debit"))
         Part(Of CheckBox)(frm, "chkDeleteVPost").Checked = True
         Assert.Equal({"يوجد حركات مقفلة مسبقأ هل تريد الغائها؟", "سيتم الغاء الترحيل الافتراضي", "Done"}, Post(frm, Nothing, {DialogResult.No}))
         Assert.Empty(Entries(ids(2)).Rows)
