@@ -6,6 +6,44 @@ Imports System.Data.SqlClient
 Public Class clsFutures
     Inherits DataAccess
 
+    Public Enum PositionType
+        Open = 0
+        Close = 1
+    End Enum
+
+    ''' <summary>The currency of the contract's product, 0 when there is none.</summary>
+    Public Function GetFutureCurrency(ByVal futureId As Integer, Optional ByVal Transaction As SqlTransaction = Nothing) As Integer
+        Return CInt(If(GetValue(Transaction, "SELECT p.Currency FROM cmnFutures f INNER JOIN cmnFuturesProducts p ON f.FutureID = p.ID WHERE f.ID = @ID", "@ID", futureId), 0))
+    End Function
+
+    ''' <summary>The ticker of the product with that id (its callers hold a product id), "" when there is none.</summary>
+    Public Function GetFutureProductTickerByFutureID(ByVal productId As Integer, Optional ByVal Transaction As SqlTransaction = Nothing) As String
+        Return CStr(If(GetValue(Transaction, "SELECT Ticker FROM cmnFuturesProducts WHERE ID = @ID", "@ID", productId), ""))
+    End Function
+
+    ''' <summary>The divisor of the product's statement prices (1 when it has none).</summary>
+    Public Function GetFutureProductPriceFactor(ByVal productTicker As String, Optional ByVal Transaction As SqlTransaction = Nothing) As Double
+        Dim factor As Object = GetValue(Transaction, "SELECT PriceFactor FROM cmnFuturesProducts WHERE Ticker = @Ticker", "@Ticker", productTicker)
+        Return If(factor Is Nothing OrElse CDbl(factor) = 0, 1, CDbl(factor))
+    End Function
+
+    ''' <summary>
+    ''' The contract ticker of a product and a statement's contract month ("MAR25", "Mar-25" with
+    ''' separator "-", or a month number): the product ticker, the month's code and the year's last
+    ''' two digits, e.g. CL + H + 25.
+    ''' </summary>
+    Public Function GetFutureSymbolByProductAndMonth(ByVal product As String, ByVal contract As String, ByVal calendar As DataTable, Optional ByVal Transaction As SqlTransaction = Nothing, Optional ByVal separator As String = "") As String
+        Dim parts As Text.RegularExpressions.Match = Text.RegularExpressions.Regex.Match(contract.Trim(), "^([A-Za-z]+|\d{1,2})" & Text.RegularExpressions.Regex.Escape(separator) & "\s*(\d{2,4})$")
+        If Not parts.Success Then Return ""
+        Dim month As String = parts.Groups(1).Value
+        For Each row As DataRow In calendar.Rows
+            If month = CStr(row("Month")) OrElse CStr(row("NameEn")).StartsWith(month, StringComparison.OrdinalIgnoreCase) Then
+                Return product & CStr(row("Code")) & parts.Groups(2).Value.Substring(parts.Groups(2).Value.Length - 2)
+            End If
+        Next
+        Return ""
+    End Function
+
     ''' <summary>The contract's id, 0 when no contract has the ticker.</summary>
     Public Function GetFutureID(ByVal ticker As String, Optional ByVal Transaction As SqlTransaction = Nothing) As Integer
         Return CInt(If(GetValue(Transaction, "SELECT ID FROM cmnFutures WHERE Ticker = @Ticker", "@Ticker", ticker), 0))
@@ -58,13 +96,17 @@ Public Class clsFutures
     End Function
 
     ''' <summary>
-    ''' The account's commission file for the product: Commission (per lot), AdditionalCommission,
-    ''' MinCommission, the account as ID and its type as AccType. No row when it has none.
+    ''' The commission file for the product: Commission (per lot), AdditionalCommission, MinCommission,
+    ''' the account as ID and its type as AccType; no row when there is none. The owner is an account,
+    ''' or, when neither byAccountType nor accountType is given, a customer whose account in the
+    ''' market is meant.
     ''' </summary>
-    Public Function CheckCustomerCommission(ByVal account As Integer, ByVal productId As Integer, ByVal accountType As Integer, ByVal market As Integer, ByVal byAccountType As Boolean) As DataTable
+    Public Function CheckCustomerCommission(ByVal owner As Integer, ByVal productId As Integer, ByVal market As Integer, ByVal accountType As Integer, ByVal byAccountType As Boolean) As DataTable
         Return GetTable(Nothing, "SELECT c.Commission, c.AdditionalCommission, c.MinCommission, c.CustomerCommissionID AS ID, d.AccountType AS AccType " &
             "FROM cmnFuturesCustomerDetails c INNER JOIN cmnInternationalMarketCustomersDetails d ON c.CustomerCommissionID = d.ID " &
-            "WHERE c.FutureID = @Product AND d.ID = @Account", "@Product", productId, "@Account", account)
+            "INNER JOIN cmnInternationalAccountTypes t ON d.AccountType = t.ID INNER JOIN cmnInternationalMarkets m ON t.Market = m.ID " &
+            "WHERE c.FutureID = @Product AND ((@ByCustomer = 0 AND d.ID = @Owner) OR (@ByCustomer = 1 AND d.Customer = @Owner AND m.Market = @Market))",
+            "@Product", productId, "@Owner", owner, "@Market", market, "@ByCustomer", If(Not byAccountType AndAlso accountType = 0, 1, 0))
     End Function
 
     ''' <summary>

@@ -99,6 +99,52 @@ Public Class clsInternationalMarkets
 
 #End Region
 
+#Region "Commission ranges"
+
+    Public Enum OwnerType
+        Broker = 1
+    End Enum
+
+    Public Enum TransactionType
+        Buy = 0
+    End Enum
+
+    Public Enum CommissionType
+        Unknown = 0
+        Percentage = 1
+        AddAmount = 2
+        TieredByPercentage = 3
+    End Enum
+
+    ''' <summary>The id of the broker's link to the market, 0 when there is none.</summary>
+    Public Function GetBrokerMarketID(ByVal brokerId As Integer, ByVal market As Integer, ByVal name As String, Optional ByVal Transaction As SqlTransaction = Nothing, Optional ByVal currency As Integer = 0) As Integer
+        Return CInt(If(GetValue(Transaction, "SELECT ID FROM cmnInterantionalMarketsBrokers WHERE Broker = @Broker AND Market = @Market", "@Broker", brokerId, "@Market", market), 0))
+    End Function
+
+    ''' <summary>The broker's smallest minimum commission on futures, 0 when it has no file.</summary>
+    Public Function GetBrokerMinCommission(ByVal brokerMarketId As Integer, ByVal brokerId As Integer, Optional ByVal Transaction As SqlTransaction = Nothing) As Double
+        Return CDbl(If(GetValue(Transaction, "SELECT MIN(MinCommission) FROM cmnFuturesBrokerDetails WHERE Broker = @Broker", "@Broker", brokerId), 0))
+    End Function
+
+    ''' <summary>The commission account of the broker's link to the market, 0 when it has none.</summary>
+    Public Function GetBrokerAccount(ByVal brokerId As Integer, ByVal brokerMarketId As Integer, Optional ByVal Transaction As SqlTransaction = Nothing) As Integer
+        Return CInt(If(GetValue(Transaction, "SELECT CommissionAccount FROM cmnInterantionalMarketsBrokers WHERE ID = @ID AND Broker = @Broker", "@ID", brokerMarketId, "@Broker", brokerId), 0))
+    End Function
+
+    ''' <summary>
+    ''' The account's commission ranges for the side, lowest first: CommissionType, UseSlices,
+    ''' OnPrincipalAmount, Commission, Amount, AdditionalCommission; one Unknown row when it has none.
+    ''' </summary>
+    Public Function GetCommissionRange(ByVal owner As OwnerType, ByVal account As Integer, ByVal principal As Double, ByRef commission As Double, ByVal side As TransactionType,
+                                       ByVal currency As Integer, Optional ByVal Transaction As SqlTransaction = Nothing, Optional ByVal all As Boolean = False) As DataTable
+        Dim ranges As DataTable = GetTable(Transaction, "SELECT CommissionType, UseSlices, OnPrincipalAmount, Commission, Amount, AdditionalCommission FROM cmnCommissionRanges " &
+            "WHERE OwnerType = @Owner AND Account = @Account AND TransactionType = @Side ORDER BY Amount", "@Owner", CInt(owner), "@Account", account, "@Side", CInt(side))
+        If ranges.Rows.Count = 0 Then ranges.Rows.Add(CInt(CommissionType.Unknown), False, False, 0, 0, 0)
+        Return ranges
+    End Function
+
+#End Region
+
 #Region "Product commission files"
 
     ''' <summary>Gives every international broker a commission file for the new product.</summary>

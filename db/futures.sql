@@ -837,3 +837,17 @@ BEGIN
 END //
 
 DELIMITER ;
+
+-- Commission ranges of brokers' market accounts (read by the import's commission by ranges)
+CREATE TABLE cmnCommissionRanges (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  OwnerType INT,
+  Account INT,
+  TransactionType INT,
+  CommissionType INT,
+  UseSlices BOOLEAN NOT NULL DEFAULT 0,
+  OnPrincipalAmount BOOLEAN NOT NULL DEFAULT 0,
+  Commission DOUBLE,
+  Amount DOUBLE,
+  AdditionalCommission DOUBLE NOT NULL DEFAULT 0
+);

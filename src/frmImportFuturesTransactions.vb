@@ -329,7 +329,7 @@ Public Class frmImportFuturesTransactions
                         ElseIf dr(5).ToString.ToUpper = "BUY" Then
                             dr("Amount") = dr(9) * dr("Price")
                         End If
-                        dr("Currency") = CurrencyID
+                        dr("Currency") = currdigit
                         ' CustID is replaced by the commission row's ID. That ID is what goes into
                         ' the Account column of the insert.
                         dr("CustID") = CustomerComm.Rows(0)("ID")

@@ -42,22 +42,25 @@ Friend Module FormDriver
     End Sub
 
     ''' <summary>
-    ''' Runs the action; each message box it shows is answered with the next answer (OK when none
-    ''' is left), and each dialog form of a type in dialogs is handed to its handler. Returns the
+    ''' Runs the action; each message box it shows is answered by answer, or with the next of answers
+    ''' (OK when none is left), and each dialog form of a type in dialogs is handed to its handler. Returns the
     ''' texts of the message boxes.
     ''' </summary>
-    Public Function Answering(ByVal action As Action, ByVal answers() As DialogResult, Optional ByVal dialogs As Dictionary(Of Type, Action(Of Form)) = Nothing, Optional ByVal pump As Boolean = True) As List(Of String)
+    Public Function Answering(ByVal action As Action, ByVal answers() As DialogResult, Optional ByVal dialogs As Dictionary(Of Type, Action(Of Form)) = Nothing, Optional ByVal pump As Boolean = True,
+                              Optional ByVal answer As Func(Of String, DialogResult) = Nothing) As List(Of String)
         Dim shown As New List(Of String)
         Dim queue As New Queue(Of DialogResult)(answers)
         Dim handled As New HashSet(Of Form)
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick, Sub()
+                                   handled.RemoveWhere(Function(f) Not f.Visible)
                                    For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
                                        If handled.Contains(frm) OrElse Not frm.Visible Then Continue For
                                        If frm.GetType().Name = "MessageBoxForm" Then
                                            handled.Add(frm)
-                                           shown.Add(CStr(frm.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(frm)))
-                                           frm.DialogResult = If(queue.Count > 0, queue.Dequeue(), DialogResult.OK)
+                                           Dim text As String = CStr(frm.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(frm))
+                                           shown.Add(text)
+                                           frm.DialogResult = If(answer IsNot Nothing, answer(text), If(queue.Count > 0, queue.Dequeue(), DialogResult.OK))
                                        ElseIf dialogs IsNot Nothing AndAlso dialogs.ContainsKey(frm.GetType()) Then
                                            handled.Add(frm)
                                            Dim dialog As Form = frm

@@ -1,0 +1,14 @@
+Imports System.Data.SqlClient
+
+''' <summary>
+''' The currencies.
+''' </summary>
+Public Class clsCurrencies
+    Inherits DataAccess
+
+    ''' <summary>The currency: Currency, NameAr, NameEn, NumberOfDigits, Symbol.</summary>
+    Public Function GetCurrencyDetails(ByVal currencyId As Integer, Optional ByVal Transaction As SqlTransaction = Nothing) As DataTable
+        Return GetTable(Transaction, "SELECT Currency, NameAr, NameEn, NumberOfDigits, Symbol FROM cmnCurrencies WHERE Currency = @Currency", "@Currency", currencyId)
+    End Function
+
+End Class
