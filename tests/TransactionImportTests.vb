@@ -10,13 +10,13 @@ Public Class TransactionImportTests
     End Function
 
     ''' <summary>
-    ''' Product ZC in a currency of id 17 with 2 digits; the broker charges 2.1 a lot (at least 12),
+    ''' Product ZC (statement prices in hundredths) in a currency of id 17 with 2 digits; the broker charges 2.1 a lot (at least 12),
     ''' the customers 2.5 a lot plus 1 (at least 10).
     ''' </summary>
     Private Shared Sub Setup()
         If Rows("SELECT ID FROM cmnFuturesProducts WHERE Ticker = 'ZC'").Rows.Count > 0 Then Return
         Insert("INSERT INTO cmnCurrencies (Currency, NameAr, NameEn, NumberOfDigits) VALUES (17, 'عملة', 'Currency', 2)")
-        Dim product As Integer = Insert("INSERT INTO cmnFuturesProducts (Name, Ticker, ContractSize, DefaultMargin, Currency, PriceFactor) VALUES ('Corn', 'ZC', 50, 800, 17, 1)")
+        Dim product As Integer = Insert("INSERT INTO cmnFuturesProducts (Name, Ticker, ContractSize, DefaultMargin, Currency, PriceFactor) VALUES ('Corn', 'ZC', 50, 800, 17, 100)")
         Insert("INSERT INTO cmnFutures (Ticker, FutureID, Month, Year, DeliveryDate) VALUES ('ZCH26', @P, 3, 2026, '2026-03-13')", "@P", product)
         Dim broker As Integer = Insert("INSERT INTO cmnBrokers (AccountNumber, BrokerNameAr, InternationalBroker) VALUES (901, 'وسيط الاستيراد', 1)")
         Insert("INSERT INTO cmnFuturesBrokerDetails (Broker, FutureID, Commission, MinCommission) VALUES (@B, @P, 2.1, 12)", "@B", broker, "@P", product)
@@ -28,9 +28,10 @@ Public Class TransactionImportTests
         Next
     End Sub
 
-    Private Shared Function OpenImport(ByVal workbook As String) As Form
+    Private Shared Function OpenImport(ByVal workbook As String, Optional ByVal mode As Common.clsCommon.FututesImportfingMode = Common.clsCommon.FututesImportfingMode.Mode1) As Form
         Setup()
         Dim frm As Form = Open("frmImportFuturesTransactions")
+        Common.clsCommon.SystemSettings.FuturesImportingMode = mode
         Enter(frm, "txtBroker", "901")
         Part(Of ComboBox)(frm, "cmbMarket").SelectedValue = 1
         Part(Of TextBox)(frm, "txtBrowse").Text = DataFile(workbook)
@@ -99,6 +100,27 @@ Public Class TransactionImportTests
         Assert.Equal("DONE", shown.Last())
         Assert.Equal(New Object() {"ZCH26", 470.0, 420.0}, listed.Single().Rows(0).ItemArray)
         Assert.Equal(470.0, Rows("SELECT Price FROM prtFuturesClosingPrices WHERE Future = @F AND Date = '2026-01-15'", "@F", future).Rows(0)(0))
+        frm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ABrokersOrderFileIsKeptAndItsFilledOrdersImported()
+        Dim frm As Form = OpenImport("statement-mode2.xls", Common.clsCommon.FututesImportfingMode.Mode2)
+        Assert.Equal("DONE", Import(frm, Function(text) DialogResult.No).Last())
+        Assert.Equal(New Object() {2001, 2002}, Column(Rows("SELECT OrderID FROM PrtFuturesTransactionsTemp WHERE OrderID IN (2001, 2002) ORDER BY OrderID"), "OrderID"))
+        ' 3 lots: 3 × 2.5 + 1 = 8.5 → at least 10; the broker 6.3 → 12. The unfilled order is left out.
+        Assert.Equal(New Object() {"2001", 0, 3, 451.0, 1353.0, 10.0, 12.0, 0}, Rows("SELECT OrderID, OrderType, Quantity, Price, Amount, Commission, BrokerCommission, Status " &
+            "FROM prtFuturesPortfolioTransactions WHERE OrderID IN ('2001', '2002')").Rows.Cast(Of DataRow).Single().ItemArray)
+        frm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub AFillsFileIsImportedWithPricesByTheProductsFactor()
+        Dim frm As Form = OpenImport("statement-mode3.xls", Common.clsCommon.FututesImportfingMode.Mode3)
+        Assert.Equal("DONE", Import(frm, Function(text) DialogResult.No).Last())
+        ' 45200 / 100 = 452; 2 lots: 2 × 2.5 + 1 = 6 → at least 10; the broker 4.2 → 12.
+        Assert.Equal(New Object() {1, 2, 452.0, 904.0, 10.0, 12.0}, Rows("SELECT OrderType, Quantity, Price, Amount, Commission, BrokerCommission " &
+            "FROM prtFuturesPortfolioTransactions WHERE OrderID = 'M3-1'").Rows(0).ItemArray)
         frm.Close()
     End Sub
 
