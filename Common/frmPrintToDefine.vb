@@ -3,16 +3,13 @@
 ''' number, products or customers an import does not know), under a header, for printing.
 ''' </summary>
 Public Class frmPrintToDefine
-    Inherits frmGeneralForm
+    Inherits frmGridShow
 
     Private ReadOnly lblHeader As New Label With {.Dock = DockStyle.Top, .Height = 28, .TextAlign = ContentAlignment.MiddleCenter}
-    Private ReadOnly grdItems As New DataGridView With {.Name = "grdItems", .Dock = DockStyle.Fill, .ReadOnly = True, .AllowUserToAddRows = False}
 
     Public Sub New()
         MyBase.New()
-        ClientSize = New Size(420, 320)
         StartPosition = FormStartPosition.CenterParent
-        Controls.Add(grdItems)
         Controls.Add(lblHeader)
     End Sub
 
@@ -30,7 +27,7 @@ Public Class frmPrintToDefine
 
     Public WriteOnly Property ReportTable() As DataTable
         Set(ByVal Value As DataTable)
-            grdItems.DataSource = Value
+            DataTable = Value
         End Set
     End Property
 

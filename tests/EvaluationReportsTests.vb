@@ -8,10 +8,6 @@ Public Class EvaluationReportsTests
 
     Private Shared ReadOnly AsOf As New Date(2025, 3, 6)
 
-    Private Shared Function Run(ByVal frm As Form) As List(Of String)
-        Return Answering(Sub() Click(frm, "btnOk"), {})
-    End Function
-
     Private Shared Function Figures(ByVal row As DataRow) As Object()
         Return New Object() {row("quantity"), row("Cost"), row("RealizedPL"), row("ClosingPrice")}
     End Function
@@ -20,16 +16,16 @@ Public Class EvaluationReportsTests
     Public Sub PortfolioReportValuesEachHolderOfTheContract()
         Dim ids() As Integer = ReportData.Deals.Value
         Dim frm As Form = Open("frmFuturePortfolio")
-        Assert.Equal({"أدخل الرمز الحرفي"}, Run(frm))
+        Assert.Equal({"أدخل الرمز الحرفي"}, RunReport(frm))
         Enter(frm, "txtTicker", "CLH25")
         Part(Of ComboBox)(frm, "cmbPortfolioType").SelectedValue = 1
         Part(Of DateTimePicker)(frm, "dtUpToDate").Value = AsOf
-        Assert.Empty(Run(frm))
+        Assert.Empty(RunReport(frm))
         Dim holders As DataTable = Reported(frm, "rptFuturesPortfolioEvaluation")
         Assert.Equal(New Object() {5001}, Column(holders, "AccountNumber"))
         Assert.Equal(New Object() {6, 420000.0, 8000.0, 72.0}, Figures(holders.Rows(0)))
         Part(Of DateTimePicker)(frm, "dtUpToDate").Value = New Date(2025, 3, 4)
-        Assert.Empty(Run(frm))
+        Assert.Empty(RunReport(frm))
         Assert.Equal(New Object() {10, 700000.0, 0.0, 1.0}, Figures(Reported(frm, "rptFuturesPortfolioEvaluation").Rows(0)))
         frm.Close()
     End Sub
@@ -41,15 +37,15 @@ Public Class EvaluationReportsTests
         Dim voucher As Integer = Insert("INSERT INTO accTransactionHeader (VoucherDate, DueDate, Status, SysID) VALUES ('2025-03-02', '2025-03-02', 2, 9)")
         Insert("INSERT INTO accTransactionDetails (transId, AccountID, Debit, Credit) VALUES (@T, @A, 0, 1500)", "@T", voucher, "@A", ledger)
         Dim frm As Form = Open("frmFuturesPortfolioEvaluation")
-        Assert.Equal({"أدخل رقم المحفظة"}, Run(frm))
+        Assert.Equal({"أدخل رقم المحفظة"}, RunReport(frm))
         Enter(frm, "txtPortfolio", "5002")
         Part(Of ComboBox)(frm, "cmbPortfolioType").SelectedValue = 1
         Part(Of DateTimePicker)(frm, "dtUpToDate").Value = AsOf
-        Assert.Empty(Run(frm))
+        Assert.Empty(RunReport(frm))
         Assert.Equal(New Object() {5, 355000.0, 0.0, 74.0}, Figures(Reported(frm, "rptFuturesPortfolioEvaluation").Rows(0)))
         Assert.Equal("-1500", Formula(frm, "Balance"))
         Part(Of CheckBox)(frm, "chkVirtual").Checked = True
-        Assert.Empty(Run(frm))
+        Assert.Empty(RunReport(frm))
         Assert.Equal(New Object() {3, 209000.0, 0.0, 74.0}, Figures(Reported(frm, "rptFuturesPortfolioEvaluation").Rows(0)))
         frm.Close()
     End Sub
@@ -58,11 +54,11 @@ Public Class EvaluationReportsTests
     Public Sub BrokerEvaluationValuesEachOpenPositionThroughTheBroker()
         Dim ids() As Integer = ReportData.Deals.Value
         Dim frm As Form = Open("frmFuturesBrokerEvaluation")
-        Assert.Equal({"أدخل رقم الوسيط"}, Run(frm))
+        Assert.Equal({"أدخل رقم الوسيط"}, RunReport(frm))
         Enter(frm, "txtBroker", "801")
         Part(Of ComboBox)(frm, "cmbPortfolioType").SelectedValue = 1
         Part(Of DateTimePicker)(frm, "dtUpToDate").Value = AsOf
-        Assert.Empty(Run(frm))
+        Assert.Empty(RunReport(frm))
         Dim positions As DataTable = Reported(frm, "rptFuturesPortfolioEvaluation")
         Assert.Equal(New Object() {"TR5001", "TR5002"}, Column(positions, "BrokerAccount"))
         Assert.Equal(New Object() {6, 420000.0, 8000.0, 72.0}, Figures(positions.Rows(0)))
@@ -75,12 +71,12 @@ Public Class EvaluationReportsTests
         Dim ids() As Integer = ReportData.Deals.Value
         Dim frm As Form = Open("frmFuturesPortfolioDetails")
         Enter(frm, "txtPortfolio", "5001")
-        Assert.Equal({"أدخل الرمز الحرفي"}, Run(frm))
+        Assert.Equal({"أدخل الرمز الحرفي"}, RunReport(frm))
         Enter(frm, "txtTicker", "CLH25")
         Part(Of ComboBox)(frm, "cmbPortfolioType").SelectedValue = 1
         Part(Of DateTimePicker)(frm, "dtFromDate").Value = New Date(2025, 3, 1)
         Part(Of DateTimePicker)(frm, "dtUpToDate").Value = New Date(2025, 3, 31)
-        Assert.Empty(Run(frm))
+        Assert.Empty(RunReport(frm))
         Dim legs As DataTable = Reported(frm, "rptFuturesPortfolioDetails")
         Assert.Equal(New Object() {4, 6}, Column(legs, "openContracts"))
         Assert.Equal(New Object() {ids(1), 0}, Column(legs, "closeDeal"))
@@ -94,12 +90,12 @@ Public Class EvaluationReportsTests
         Dim frm As Form = Open("frmRequiredMarginReport")
         Part(Of ComboBox)(frm, "cmbPortfolioType").SelectedValue = 1
         Part(Of DateTimePicker)(frm, "dtUpToDate").Value = AsOf
-        Assert.Empty(Run(frm))
+        Assert.Empty(RunReport(frm))
         Dim margins As DataTable = Reported(frm, "rptRequiredMargin")
         Assert.Equal(18000.0, margins.Select("Portfolio = '5001'")(0)("Margin"))
         Assert.Equal(15000.0, margins.Select("Portfolio = '5002'")(0)("Margin"))
         Part(Of CheckBox)(frm, "chkDetails").Checked = True
-        Assert.Empty(Run(frm))
+        Assert.Empty(RunReport(frm))
         Dim details As DataTable = Reported(frm, "rptRequiredMarginDetails")
         Assert.Equal(New Object() {"CLH25", "CLM25"}, Column(details, "Ticker"))
         Assert.Equal(New Object() {18000.0, 15000.0}, Column(details, "Margin"))

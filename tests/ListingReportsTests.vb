@@ -6,20 +6,16 @@ Public Class ListingReportsTests
 
     Private Shared ReadOnly March2025 As New Date(2025, 3, 1)
 
-    Private Shared Function Run(ByVal frm As Form) As List(Of String)
-        Return Answering(Sub() Click(frm, "btnOk"), {})
-    End Function
-
     <Fact>
     Public Sub ClosingPricesReportShowsTheLastPriceOnOrBeforeTheDate()
         Dim ids() As Integer = ReportData.Deals.Value
         Dim frm As Form = Open("frmFuturesClosingPricesReport")
         Part(Of CheckBox)(frm, "chkTiker").Checked = True
-        Assert.Equal({"أدخل الرمز الحرفي"}, Run(frm))
+        Assert.Equal({"أدخل الرمز الحرفي"}, RunReport(frm))
         Enter(frm, "txtTicker", "CLH25")
         Part(Of CheckBox)(frm, "chkAll").Checked = True
         Part(Of DateTimePicker)(frm, "dtDate").Value = New Date(2025, 3, 5)
-        Assert.Empty(Run(frm))
+        Assert.Empty(RunReport(frm))
         Dim prices As DataTable = Reported(frm, "rptFuturesClosingPrices")
         Assert.Equal(New Object() {"CLH25"}, Column(prices, "Ticker"))
         Assert.Equal(New Object() {71.5}, Column(prices, "Price"))
@@ -34,10 +30,10 @@ Public Class ListingReportsTests
         Part(Of DateTimePicker)(frm, "dtUpToDate").Value = New Date(2025, 3, 6)
         Part(Of ComboBox)(frm, "cmbPortfolioType").SelectedValue = 1
         Part(Of CheckBox)(frm, "chkInternalBroker").Checked = True
-        Assert.Empty(Run(frm))
+        Assert.Empty(RunReport(frm))
         Assert.Equal("رقم الوسيط خاطئ", Part(Of ErrorProvider)(frm, "er").GetError(Part(Of Control)(frm, "txtInternalBroker")))
         Enter(frm, "txtInternalBroker", "31")
-        Assert.Empty(Run(frm))
+        Assert.Empty(RunReport(frm))
         Dim openRows As DataTable = Reported(frm, "rptFuturesOpenPosition")
         Assert.Equal(New Object() {ids(0)}, Column(openRows, "openDeal"))
         Assert.Equal(New Object() {6}, Column(openRows, "openContracts"))
@@ -45,7 +41,7 @@ Public Class ListingReportsTests
         Part(Of CheckBox)(frm, "chkInternalBroker").Checked = False
         Part(Of CheckBox)(frm, "chkCustomer").Checked = True
         Enter(frm, "txtPortfolio", "5002")
-        Assert.Empty(Run(frm))
+        Assert.Empty(RunReport(frm))
         Assert.Equal(New Object() {ids(2)}, Column(Reported(frm, "rptFuturesOpenPosition"), "openDeal"))
         frm.Close()
     End Sub
@@ -55,12 +51,12 @@ Public Class ListingReportsTests
         Dim ids() As Integer = ReportData.Deals.Value
         Dim frm As Form = Open("frmFutureTransactionsReport")
         Part(Of CheckBox)(frm, "chkPortfolio").Checked = True
-        Assert.Equal({"أدخل رقم المحفظة"}, Run(frm))
+        Assert.Equal({"أدخل رقم المحفظة"}, RunReport(frm))
         Enter(frm, "txtPortfolio", "5002")
         Part(Of DateTimePicker)(frm, "dtFromDate").Value = March2025
         Part(Of DateTimePicker)(frm, "dtUpToDate").Value = New Date(2025, 3, 31)
         Part(Of ComboBox)(frm, "cmbPortfolioType").SelectedValue = 1
-        Assert.Empty(Run(frm))
+        Assert.Empty(RunReport(frm))
         Dim deals As DataTable = Reported(frm, "prtFuturesPortfolioTransactions")
         Assert.Equal(New Object() {"TR5002", "TR5002"}, Column(deals, "TradeNumber"))
         Assert.Equal(New Object() {71.0, 73.0}, Column(deals, "Price").OrderBy(Function(p) p).ToArray())
@@ -74,10 +70,10 @@ Public Class ListingReportsTests
         Dim frm As Form = Open("frmEvtedexReport")
         Part(Of DateTimePicker)(frm, "dtFromDate").Value = March2025
         Part(Of DateTimePicker)(frm, "dtToDate").Value = New Date(2025, 3, 31)
-        Assert.Empty(Run(frm))
+        Assert.Empty(RunReport(frm))
         Assert.Equal(New Object() {"R-2"}, Column(Reported(frm, "prtFuturesPortfolioTransactions_Evtedex"), "OrderID"))
         Part(Of CheckBox)(frm, "chkVirtual").Checked = True
-        Assert.Empty(Run(frm))
+        Assert.Empty(RunReport(frm))
         Assert.Equal(New Object() {"R-4"}, Column(Reported(frm, "prtFuturesPortfolioTransactions_Evtedex"), "OrderID"))
         frm.Close()
     End Sub
@@ -87,7 +83,7 @@ Public Class ListingReportsTests
         Dim ids() As Integer = ReportData.Deals.Value
         Dim frm As Form = Open("frmExpiredContracts")
         Part(Of DateTimePicker)(frm, "dtUpToDate").Value = New Date(2025, 3, 31)
-        Assert.Empty(Run(frm))
+        Assert.Empty(RunReport(frm))
         Dim expired As DataTable = Reported(frm, "GetExpiredOpenContracts")
         Assert.Equal(New Object() {"R-1"}, Column(expired, "OrderID"))
         Assert.Equal(6.0, CDbl(expired.Rows(0)("openContracts")))
@@ -103,7 +99,7 @@ Public Class ListingReportsTests
         Part(Of CheckBox)(frm, "chkPortfolio").Checked = True
         Enter(frm, "txtPortfolio", "5001")
         Part(Of CheckBox)(frm, "chkBarCode").Checked = True
-        Assert.Empty(Run(frm))
+        Assert.Empty(RunReport(frm))
         Dim invoices As DataTable = Reported(frm, "prtFuturesInvoices")
         Assert.Equal(New Object() {ids(0), ids(1)}, Column(invoices, "ID"))
         Assert.Equal(New Object() {"March 2025", "March 2025"}, Column(invoices, "NameEn"))

@@ -41,16 +41,24 @@ Friend Module ReportData
         Return New Integer() {d1, d2, d3, d4}
     End Function
 
-    ''' <summary>The rows the form handed to its report viewer under that table name.</summary>
+    ''' <summary>Presses the report form's OK button; returns the messages it showed.</summary>
+    Public Function RunReport(ByVal frm As Form) As List(Of String)
+        Return Answering(Sub() Click(frm, "btnOk"), {})
+    End Function
+
+    ''' <summary>The report the form handed to its viewer.</summary>
+    Private Function Report(ByVal frm As Form) As CrystalDecisions.CrystalReports.Engine.ReportDocument
+        Return CType(Part(Of CrystalDecisions.Windows.Forms.CrystalReportViewer)(frm, "CrystalReportViewer1").ReportSource, CrystalDecisions.CrystalReports.Engine.ReportDocument)
+    End Function
+
+    ''' <summary>The rows the form handed to its report under that table name.</summary>
     Public Function Reported(ByVal frm As Form, ByVal table As String) As DataTable
-        Dim viewer As CrystalDecisions.Windows.Forms.CrystalReportViewer = Part(Of CrystalDecisions.Windows.Forms.CrystalReportViewer)(frm, "CrystalReportViewer1")
-        Return CType(viewer.ReportSource, CrystalDecisions.CrystalReports.Engine.ReportDocument).Database.Tables(table).DataSource
+        Return Report(frm).Database.Tables(table).DataSource
     End Function
 
     ''' <summary>The text of one of the report's formulas.</summary>
     Public Function Formula(ByVal frm As Form, ByVal name As String) As String
-        Dim viewer As CrystalDecisions.Windows.Forms.CrystalReportViewer = Part(Of CrystalDecisions.Windows.Forms.CrystalReportViewer)(frm, "CrystalReportViewer1")
-        Return CType(viewer.ReportSource, CrystalDecisions.CrystalReports.Engine.ReportDocument).DataDefinition.FormulaFields(name).Text
+        Return Report(frm).DataDefinition.FormulaFields(name).Text
     End Function
 
     ''' <summary>The values of one column, in row order.</summary>

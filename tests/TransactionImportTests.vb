@@ -39,15 +39,11 @@ Public Class TransactionImportTests
     End Function
 
     Private Shared Function Import(ByVal frm As Form, ByVal answer As Func(Of String, DialogResult), Optional ByVal listed As List(Of DataTable) = Nothing) As List(Of String)
-        Dim lists As New Dictionary(Of System.Type, Action(Of Form)) From {
-            {GetType(Common.frmPrintToDefine), Sub(dialog)
-                                                   If listed IsNot Nothing Then listed.Add(CType(Part(Of DataGridView)(dialog, "grdItems").DataSource, DataTable).Copy())
-                                                   dialog.DialogResult = DialogResult.Cancel
-                                               End Sub},
-            {GetType(Common.frmGridShow), Sub(dialog)
-                                              If listed IsNot Nothing Then listed.Add(CType(Part(Of DataGridView)(dialog, "grdRows").DataSource, DataTable).Copy())
-                                              dialog.DialogResult = DialogResult.Cancel
-                                          End Sub}}
+        Dim list As Action(Of Form) = Sub(dialog)
+                                          If listed IsNot Nothing Then listed.Add(CType(Part(Of DataGridView)(dialog, "grdRows").DataSource, DataTable).Copy())
+                                          dialog.DialogResult = DialogResult.Cancel
+                                      End Sub
+        Dim lists As New Dictionary(Of System.Type, Action(Of Form)) From {{GetType(Common.frmPrintToDefine), list}, {GetType(Common.frmGridShow), list}}
         Return Answering(Sub() Click(frm, "btnImport"), {}, lists, True, answer)
     End Function
 
