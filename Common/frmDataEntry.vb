@@ -41,30 +41,29 @@ Public Class frmDataEntry
 
     Private m_CurrentId As Integer = -1
     Private ReadOnly pnlToolbar As New FlowLayoutPanel
-    Friend WithEvents btnFirst, btnPrevious, btnNext, btnLast, btnNew, btnSave, btnDelete, btnBrowse, btnClose As Button
 
     Public Sub New()
         MyBase.New()
         pnlToolbar.Name = "pnlToolbar"
         pnlToolbar.Dock = DockStyle.Bottom
         pnlToolbar.Height = 32
-        btnFirst = AddButton("btnFirst", "الأول")
-        btnPrevious = AddButton("btnPrevious", "السابق")
-        btnNext = AddButton("btnNext", "التالي")
-        btnLast = AddButton("btnLast", "الأخير")
-        btnNew = AddButton("btnNew", "جديد")
-        btnSave = AddButton("btnSave", "حفظ")
-        btnDelete = AddButton("btnDelete", "حذف")
-        btnBrowse = AddButton("btnBrowse", "بحث")
-        btnClose = AddButton("btnClose", "اغلاق")
+        AddButton("btnFirst", "الأول", AddressOf MoveFirst)
+        AddButton("btnPrevious", "السابق", AddressOf MovePrevious)
+        AddButton("btnNext", "التالي", AddressOf MoveNext)
+        AddButton("btnLast", "الأخير", AddressOf MoveLast)
+        AddButton("btnNew", "جديد", AddressOf StartNewRecord)
+        AddButton("btnSave", "حفظ", AddressOf SaveData)
+        AddButton("btnDelete", "حذف", AddressOf DeleteData)
+        AddButton("btnBrowse", "بحث", Sub() RaiseEvent Browser())
+        AddButton("btnClose", "اغلاق", AddressOf Close)
         Controls.Add(pnlToolbar)
     End Sub
 
-    Private Function AddButton(ByVal name As String, ByVal text As String) As Button
+    Private Sub AddButton(ByVal name As String, ByVal text As String, ByVal action As Action)
         Dim button As New Button With {.Name = name, .Text = text, .Width = 52}
+        AddHandler button.Click, Sub() action()
         pnlToolbar.Controls.Add(button)
-        Return button
-    End Function
+    End Sub
 
     ''' <summary>The derived designers size the form for their own controls; the toolbar goes below them.</summary>
     Protected Overrides Sub OnLoad(ByVal e As EventArgs)
@@ -241,46 +240,6 @@ Public Class frmDataEntry
             If opened Then Connection.Close()
         End Try
     End Function
-
-#End Region
-
-#Region "Toolbar"
-
-    Private Sub btnFirst_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnFirst.Click
-        MoveFirst()
-    End Sub
-
-    Private Sub btnPrevious_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnPrevious.Click
-        MovePrevious()
-    End Sub
-
-    Private Sub btnNext_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnNext.Click
-        MoveNext()
-    End Sub
-
-    Private Sub btnLast_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnLast.Click
-        MoveLast()
-    End Sub
-
-    Private Sub btnNew_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnNew.Click
-        StartNewRecord()
-    End Sub
-
-    Private Sub btnSave_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSave.Click
-        SaveData()
-    End Sub
-
-    Private Sub btnDelete_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnDelete.Click
-        DeleteData()
-    End Sub
-
-    Private Sub btnBrowse_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnBrowse.Click
-        RaiseEvent Browser()
-    End Sub
-
-    Private Sub btnClose_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnClose.Click
-        Close()
-    End Sub
 
 #End Region
 

@@ -12,7 +12,7 @@ Friend Module FormDriver
         Return frm
     End Function
 
-    ''' <summary>A control or component of the form, by its field name.</summary>
+    ''' <summary>A control or component of the form, by its field or control name.</summary>
     Public Function Part(Of T)(ByVal frm As Object, ByVal name As String) As T
         Dim type As Type = frm.GetType()
         Do
@@ -20,7 +20,8 @@ Friend Module FormDriver
             If field Is Nothing Then field = type.GetField(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public)
             If field IsNot Nothing Then Return CType(field.GetValue(frm), T)
             type = type.BaseType
-        Loop
+        Loop Until type Is Nothing
+        Return CType(CObj(CType(frm, Control).Controls.Find(name, True)(0)), T)
     End Function
 
     Public Sub Click(ByVal frm As Form, ByVal name As String)
