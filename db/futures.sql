@@ -761,9 +761,10 @@ BEGIN
   CALL GetFuturesOpenDeals_ManualList(Customer);
 END //
 
--- The opposite deals of an account in a contract that a deal can close: each open row, or the
--- whole deal (closureId 0) when it has no closure row yet; FIFO oldest first, LIFO newest first.
-CREATE PROCEDURE FuturesDealsToClose(account INT, future INT, orderType INT, broker VARCHAR(50), lifo INT, exceptDeal INT)
+-- The opposite deals of an account in a contract that a deal can close: each open row, FIFO
+-- oldest first, LIFO newest first. Deals are closed oldest first, so a deal with no closure row
+-- yet is a later one; manual closing (withNew) lists it too, whole (closureId 0).
+CREATE PROCEDURE FuturesDealsToClose(account INT, future INT, orderType INT, broker VARCHAR(50), lifo INT, exceptDeal INT, withNew INT)
 BEGIN
   SELECT t.OrderID, t.TradeDate, f.Ticker, t.Quantity, t.Price, t.ID, IFNULL(d.openContracts, 0) AS OpenContracts,
     IFNULL(d.id, 0) AS closureId, IFNULL(d.openDeal, 0) AS dealId
@@ -772,32 +773,32 @@ BEGIN
     LEFT JOIN prtFuturesDealsClosureDetails d ON d.openDeal = t.ID AND d.closeDeal = 0
   WHERE t.Account = account AND t.FutureID = future AND t.OrderType = orderType AND t.Status <> 4
     AND (broker IS NULL OR t.RefID = broker) AND (exceptDeal IS NULL OR t.ID <> exceptDeal)
-    AND (d.id IS NOT NULL OR NOT EXISTS (SELECT 1 FROM prtFuturesDealsClosureDetails x WHERE x.openDeal = t.ID OR x.closeDeal = t.ID))
+    AND (d.id IS NOT NULL OR (withNew = 1 AND NOT EXISTS (SELECT 1 FROM prtFuturesDealsClosureDetails x WHERE x.openDeal = t.ID OR x.closeDeal = t.ID)))
   ORDER BY CASE WHEN lifo = 1 THEN -TO_DAYS(t.TradeDate) ELSE TO_DAYS(t.TradeDate) END, CASE WHEN lifo = 1 THEN -t.ID ELSE t.ID END;
 END //
 CREATE PROCEDURE GetFuturesDealsToClose(future INT, account INT, orderType INT)
 BEGIN
-  CALL FuturesDealsToClose(account, future, orderType, NULL, 0, NULL);
+  CALL FuturesDealsToClose(account, future, orderType, NULL, 0, NULL, 0);
 END //
 CREATE PROCEDURE GetFuturesDealsToClose_LIFO(future INT, account INT, orderType INT)
 BEGIN
-  CALL FuturesDealsToClose(account, future, orderType, NULL, 1, NULL);
+  CALL FuturesDealsToClose(account, future, orderType, NULL, 1, NULL, 0);
 END //
 CREATE PROCEDURE GetFuturesDealsToClose_ByBroker(future INT, account INT, Broker VARCHAR(50), orderType INT)
 BEGIN
-  CALL FuturesDealsToClose(account, future, orderType, Broker, 0, NULL);
+  CALL FuturesDealsToClose(account, future, orderType, Broker, 0, NULL, 0);
 END //
 CREATE PROCEDURE GetFuturesDealsToClose_LIFO_ByBroker(future INT, account INT, Broker VARCHAR(50), orderType INT)
 BEGIN
-  CALL FuturesDealsToClose(account, future, orderType, Broker, 1, NULL);
+  CALL FuturesDealsToClose(account, future, orderType, Broker, 1, NULL, 0);
 END //
 CREATE PROCEDURE GetFuturesDealsToClose_Manual(account INT, orderType INT, future INT, id INT)
 BEGIN
-  CALL FuturesDealsToClose(account, future, orderType, NULL, 0, id);
+  CALL FuturesDealsToClose(account, future, orderType, NULL, 0, id, 1);
 END //
 CREATE PROCEDURE GetFuturesDealsToClose_Manual_ByBroker(account INT, orderType INT, future INT, id INT, Broker VARCHAR(50))
 BEGIN
-  CALL FuturesDealsToClose(account, future, orderType, Broker, 0, id);
+  CALL FuturesDealsToClose(account, future, orderType, Broker, 0, id, 1);
 END //
 
 CREATE PROCEDURE OpenFuturesPosition(closureId INT, openDeal INT, openContracts INT)

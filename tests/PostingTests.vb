@@ -57,6 +57,19 @@ Public Class PostingTests
     End Sub
 
     <Fact>
+    Public Sub ALifoCustomersSaleClosesTheNewestBuy()
+        Dim ids() As Integer = Setup("PLZ26", 7004, 2)
+        Dim older As Integer = Deal("L-1", ids, 0, 2, 10)
+        Dim newer As Integer = Deal("L-2", ids, 0, 2, 11)
+        Dim sell As Integer = Deal("L-3", ids, 1, 2, 12)
+        Dim frm As Form = Open("frmFutursPost")
+        Assert.Equal({"Done"}, Post(frm))
+        Assert.Equal(New Object() {newer, 2, sell, 2}, Rows("SELECT openDeal, openContracts, closeDeal, closeContracts FROM prtFuturesDealsClosureDetails WHERE closeDeal = @S", "@S", sell).Rows(0).ItemArray)
+        Assert.Equal(New Object() {2}, Column(Rows("SELECT openContracts FROM prtFuturesDealsClosureDetails WHERE openDeal = @O AND closeDeal = 0", "@O", older), "openContracts"))
+        frm.Close()
+    End Sub
+
+    <Fact>
     Public Sub APairChosenInManualClosingIsKeptByThePostingAndTheListIsExported()
         Dim ids() As Integer = Setup("SIZ26", 7002, 1)
         Dim first As Integer = Deal("M-1", ids, 0, 2, 20)
