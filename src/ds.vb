@@ -20,7 +20,7 @@ Public Class ds
     End Sub
 
     ''' <summary>Adds a table whose columns are given as "Name" (an Integer) or "Name:Type" (a System type).</summary>
-    Public Shared Sub AddTable(ByVal target As DataSet, ByVal name As String, ByVal ParamArray columns() As String)
+    Friend Shared Sub AddTable(ByVal target As DataSet, ByVal name As String, ByVal ParamArray columns() As String)
         Dim table As DataTable = target.Tables.Add(name)
         For Each column As String In columns
             Dim parts() As String = column.Split(":"c)
