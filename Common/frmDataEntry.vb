@@ -195,7 +195,9 @@ Public Class frmDataEntry
         Dim mode As UpdateMode = If(row.RowState = DataRowState.Added, UpdateMode.Insert, UpdateMode.Update)
         RaiseEvent BeforeSave(cancel, If(mode = UpdateMode.Insert, RecordState.Added, RecordState.Modified), mode)
         If cancel Then Return
-        Store(mode)
+        ' A new record is the last by id: reaching it through MoveLast lets a form that keeps its
+        ' own position step on from it.
+        If Store(mode) AndAlso mode = UpdateMode.Insert Then MoveLast()
     End Sub
 
     Private Sub DeleteData()
@@ -229,7 +231,7 @@ Public Class frmDataEntry
                 Find(previousId)
                 Return False
             End If
-            If mode <> UpdateMode.Delete Then Find(id)
+            If mode = UpdateMode.Update Then Find(id)
             Return True
         Catch ex As Exception
             If transaction IsNot Nothing AndAlso transaction.Connection IsNot Nothing Then transaction.Rollback()

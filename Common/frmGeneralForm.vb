@@ -17,7 +17,7 @@ Public Class frmGeneralForm
     ''' <summary>
     ''' The designers list a DataSet with "Table.Column" members in their combo boxes; Mono's combo
     ''' cannot find a value through such a path, so each one is pointed at its table. Mono's date
-    ''' picker takes only its own long-date text, so bound dates reach it in that form.
+    ''' picker takes only text in the form it shows itself, so bound dates reach it in that form.
     ''' </summary>
     Private Shared Sub AdaptForMono(ByVal children As Control.ControlCollection)
         For Each child As Control In children
@@ -30,11 +30,13 @@ Public Class frmGeneralForm
                 list.DisplayMember = display(1)
                 list.ValueMember = value
             End If
-            If TypeOf child Is DateTimePicker Then
+            Dim picker As DateTimePicker = TryCast(child, DateTimePicker)
+            If picker IsNot Nothing Then
+                Dim pattern As String = If(picker.Format = DateTimePickerFormat.Custom, picker.CustomFormat, If(picker.Format = DateTimePickerFormat.Short, "d", If(picker.Format = DateTimePickerFormat.Time, "T", "D")))
                 For Each binding As Binding In child.DataBindings
                     AddHandler binding.Format, Sub(sender As Object, args As ConvertEventArgs)
                                                    If TypeOf args.Value Is Date Then
-                                                       args.Value = CDate(args.Value).ToLongDateString()
+                                                       args.Value = CDate(args.Value).ToString(pattern)
                                                    ElseIf IsDBNull(args.Value) Then
                                                        args.Value = ""
                                                    End If

@@ -591,35 +591,46 @@ DELIMITER ;
 -- count; the _Virtual procedures also count deals not posted yet (Status below 2).
 DELIMITER //
 
--- The contracts of a deal still open on the date: its closure rows not closed by a deal of that
--- date or before, or its whole quantity when no closure row names it yet.
-CREATE FUNCTION FuturesOpenContracts(deal INT, asOf DATETIME) RETURNS INT READS SQL DATA
+-- Whether a closure row counts as closed on the date: both its deals count (posted, or any in a
+-- virtual evaluation) and both were traded by then.
+CREATE FUNCTION FuturesClosureCounts(closure INT, asOf DATETIME, isVirtual INT) RETURNS INT READS SQL DATA
+BEGIN
+  RETURN EXISTS (SELECT 1 FROM prtFuturesDealsClosureDetails d
+    INNER JOIN prtFuturesPortfolioTransactions o ON d.openDeal = o.ID
+    INNER JOIN prtFuturesPortfolioTransactions c ON d.closeDeal = c.ID
+    WHERE d.id = closure AND GREATEST(o.TradeDate, c.TradeDate) <= asOf
+      AND (o.Status = 2 OR (isVirtual = 1 AND o.Status < 2)) AND (c.Status = 2 OR (isVirtual = 1 AND c.Status < 2)));
+END //
+
+-- The contracts of a deal still open on the date: those of its closure rows, on either side, that
+-- do not count as closed then, or its whole quantity when no closure row names it yet.
+CREATE FUNCTION FuturesOpenContracts(deal INT, asOf DATETIME, isVirtual INT) RETURNS INT READS SQL DATA
 BEGIN
   IF NOT EXISTS (SELECT 1 FROM prtFuturesDealsClosureDetails d WHERE d.openDeal = deal OR d.closeDeal = deal) THEN
     RETURN (SELECT t.Quantity FROM prtFuturesPortfolioTransactions t WHERE t.ID = deal);
   END IF;
-  RETURN (SELECT IFNULL(SUM(d.openContracts), 0) FROM prtFuturesDealsClosureDetails d
-    LEFT JOIN prtFuturesPortfolioTransactions c ON d.closeDeal = c.ID
-    WHERE d.openDeal = deal AND (d.closeDeal = 0 OR c.TradeDate > asOf));
+  RETURN (SELECT IFNULL(SUM(CASE WHEN d.openDeal = deal THEN d.openContracts ELSE d.closeContracts END), 0)
+    FROM prtFuturesDealsClosureDetails d
+    WHERE (d.openDeal = deal OR d.closeDeal = deal) AND NOT FuturesClosureCounts(d.id, asOf, isVirtual));
 END //
 
 -- Cost of the open contracts (buys positive, sells negative) per unit of the contract.
 CREATE PROCEDURE FuturesCost(account INT, future INT, asOf DATETIME, isVirtual INT, broker INT)
 BEGIN
-  SELECT IFNULL(SUM(CASE WHEN t.OrderType = 0 THEN 1 ELSE -1 END * FuturesOpenContracts(t.ID, asOf) * t.Price), 0) AS TotalCost
+  SELECT IFNULL(SUM(CASE WHEN t.OrderType = 0 THEN 1 ELSE -1 END * FuturesOpenContracts(t.ID, asOf, isVirtual) * t.Price), 0) AS TotalCost
   FROM prtFuturesPortfolioTransactions t
   WHERE t.Account = account AND t.FutureID = future AND t.Date <= asOf
     AND (t.Status = 2 OR (isVirtual = 1 AND t.Status < 2)) AND (broker IS NULL OR t.Broker = broker);
 END //
 
--- Profit or loss of the closed contracts per unit of the contract: closed by a deal of the date or before.
-CREATE PROCEDURE FuturesRealizedPL(account INT, future INT, asOf DATETIME, broker INT)
+-- Profit or loss of the closed contracts per unit of the contract: the closures that count on the date.
+CREATE PROCEDURE FuturesRealizedPL(account INT, future INT, asOf DATETIME, isVirtual INT, broker INT)
 BEGIN
   SELECT IFNULL(SUM(d.closeContracts * CASE WHEN o.OrderType = 0 THEN c.Price - o.Price ELSE o.Price - c.Price END), 0) AS PL
   FROM prtFuturesDealsClosureDetails d
     INNER JOIN prtFuturesPortfolioTransactions o ON d.openDeal = o.ID
     INNER JOIN prtFuturesPortfolioTransactions c ON d.closeDeal = c.ID
-  WHERE o.Account = account AND o.FutureID = future AND c.TradeDate <= asOf AND (broker IS NULL OR o.Broker = broker);
+  WHERE o.Account = account AND o.FutureID = future AND FuturesClosureCounts(d.id, asOf, isVirtual) AND (broker IS NULL OR o.Broker = broker);
 END //
 
 CREATE PROCEDURE FuturesPositionEvaluation(account INT, future INT, asOf DATETIME, isVirtual INT, broker INT)
@@ -629,11 +640,11 @@ BEGIN
     (SELECT cp.Price FROM prtFuturesClosingPrices cp WHERE cp.Future = future AND cp.Date <= asOf ORDER BY cp.Date DESC LIMIT 1) AS Price,
     (SELECT MAX(cp.Date) FROM prtFuturesClosingPrices cp WHERE cp.Future = future AND cp.Date <= asOf) AS Date,
     SUM(t.Commission) AS Commission, SUM(t.BrokerCommission) AS BrokerCommission,
-    SUM(CASE WHEN t.OrderType = 0 THEN 1 ELSE -1 END * FuturesOpenContracts(t.ID, asOf) * t.Price) * p.ContractSize AS Cost,
+    SUM(CASE WHEN t.OrderType = 0 THEN 1 ELSE -1 END * FuturesOpenContracts(t.ID, asOf, isVirtual) * t.Price) * p.ContractSize AS Cost,
     (SELECT IFNULL(SUM(d.closeContracts * CASE WHEN o.OrderType = 0 THEN c.Price - o.Price ELSE o.Price - c.Price END), 0)
      FROM prtFuturesDealsClosureDetails d INNER JOIN prtFuturesPortfolioTransactions o ON d.openDeal = o.ID
        INNER JOIN prtFuturesPortfolioTransactions c ON d.closeDeal = c.ID
-     WHERE o.Account = account AND o.FutureID = future AND c.TradeDate <= asOf AND (broker IS NULL OR o.Broker = broker)) * p.ContractSize AS RealizedPL,
+     WHERE o.Account = account AND o.FutureID = future AND FuturesClosureCounts(d.id, asOf, isVirtual) AND (broker IS NULL OR o.Broker = broker)) * p.ContractSize AS RealizedPL,
     p.DefaultMargin,
     IFNULL((SELECT cd.Margin FROM cmnFuturesCustomerDetails cd WHERE cd.CustomerCommissionID = account AND cd.FutureID = p.ID LIMIT 1), p.DefaultMargin) AS Margin
   FROM prtFuturesPortfolioTransactions t
@@ -671,11 +682,11 @@ BEGIN
 END //
 CREATE PROCEDURE rptFutureRealizedPL(future INT, account INT, date DATETIME)
 BEGIN
-  CALL FuturesRealizedPL(account, future, date, NULL);
+  CALL FuturesRealizedPL(account, future, date, 0, NULL);
 END //
 CREATE PROCEDURE rptFutureRealizedPL_Virtual(future INT, account INT, date DATETIME)
 BEGIN
-  CALL FuturesRealizedPL(account, future, date, NULL);
+  CALL FuturesRealizedPL(account, future, date, 1, NULL);
 END //
 
 -- The open and close legs of a customer's deals in a contract traded between the dates.
@@ -828,13 +839,13 @@ END //
 -- Posted deals with contracts open on the date, with their margin per contract.
 CREATE PROCEDURE GetFuturesOpenDealsForEvaluation(Date DATETIME)
 BEGIN
-  SELECT t.ID AS dealId, t.Account, t.FutureID, t.OrderType, FuturesOpenContracts(t.ID, Date) AS OpenContracts, t.Price,
+  SELECT t.ID AS dealId, t.Account, t.FutureID, t.OrderType, FuturesOpenContracts(t.ID, Date, 0) AS OpenContracts, t.Price,
     (SELECT cd.Margin FROM cmnFuturesCustomerDetails cd WHERE cd.CustomerCommissionID = t.Account AND cd.FutureID = f.FutureID LIMIT 1) AS margin,
     p.DefaultMargin AS defaultMargin, p.ContractSize
   FROM prtFuturesPortfolioTransactions t
     INNER JOIN cmnFutures f ON t.FutureID = f.ID
     INNER JOIN cmnFuturesProducts p ON f.FutureID = p.ID
-  WHERE t.Status = 2 AND t.Date <= Date AND FuturesOpenContracts(t.ID, Date) > 0;
+  WHERE t.Status = 2 AND t.Date <= Date AND FuturesOpenContracts(t.ID, Date, 0) > 0;
 END //
 
 DELIMITER ;

@@ -33,7 +33,7 @@ Public Module Program
 
     ''' <summary>
     ''' Creates FuturesLibrary.NAME and hands it the user (on the forms' database) where the form
-    ''' has CurrentUser.
+    ''' has CurrentUser, and the system's current date where it has CurrentDate.
     ''' </summary>
     Public Function OpenForm(ByVal name As String) As Form
         LoadSettings()
@@ -45,6 +45,8 @@ Public Module Program
         Dim frm As Form = CType(Activator.CreateInstance(formType), Form)
         Dim userProperty As Reflection.PropertyInfo = formType.GetProperty("CurrentUser")
         If userProperty IsNot Nothing Then userProperty.SetValue(frm, user, Nothing)
+        Dim dateProperty As Reflection.PropertyInfo = formType.GetProperty("CurrentDate")
+        If dateProperty IsNot Nothing Then dateProperty.SetValue(frm, Common.clsCommon.SystemSettings.CurrentDate, Nothing)
         Return frm
     End Function
 

@@ -1960,7 +1960,7 @@ Partial Public Class clsFuturesPortfolioEvaluation
         lines.Columns.Add("Margin", GetType(Double))
         Dim objInternational As New Common.clsInternationalMarkets
         objInternational.Connection = m_Connection
-        cmd.CommandText = "SELECT t.Account, t.FutureID, t.OrderType, t.Price, d.AccountType, IFNULL(p.ContractSize, 0) AS ContractSize, FuturesOpenContracts(t.ID, @Date) AS OpenContracts, " &
+        cmd.CommandText = "SELECT t.Account, t.FutureID, t.OrderType, t.Price, d.AccountType, IFNULL(p.ContractSize, 0) AS ContractSize, FuturesOpenContracts(t.ID, @Date, 1) AS OpenContracts, " &
             "IFNULL((SELECT cd.Margin FROM cmnFuturesCustomerDetails cd WHERE cd.CustomerCommissionID = t.Account AND cd.FutureID = p.ID LIMIT 1), IFNULL(p.DefaultMargin, 0)) AS ContractMargin, " &
             "(SELECT cp.Price FROM prtFuturesClosingPrices cp WHERE cp.Future = t.FutureID AND cp.[Date] <= @Date ORDER BY cp.[Date] DESC LIMIT 1) AS ClosingPrice, " &
             "(SELECT IFNULL(SUM(r.closeContracts), 0) FROM prtFuturesDealsClosureDetails r INNER JOIN prtFuturesPortfolioTransactions c ON r.closeDeal = c.ID WHERE r.openDeal = t.ID AND c.Status = 0) AS ClosedContracts, " &

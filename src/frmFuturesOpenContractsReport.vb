@@ -261,11 +261,11 @@ Public Class frmFuturesOpenContractsReport
             frmBrowse.BrowserItems = Browse
             dRowResult = frmBrowse.Browse
             If Not dRowResult Is Nothing Then
-                ' The indexes follow the browse query's column order: 0 is brkCustomers.ID, 1 and
-                ' 2 fill the box and the label.
+                ' The indexes follow the browse query's column order: 0 is brkCustomers.ID, 2 (the
+                ' account number) and 3 (the name) fill the box and the label.
                 CustId = dRowResult(0)
-                txtPortfolio.Text = dRowResult(1)
-                lblPrfName.Text = dRowResult(2)
+                txtPortfolio.Text = dRowResult(2)
+                lblPrfName.Text = dRowResult(3)
             End If
         End If
     End Sub

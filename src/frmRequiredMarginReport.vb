@@ -108,14 +108,14 @@ Public Class frmRequiredMarginReport
                             MarginDetails = dsReports.rptRequiredMarginDetails.NewRow
                             MarginDetails("Portfolio") = drPortfolio.Item("AccountNumber")
                             MarginDetails("portfolioName") = drPortfolio.Item("CustomerNameAr")
-                            ' Required margin is quantity times per-contract margin, e.g. 3 ×
-                            ' 1,500 = 4,500.
-                            MarginDetails("Margin") = dr2("quantity") * dr2("Margin")
+                            ' Required margin is the position's size times per-contract margin,
+                            ' e.g. 3 × 1,500 = 4,500, short or long.
+                            MarginDetails("Margin") = Math.Abs(dr2("quantity")) * dr2("Margin")
                             MarginDetails("Ticker") = dr2("Ticker")
                             dsReports.rptRequiredMarginDetails.Rows.Add(MarginDetails)
 
                         Else
-                            TotalMargin = TotalMargin + dr2("quantity") * dr2("Margin")
+                            TotalMargin = TotalMargin + Math.Abs(dr2("quantity")) * dr2("Margin")
                         End If
                     End If
                 Next

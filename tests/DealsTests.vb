@@ -35,7 +35,7 @@ Public Class DealsTests
     End Sub
 
     <Fact>
-    Public Sub DealIsSavedWithItsCommissionsSteppedToAndDeleted()
+    Public Sub DealIsSavedWithItsCommissionsSteppedBackToSavedUnchangedAndDeleted()
         Dim ids() As Integer = Setup("ESZ26", 700, 9001)
         Dim frm As Form = Open("frmFutureTransactions")
         EnterDeal(frm, "T-1", "ESZ26", 700, 9001)
@@ -49,11 +49,17 @@ Public Class DealsTests
             "FROM prtFuturesPortfolioTransactions WHERE OrderID = 'T-1'").Rows(0)
         Assert.Equal(New Object() {ids(0), ids(1), ids(2), 10, 4500.0, 45000.0, 44990.0, 25.0, 30.0, 0, 0, Today},
             deal.ItemArray.Skip(1).Select(Function(v) If(TypeOf v Is Date, CDate(v).Date, v)).ToArray())
-        Click(frm, "btnNew")
-        Click(frm, "btnLast")
+        EnterDeal(frm, "T-2", "ESZ26", 700, 9001)
+        Part(Of ComboBox)(frm, "CombType").SelectedValue = 1
+        Assert.Empty(Answering(Sub() Click(frm, "btnSaveButton"), {}))
+        Click(frm, "btnPrevious")
+        Assert.Equal("T-1", Part(Of TextBox)(frm, "txtOrderID").Text)
+        Assert.Equal(0, Part(Of ComboBox)(frm, "CombType").SelectedValue)
         Assert.Equal("ESZ26", Part(Of TextBox)(frm, "txtTicker").Text)
         Assert.Equal("9001", Part(Of TextBox)(frm, "txtCustomer").Text)
         Assert.Equal("700", Part(Of TextBox)(frm, "txtBroker").Text)
+        Assert.Empty(Answering(Sub() Click(frm, "btnSaveButton"), {}))
+        Assert.Equal(New Object() {"T-1", 0, 10}, Rows("SELECT OrderID, OrderType, Quantity FROM prtFuturesPortfolioTransactions WHERE ID = @ID", "@ID", deal("ID")).Rows(0).ItemArray)
         Click(frm, "btnDelete")
         Assert.Empty(Rows("SELECT ID FROM prtFuturesPortfolioTransactions WHERE ID = @ID", "@ID", deal("ID")).Rows)
         frm.Close()

@@ -2,7 +2,8 @@
 ''' The evaluation reports over the deals of ReportData, as of 2025-03-06 unless said:
 ''' 5001 holds 6 CLH25 bought at 70 (cost 6 × 70 × 1000 = 420,000) and closed 4 at 72
 ''' (realized 4 × 2 × 1000 = 8,000), closing price 72; 5002 holds 5 CLM25 at 71 (355,000),
-''' and 3 (5 × 71 − 2 × 73 = 209 → 209,000) counting the unposted sale; margin 3,000 a contract.
+''' and 3 (213,000, realized 2 × 2 × 1000 = 4,000) counting the unposted sale that closed 2 of them,
+''' which counts only from 03-06, when both were traded; margin 3,000 a contract.
 ''' </summary>
 Public Class EvaluationReportsTests
 
@@ -24,9 +25,9 @@ Public Class EvaluationReportsTests
         Dim holders As DataTable = Reported(frm, "rptFuturesPortfolioEvaluation")
         Assert.Equal(New Object() {5001}, Column(holders, "AccountNumber"))
         Assert.Equal(New Object() {6, 420000.0, 8000.0, 72.0}, Figures(holders.Rows(0)))
-        Part(Of DateTimePicker)(frm, "dtUpToDate").Value = New Date(2025, 3, 4)
+        Enter(frm, "txtTicker", "CLM25")
         Assert.Empty(RunReport(frm))
-        Assert.Equal(New Object() {10, 700000.0, 0.0, 1.0}, Figures(Reported(frm, "rptFuturesPortfolioEvaluation").Rows(0)))
+        Assert.Equal(New Object() {5, 355000.0, 0.0, 74.0}, Figures(Reported(frm, "rptFuturesPortfolioEvaluation").Rows(0)))
         frm.Close()
     End Sub
 
@@ -46,7 +47,10 @@ Public Class EvaluationReportsTests
         Assert.Equal("-1500", Formula(frm, "Balance"))
         Part(Of CheckBox)(frm, "chkVirtual").Checked = True
         Assert.Empty(RunReport(frm))
-        Assert.Equal(New Object() {3, 209000.0, 0.0, 74.0}, Figures(Reported(frm, "rptFuturesPortfolioEvaluation").Rows(0)))
+        Assert.Equal(New Object() {3, 213000.0, 4000.0, 74.0}, Figures(Reported(frm, "rptFuturesPortfolioEvaluation").Rows(0)))
+        Part(Of DateTimePicker)(frm, "dtUpToDate").Value = New Date(2025, 3, 5)
+        Assert.Empty(RunReport(frm))
+        Assert.Equal(New Object() {5, 355000.0, 0.0, 1.0}, Figures(Reported(frm, "rptFuturesPortfolioEvaluation").Rows(0)))
         frm.Close()
     End Sub
 
@@ -85,8 +89,13 @@ Public Class EvaluationReportsTests
     End Sub
 
     <Fact>
-    Public Sub RequiredMarginTotalsEachPortfolioAndDetailsEachContract()
+    Public Sub RequiredMarginTotalsEachPortfolioAndDetailsEachContractShortOrLong()
         Dim ids() As Integer = ReportData.Deals.Value
+        ' 5003 is short 4 CLU25 of the same product.
+        Dim u25 As Integer = Insert("INSERT INTO cmnFutures (Ticker, FutureID, Month, Year, DeliveryDate) SELECT 'CLU25', FutureID, 9, 2025, '2025-09-20' FROM cmnFutures WHERE Ticker = 'CLM25'")
+        Dim customer As Integer = Insert("INSERT INTO cmnInternationalMarketCustomers (Customer) VALUES (@C)", "@C", Insert("INSERT INTO brkCustomers (AccountNumber, CustomerNameAr) VALUES (5003, 'ليلى')"))
+        Insert("INSERT INTO prtFuturesPortfolioTransactions (OrderID, Date, TradeDate, FutureID, OrderType, Quantity, Price, Account, Status) VALUES ('R-5', '2025-03-05', '2025-03-05', @F, 1, 4, 70, @A, 2)",
+            "@F", u25, "@A", Insert("INSERT INTO cmnInternationalMarketCustomersDetails (Customer, AccountType) VALUES (@C, 1)", "@C", customer))
         Dim frm As Form = Open("frmRequiredMarginReport")
         Part(Of ComboBox)(frm, "cmbPortfolioType").SelectedValue = 1
         Part(Of DateTimePicker)(frm, "dtUpToDate").Value = AsOf
@@ -94,11 +103,12 @@ Public Class EvaluationReportsTests
         Dim margins As DataTable = Reported(frm, "rptRequiredMargin")
         Assert.Equal(18000.0, margins.Select("Portfolio = '5001'")(0)("Margin"))
         Assert.Equal(15000.0, margins.Select("Portfolio = '5002'")(0)("Margin"))
+        Assert.Equal(12000.0, margins.Select("Portfolio = '5003'")(0)("Margin"))
         Part(Of CheckBox)(frm, "chkDetails").Checked = True
         Assert.Empty(RunReport(frm))
         Dim details As DataTable = Reported(frm, "rptRequiredMarginDetails")
-        Assert.Equal(New Object() {"CLH25", "CLM25"}, Column(details, "Ticker"))
-        Assert.Equal(New Object() {18000.0, 15000.0}, Column(details, "Margin"))
+        Assert.Equal(New Object() {"CLH25", "CLM25", "CLU25"}, Column(details, "Ticker"))
+        Assert.Equal(New Object() {18000.0, 15000.0, 12000.0}, Column(details, "Margin"))
         frm.Close()
     End Sub
 

@@ -24,7 +24,9 @@ Friend Module FormDriver
         Return CType(CObj(CType(frm, Control).Controls.Find(name, True)(0)), T)
     End Function
 
+    ''' <summary>Clicks the button; like the mouse, the click takes the focus to it first.</summary>
     Public Sub Click(ByVal frm As Form, ByVal name As String)
+        Part(Of Button)(frm, name).Focus()
         Part(Of Button)(frm, name).PerformClick()
         Application.DoEvents()
     End Sub

@@ -24,7 +24,7 @@ Public Class ListingReportsTests
     End Sub
 
     <Fact>
-    Public Sub OpenContractsReportListsTheOpenPartsOfPostedDeals()
+    Public Sub OpenContractsReportListsTheOpenPartsOfPostedDealsForABrokerOrAPickedCustomer()
         Dim ids() As Integer = ReportData.Deals.Value
         Dim frm As Form = Open("frmFuturesOpenContractsReport")
         Part(Of DateTimePicker)(frm, "dtUpToDate").Value = New Date(2025, 3, 6)
@@ -40,7 +40,17 @@ Public Class ListingReportsTests
         Assert.Equal(New Object() {72.0}, Column(openRows, "LastPrice"))
         Part(Of CheckBox)(frm, "chkInternalBroker").Checked = False
         Part(Of CheckBox)(frm, "chkCustomer").Checked = True
-        Enter(frm, "txtPortfolio", "5002")
+        Dim box As TextBox = Part(Of TextBox)(frm, "txtPortfolio")
+        box.Focus()
+        Answering(Sub() GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(box, {New KeyEventArgs(Keys.Control Or Keys.F)}), {},
+            New Dictionary(Of System.Type, Action(Of Form)) From {{GetType(Common.frmBrowser),
+            Sub(browser)
+                Dim grid As DataGridView = Part(Of DataGridView)(browser, "grdRows")
+                grid.CurrentCell = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells(1).Value.Equals("TR5002")).Cells(1)
+                Click(browser, "btnOK")
+            End Sub}})
+        Assert.Equal({"5002", "سارة"}, {box.Text, Part(Of Label)(frm, "lblPrfName").Text})
+        Assert.Empty(Answering(Sub() frm.SelectNextControl(box, True, True, True, True), {}))
         Assert.Empty(RunReport(frm))
         Assert.Equal(New Object() {ids(2)}, Column(Reported(frm, "rptFuturesOpenPosition"), "openDeal"))
         frm.Close()

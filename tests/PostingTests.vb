@@ -1,5 +1,5 @@
 ''' <summary>
-''' The day's closing and posting from frmFutursPost, with frmManualClosing on the way. Each test
+''' The day's closing and posting from frmFutursPost, and manual closing before it. Each test
 ''' enters deals of today in its own contract (100 a contract, margin 1000 a contract) for its
 ''' own customer, whose futures, margin and pip accounts are 1, 2 and 3 of its ledger.
 ''' </summary>
@@ -70,37 +70,35 @@ Public Class PostingTests
     End Sub
 
     <Fact>
-    Public Sub APairChosenInManualClosingIsKeptByThePostingAndTheListIsExported()
+    Public Sub APairClosedInManualClosingFromTheStartIsExportedAndKeptByThePosting()
         Dim ids() As Integer = Setup("SIZ26", 7002, 1)
         Dim first As Integer = Deal("M-1", ids, 0, 2, 20)
         Dim second As Integer = Deal("M-2", ids, 0, 2, 21)
         Dim sell As Integer = Deal("M-3", ids, 1, 2, 22)
         Dim export As String = IO.Path.Combine(IO.Path.GetTempPath(), "futures-open-deals.csv")
-        Dim exported() As String = Nothing
         IO.File.Delete(export)
-        Dim frm As Form = Open("frmFutursPost")
-        Assert.Equal({"Done"}, Post(frm,
-            Sub(dialog)
-                Part(Of CheckBox)(dialog, "chkCustomer").Checked = True
-                Enter(dialog, "txtCustomer", "7002")
-                Click(dialog, "btnFill")
-                Dim opens As ListView = Part(Of ListView)(dialog, "lstH")
-                opens.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "M-3").Checked = True
-                Part(Of ListView)(dialog, "lstD").Items.Cast(Of ListViewItem).First(Function(i) i.Text = "M-2").Checked = True
-                Click(dialog, "btnSave")
-                Dim listed As Integer = Part(Of ListView)(dialog, "lstH").Items.Count
-                Answering(Sub() Click(dialog, "btnExport"), {}, New Dictionary(Of System.Type, Action(Of Form)) From {{GetType(Form).Assembly.GetType("System.Windows.Forms.CommonDialog+DialogForm"),
-                    Sub(save)
-                        Dim fields As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
-                        Dim owner As Object = save.GetType().GetField("owner", fields).GetValue(save)
-                        CType(GetType(FileDialog).GetField("fileNameComboBox", fields).GetValue(owner), ComboBox).Text = export
-                        CType(GetType(FileDialog).GetField("openSaveButton", fields).GetValue(owner), Button).PerformClick()
-                    End Sub}})
-                exported = IO.File.ReadAllLines(export)
-                Assert.Equal(listed + 1, exported.Length)
-                dialog.DialogResult = DialogResult.Cancel
-            End Sub))
+        Dim closing As Form = Open("frmManualClosing")
+        Part(Of CheckBox)(closing, "chkCustomer").Checked = True
+        Enter(closing, "txtCustomer", "7002")
+        Click(closing, "btnFill")
+        Part(Of ListView)(closing, "lstH").Items.Cast(Of ListViewItem).First(Function(i) i.Text = "M-3").Checked = True
+        Part(Of ListView)(closing, "lstD").Items.Cast(Of ListViewItem).First(Function(i) i.Text = "M-2").Checked = True
+        Assert.Empty(Answering(Sub() Click(closing, "btnSave"), {}))
+        Dim listed As Integer = Part(Of ListView)(closing, "lstH").Items.Count
+        Answering(Sub() Click(closing, "btnExport"), {}, New Dictionary(Of System.Type, Action(Of Form)) From {{GetType(Form).Assembly.GetType("System.Windows.Forms.CommonDialog+DialogForm"),
+            Sub(save)
+                Dim fields As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+                Dim owner As Object = save.GetType().GetField("owner", fields).GetValue(save)
+                CType(GetType(FileDialog).GetField("fileNameComboBox", fields).GetValue(owner), ComboBox).Text = export
+                CType(GetType(FileDialog).GetField("openSaveButton", fields).GetValue(owner), Button).PerformClick()
+            End Sub}})
+        Dim exported() As String = IO.File.ReadAllLines(export)
+        Assert.Equal(listed + 1, exported.Length)
         Assert.Contains(exported, Function(line) line.StartsWith("""M-1"","))
+        closing.Close()
+        ' The posting finds the day's closure and keeps it when asked.
+        Dim frm As Form = Open("frmFutursPost")
+        Assert.Equal({"يوجد حركات مقفلة مسبقأ هل تريد الغائها؟", "Done"}, Post(frm, Nothing, {DialogResult.No}))
         Assert.Equal(2, Rows("SELECT closeContracts FROM prtFuturesDealsClosureDetails WHERE (openDeal = @M3 AND closeDeal = @M2) OR (openDeal = @M2 AND closeDeal = @M3)", "@M2", second, "@M3", sell).Rows(0)(0))
         Assert.Equal(New Object() {2}, Column(Rows("SELECT openContracts FROM prtFuturesDealsClosureDetails WHERE openDeal = @M1 AND closeDeal = 0", "@M1", first), "openContracts"))
         frm.Close()

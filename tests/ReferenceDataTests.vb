@@ -89,11 +89,13 @@ Public Class ReferenceDataTests
         Dim months As New List(Of Object)
         OpenFromLastProduct("btnMonth", GetType(FuturesLibrary.frmFutureMonths),
             Sub(dialog)
-                For Each month As Integer In {3, 6}
+                For Each month As Integer In {3, 6, 12}
                     Click(dialog, "btnNew")
                     Part(Of ComboBox)(dialog, "cmbMonth").SelectedValue = month
                     Click(dialog, "btnSave")
                 Next
+                Click(dialog, "btnPrevious")
+                months.Add(Part(Of ComboBox)(dialog, "cmbMonth").SelectedValue)
                 Click(dialog, "btnFirst")
                 months.Add(Part(Of ComboBox)(dialog, "cmbMonth").SelectedValue)
                 Click(dialog, "btnPrevious")
@@ -102,16 +104,17 @@ Public Class ReferenceDataTests
                 Click(dialog, "btnDelete")
                 Click(dialog, "btnClose")
             End Sub)
-        Assert.Equal(New Object() {3, 3}, months.ToArray())
+        Assert.Equal(New Object() {6, 3, 3}, months.ToArray())
         Dim saved As DataTable = Rows("SELECT Month FROM cmnFuturesMonths WHERE FutureProductID = @P", "@P", product)
-        Assert.Equal(New Object() {3}, saved.Rows.Cast(Of DataRow).Select(Function(r) r(0)).ToArray())
+        Assert.Equal(New Object() {3, 6}, saved.Rows.Cast(Of DataRow).Select(Function(r) r(0)).ToArray())
     End Sub
 
     <Fact>
-    Public Sub ContractIsSavedAndANegativeYearIsRefused()
+    Public Sub ContractIsSavedShownAgainAndANegativeYearIsRefused()
         Dim product As Integer = NewProduct("SI")
-        Insert("INSERT INTO cmnFuturesMonths (FutureProductID, Month) VALUES (@P, 9)", "@P", product)
+        Rows("INSERT INTO cmnFuturesMonths (FutureProductID, Month) VALUES (@P, 9), (@P, 12); SELECT 1", "@P", product)
         Dim yearError As String = Nothing
+        Dim shown As New List(Of String)
         OpenFromLastProduct("btnFutures", GetType(FuturesLibrary.frmFutures),
             Sub(dialog)
                 Click(dialog, "btnNew")
@@ -123,9 +126,20 @@ Public Class ReferenceDataTests
                 Type(dialog, "txtYear", "2027")
                 Part(Of DateTimePicker)(dialog, "dtExpiry").Value = New Date(2027, 9, 20)
                 Click(dialog, "btnSave")
+                Click(dialog, "btnNew")
+                Type(dialog, "txtTicker", "SIZ27")
+                Part(Of ComboBox)(dialog, "cmbMonth").SelectedValue = 12
+                Type(dialog, "txtYear", "2027")
+                Click(dialog, "btnSave")
+                Click(dialog, "btnNext")
+                shown.Add(Part(Of TextBox)(dialog, "txtTicker").Text)
+                Click(dialog, "btnFirst")
+                shown.AddRange({Part(Of TextBox)(dialog, "txtTicker").Text, Part(Of TextBox)(dialog, "txtYear").Text, Part(Of DateTimePicker)(dialog, "dtExpiry").Value.ToString("yyyy-MM-dd")})
+                shown.AddRange(Answering(Sub() Click(dialog, "btnSave"), {}))
                 Click(dialog, "btnClose")
             End Sub)
         Assert.Equal("السنة خاطئة", yearError)
+        Assert.Equal({"SIZ27", "SIU27", "2027", "2027-09-20"}, shown)
         Dim contract As DataRow = Rows("SELECT FutureID, Month, Year, DeliveryDate FROM cmnFutures WHERE Ticker = 'SIU27'").Rows(0)
         Assert.Equal(New Object() {product, 9, 2027, New Date(2027, 9, 20)}, contract.ItemArray)
     End Sub

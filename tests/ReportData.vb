@@ -4,7 +4,8 @@
 ''' and the closures posting made of them.
 ''' D1 5001 buys 10 CLH25 at 70 (03-03), D2 5001 sells 4 CLH25 at 72 (03-05, broker 71.9),
 ''' D3 5002 buys 5 CLM25 at 71 (03-04), D4 5002 sells 2 CLM25 at 73 (03-06, not posted, broker 72.5).
-''' D2 closed 4 of D1; 6 of D1 and all of D3 are open.
+''' D2 closed 4 of D1; a virtual posting closed 2 of D3 with D4, recorded as D4's open contracts
+''' closed by D3, as manual closing may record them. 6 of D1 and 3 of D3 are open.
 ''' </summary>
 Friend Module ReportData
 
@@ -35,8 +36,10 @@ Friend Module ReportData
         Dim d3 As Integer = deal("R-3", accounts(1), m25, 0, 5, 71, 71, "2025-03-04", 2)
         Dim d4 As Integer = deal("R-4", accounts(1), m25, 1, 2, 73, 72.5, "2025-03-06", 0)
         Dim closure As Integer = Insert("INSERT INTO prtFuturesDealsClosure (date, status) VALUES ('2025-03-05', 2)")
+        Dim virtualClosure As Integer = Insert("INSERT INTO prtFuturesDealsClosure (date, status) VALUES ('2025-03-06', 0)")
         Rows("INSERT INTO prtFuturesDealsClosureDetails (closureId, openDeal, openContracts, closeDeal, closeContracts) VALUES " &
-             "(@C, @D1, 4, @D2, 4), (@C, @D1, 6, 0, 0), (@C, @D3, 5, 0, 0); SELECT 1", "@C", closure, "@D1", d1, "@D2", d2, "@D3", d3)
+             "(@C, @D1, 4, @D2, 4), (@C, @D1, 6, 0, 0), (@V, @D4, 2, @D3, 2), (@V, @D3, 3, 0, 0); SELECT 1",
+             "@C", closure, "@V", virtualClosure, "@D1", d1, "@D2", d2, "@D3", d3, "@D4", d4)
         Rows("INSERT INTO prtFuturesClosingPrices (Future, Date, Price) VALUES (@H, '2025-03-05', 71.5), (@H, '2025-03-06', 72), (@M, '2025-03-06', 74); SELECT 1", "@H", h25, "@M", m25)
         Return New Integer() {d1, d2, d3, d4}
     End Function

@@ -4,7 +4,6 @@
 ''' trade number TR6001 and I-2 sells 6 at 455.5 for TR6002, through broker 901.
 ''' </summary>
 Public Class TransactionImportTests
-
     Private Shared Function DataFile(ByVal name As String) As String
         Return IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", name)
     End Function
@@ -84,7 +83,7 @@ Public Class TransactionImportTests
     End Sub
 
     <Fact>
-    Public Sub ClosingPricesAreImportedAndAChangeBeyondTheAllowedPercentIsShown()
+    Public Sub ClosingPricesAreImportedAnUnknownTickerDroppedAndAChangeBeyondTheAllowedPercentShown()
         Setup()
         Dim future As Integer = CInt(Rows("SELECT ID FROM cmnFutures WHERE Ticker = 'ZCH26'").Rows(0)(0))
         Insert("INSERT INTO prtFuturesClosingPrices (Future, Date, Price) VALUES (@F, '2026-01-14', 420)", "@F", future)

@@ -53,7 +53,7 @@ Namespace Global.System.Data.OleDb
             m_Connection = connection
         End Sub
 
-        ''' <summary>Adds the sheet's rows; a column takes the type of its values when they all share one, else text.</summary>
+        ''' <summary>Adds the sheet's rows, unchanged as a filled row is; a column takes the type of its values when they all share one, else text.</summary>
         Public Function Fill(ByVal table As DataTable) As Integer
             Using reader As ExcelDataReader.IExcelDataReader = m_Connection.OpenReader()
                 While reader.Name <> m_Sheet AndAlso reader.NextResult()
@@ -77,7 +77,7 @@ Namespace Global.System.Data.OleDb
                     table.Columns.Add(names(i), If(types.Count = 1, types(0), GetType(String)))
                 Next
                 For Each row As Object() In values
-                    table.Rows.Add(row)
+                    table.Rows.Add(row).AcceptChanges()
                 Next
                 Return values.Count
             End Using
