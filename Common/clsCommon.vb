@@ -9,9 +9,9 @@ Public Class clsCommon
             "@System", systemId, "@Market", marketId, "@Category", CInt(settingsCategory))
     End Function
 
-    ''' <summary>Whether a key may go into a number box: digits, editing keys and, when allowed, one decimal point.</summary>
+    ''' <summary>Whether a key may go into a number box: digits and editing keys.</summary>
     Public Function CheckNumbersKey(ByVal key As Char, ByVal allowDecimal As Boolean, ByVal text As String) As Boolean
-        Return Char.IsDigit(key) OrElse Char.IsControl(key) OrElse (allowDecimal AndAlso key = "."c AndAlso Not text.Contains("."))
+        Return Char.IsDigit(key) OrElse Char.IsControl(key)
     End Function
 
     ''' <summary>The status of the system on that day (0 open, 2 read only).</summary>

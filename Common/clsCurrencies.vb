@@ -6,9 +6,9 @@ Imports System.Data.SqlClient
 Public Class clsCurrencies
     Inherits DataAccess
 
-    ''' <summary>The currency: Currency, NameAr, NameEn, NumberOfDigits, Symbol.</summary>
+    ''' <summary>The currency: its NumberOfDigits.</summary>
     Public Function GetCurrencyDetails(ByVal currencyId As Integer, Optional ByVal Transaction As SqlTransaction = Nothing) As DataTable
-        Return GetTable(Transaction, "SELECT Currency, NameAr, NameEn, NumberOfDigits, Symbol FROM cmnCurrencies WHERE Currency = @Currency", "@Currency", currencyId)
+        Return GetTable(Transaction, "SELECT NumberOfDigits FROM cmnCurrencies WHERE Currency = @Currency", "@Currency", currencyId)
     End Function
 
 End Class

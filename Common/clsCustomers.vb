@@ -17,9 +17,9 @@ Public Class clsCustomers
         Return CInt(If(GetValue(Transaction, "SELECT ID FROM brkCustomers WHERE AccountNumber = @Number", "@Number", accountNumber), 0))
     End Function
 
-    ''' <summary>The customer's Arabic name, or the English one when english is set; "" when there is none.</summary>
+    ''' <summary>The customer's Arabic name, "" when there is none.</summary>
     Public Function GetCustomerName(ByVal customerId As Integer, Optional ByVal Transaction As SqlTransaction = Nothing, Optional ByVal english As Boolean = False) As String
-        Return CStr(If(GetValue(Transaction, "SELECT " & If(english, "CustomerNameEn", "CustomerNameAr") & " FROM brkCustomers WHERE ID = @ID", "@ID", customerId), ""))
+        Return CStr(If(GetValue(Transaction, "SELECT CustomerNameAr FROM brkCustomers WHERE ID = @ID", "@ID", customerId), ""))
     End Function
 
 End Class

@@ -21,10 +21,9 @@ Public Class clsFutures
         Return CStr(If(GetValue(Transaction, "SELECT Ticker FROM cmnFuturesProducts WHERE ID = @ID", "@ID", productId), ""))
     End Function
 
-    ''' <summary>The divisor of the product's statement prices (1 when it has none).</summary>
+    ''' <summary>The divisor of the product's statement prices (0 when it has none).</summary>
     Public Function GetFutureProductPriceFactor(ByVal productTicker As String, Optional ByVal Transaction As SqlTransaction = Nothing) As Double
-        Dim factor As Object = GetValue(Transaction, "SELECT PriceFactor FROM cmnFuturesProducts WHERE Ticker = @Ticker", "@Ticker", productTicker)
-        Return If(factor Is Nothing OrElse CDbl(factor) = 0, 1, CDbl(factor))
+        Return CDbl(If(GetValue(Transaction, "SELECT PriceFactor FROM cmnFuturesProducts WHERE Ticker = @Ticker", "@Ticker", productTicker), 0))
     End Function
 
     ''' <summary>
@@ -62,9 +61,9 @@ Public Class clsFutures
         Return CInt(If(GetValue(Transaction, "SELECT FutureID FROM cmnFutures WHERE ID = @ID", "@ID", futureId), 0))
     End Function
 
-    ''' <summary>The product of the contract: ID, Name, Ticker, ContractSize, DefaultMargin, Currency, PriceFactor.</summary>
+    ''' <summary>The product of the contract: its ContractSize.</summary>
     Public Function GetFutureProductDetails(ByVal futureId As Integer, Optional ByVal Transaction As SqlTransaction = Nothing) As DataTable
-        Return GetTable(Transaction, "SELECT p.ID, p.Name, p.Ticker, p.ContractSize, p.DefaultMargin, p.Currency, p.PriceFactor FROM cmnFutures f " &
+        Return GetTable(Transaction, "SELECT p.ContractSize FROM cmnFutures f " &
             "INNER JOIN cmnFuturesProducts p ON f.FutureID = p.ID WHERE f.ID = @ID", "@ID", futureId)
     End Function
 

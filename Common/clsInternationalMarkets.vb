@@ -133,25 +133,24 @@ Public Class clsInternationalMarkets
 
     ''' <summary>
     ''' The account's commission ranges for the side, lowest first: CommissionType, UseSlices,
-    ''' OnPrincipalAmount, Commission, Amount, AdditionalCommission; one Unknown row when it has none.
+    ''' OnPrincipalAmount, Commission, Amount, AdditionalCommission.
     ''' </summary>
     Public Function GetCommissionRange(ByVal owner As OwnerType, ByVal account As Integer, ByVal principal As Double, ByRef commission As Double, ByVal side As TransactionType,
                                        ByVal currency As Integer, Optional ByVal Transaction As SqlTransaction = Nothing, Optional ByVal all As Boolean = False) As DataTable
-        Dim ranges As DataTable = GetTable(Transaction, "SELECT CommissionType, UseSlices, OnPrincipalAmount, Commission, Amount, AdditionalCommission FROM cmnCommissionRanges " &
+        Return GetTable(Transaction, "SELECT CommissionType, UseSlices, OnPrincipalAmount, Commission, Amount, AdditionalCommission FROM cmnCommissionRanges " &
             "WHERE OwnerType = @Owner AND Account = @Account AND TransactionType = @Side ORDER BY Amount", "@Owner", CInt(owner), "@Account", account, "@Side", CInt(side))
-        If ranges.Rows.Count = 0 Then ranges.Rows.Add(CInt(CommissionType.Unknown), False, False, 0, 0, 0)
-        Return ranges
     End Function
 
 #End Region
 
 #Region "Product commission files"
 
-    ''' <summary>Gives every international broker a commission file for the new product.</summary>
+    ''' <summary>Gives every broker linked to the exchange's market a commission file for the new product.</summary>
     Public Function AddFuturesPoductBrokerCommission(ByVal productId As Integer, ByVal exchange As Integer, ByVal currency As Integer, ByVal brokerCommission As Double, Optional ByVal Transaction As SqlTransaction = Nothing) As Boolean
         Return Run(Transaction, "INSERT INTO cmnFuturesBrokerDetails (Broker, FutureID, Commission, MinCommission) " &
-            "SELECT Broker, @Product, @Commission, 0 FROM cmnBrokers WHERE InternationalBroker = 1",
-            "@Product", productId, "@Commission", brokerCommission)
+            "SELECT DISTINCT b.Broker, @Product, @Commission, 0 FROM cmnInterantionalMarketsBrokers b INNER JOIN cmnInternationalMarkets m ON b.Market = m.ID " &
+            "INNER JOIN cmnFuturesExchanges e ON e.Market = m.Market WHERE e.ID = @Exchange",
+            "@Product", productId, "@Exchange", exchange, "@Commission", brokerCommission)
     End Function
 
     ''' <summary>

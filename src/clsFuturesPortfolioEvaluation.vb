@@ -1960,13 +1960,8 @@ Partial Public Class clsFuturesPortfolioEvaluation
         lines.Columns.Add("Margin", GetType(Double))
         Dim objInternational As New Common.clsInternationalMarkets
         objInternational.Connection = m_Connection
-        cmd.CommandText = "SELECT t.Account, t.FutureID, t.OrderType, t.Price, d.AccountType, IFNULL(p.ContractSize, 0) AS ContractSize, FuturesOpenContracts(t.ID, @Date, 1) AS OpenContracts, " &
-            "IFNULL((SELECT cd.Margin FROM cmnFuturesCustomerDetails cd WHERE cd.CustomerCommissionID = t.Account AND cd.FutureID = p.ID LIMIT 1), IFNULL(p.DefaultMargin, 0)) AS ContractMargin, " &
-            "(SELECT cp.Price FROM prtFuturesClosingPrices cp WHERE cp.Future = t.FutureID AND cp.[Date] <= @Date ORDER BY cp.[Date] DESC LIMIT 1) AS ClosingPrice, " &
-            "(SELECT IFNULL(SUM(r.closeContracts), 0) FROM prtFuturesDealsClosureDetails r INNER JOIN prtFuturesPortfolioTransactions c ON r.closeDeal = c.ID WHERE r.openDeal = t.ID AND c.Status = 0) AS ClosedContracts, " &
-            "(SELECT IFNULL(SUM(r.closeContracts * c.Price), 0) FROM prtFuturesDealsClosureDetails r INNER JOIN prtFuturesPortfolioTransactions c ON r.closeDeal = c.ID WHERE r.openDeal = t.ID AND c.Status = 0) AS ClosedValue " &
-            "FROM prtFuturesPortfolioTransactions t INNER JOIN cmnInternationalMarketCustomersDetails d ON t.Account = d.ID " &
-            "INNER JOIN cmnFutures f ON t.FutureID = f.ID INNER JOIN cmnFuturesProducts p ON f.FutureID = p.ID WHERE t.ID = @ID"
+        cmd.CommandText = "GetFuturesDealForPosting"
+        cmd.CommandType = CommandType.StoredProcedure
         cmd.Parameters.Add("@ID", SqlDbType.Int)
         Dim evaluations As New List(Of Object())
         For Each id As Integer In deals

@@ -9,7 +9,6 @@ Partial Public Class dsReports
 		Me.DataSetName = "dsReports"
 		Me.Tables.Add(Me.tablerptFuturesPortfolioEvaluation)
 		Me.Tables.Add(Me.tablerptFuturesPortfolioDetails)
-		Me.Tables.Add(New rptFuturesBrokerEvaluationDataTable)
 		Me.Tables.Add("GetExpiredOpenContracts")
 		Me.Tables.Add("prtFuturesInvoices")
 		Me.Tables("prtFuturesInvoices").Columns.Add("BarCode", GetType(String))
@@ -286,30 +285,21 @@ Partial Public Class dsReports
 		End Function
 	End Class
 
+	' Only what the row class of dsReports.Designer.vb names; no report fills this table.
 	Public Class rptFuturesBrokerEvaluationDataTable
 		Inherits Global.System.Data.DataTable
-
-		Public Sub New()
-			MyBase.New("rptFuturesBrokerEvaluation")
-			Me.Columns.Add("AccountNumber", GetType(Integer))
-		End Sub
 
 		Friend ReadOnly Property AccountNumberColumn() As Global.System.Data.DataColumn
 			Get
 				Return Me.Columns("AccountNumber")
 			End Get
 		End Property
-
-		Protected Overrides Function NewRowFromBuilder(ByVal builder As Global.System.Data.DataRowBuilder) As Global.System.Data.DataRow
-			Return New rptFuturesBrokerEvaluationRow(builder)
-		End Function
 	End Class
 
 	Partial Public Class rptFuturesBrokerEvaluationRow
 
 		Friend Sub New(ByVal rb As Global.System.Data.DataRowBuilder)
 			MyBase.New(rb)
-			Me.tablerptFuturesBrokerEvaluation = CType(Me.Table, rptFuturesBrokerEvaluationDataTable)
 		End Sub
 	End Class
 

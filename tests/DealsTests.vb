@@ -83,6 +83,7 @@ Public Class DealsTests
     Public Sub AReadOnlyDayRefusesTheSaveUnlessTheSettingAndTheUsersRightAllowIt()
         Setup("NQZ26", 701, 9002)
         Rows("INSERT INTO cmnSystemStatus (Date, Status) VALUES (@D, 2); SELECT 1", "@D", Today)
+        Dim canOpenClosedDay As Boolean = Common.clsCommon.SystemSettings.CanOpenClosedDay
         Try
             Dim frm As Form = Open("frmFutureTransactions")
             EnterDeal(frm, "T-RO", "NQZ26", 701, 9002)
@@ -95,6 +96,7 @@ Public Class DealsTests
             Assert.Single(Rows("SELECT ID FROM prtFuturesPortfolioTransactions WHERE OrderID = 'T-RO'").Rows)
             frm.Close()
         Finally
+            Common.clsCommon.SystemSettings.CanOpenClosedDay = canOpenClosedDay
             Rows("DELETE FROM cmnSystemStatus; DELETE FROM cmnUserRights; SELECT 1")
         End Try
     End Sub

@@ -126,9 +126,12 @@ Public Class PostingTests
         Part(Of DateTimePicker)(frm, "dtDate").Value = Today.AddDays(-1)
         Assert.Equal({"تاريخ الترحيل لا يساوي تاريخ اليوم"}, Post(frm))
         Rows("INSERT INTO cmnSystemStatus (Date, Status) VALUES (@D, 2); SELECT 1", "@D", Today)
+        Dim canOpenClosedDay As Boolean = Common.clsCommon.SystemSettings.CanOpenClosedDay
+        Common.clsCommon.SystemSettings.CanOpenClosedDay = True
         Try
             Assert.Equal({"The System Is Read Only"}, Post(frm))
         Finally
+            Common.clsCommon.SystemSettings.CanOpenClosedDay = canOpenClosedDay
             Rows("DELETE FROM cmnSystemStatus; SELECT 1")
         End Try
         frm.Close()

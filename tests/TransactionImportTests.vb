@@ -4,6 +4,15 @@
 ''' trade number TR6001 and I-2 sells 6 at 455.5 for TR6002, through broker 901.
 ''' </summary>
 Public Class TransactionImportTests
+    Implements IDisposable
+
+    Private ReadOnly m_Mode As Common.clsCommon.FututesImportfingMode = Common.clsCommon.SystemSettings.FuturesImportingMode
+
+    ''' <summary>Puts back the importing mode that a test set.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Common.clsCommon.SystemSettings.FuturesImportingMode = m_Mode
+    End Sub
+
     Private Shared Function DataFile(ByVal name As String) As String
         Return IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", name)
     End Function

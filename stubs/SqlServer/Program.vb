@@ -372,17 +372,11 @@ Public Class TdsSession
 
     Private Shared ReadOnly BaseDate As New Date(1900, 1, 1)
 
+    ''' <summary>A parameter value of a type SqlClient sends: int, bit, float, money, datetime, decimal or nvarchar.</summary>
     Private Function ReadValue(ByVal r As BinaryReader) As Object
         Dim type As Integer = r.ReadByte()
         Select Case type
-            Case &H30 : Return r.ReadByte()
-            Case &H34 : Return r.ReadInt16()
-            Case &H38 : Return r.ReadInt32()
-            Case &H7F : Return r.ReadInt64()
-            Case &H32 : Return r.ReadByte() <> 0
-            Case &H3E : Return r.ReadDouble()
-            Case &H3D : Return ReadDateTime(r)
-            Case &H26, &H68, &H6D, &H6E, &H6F, &H24
+            Case &H26, &H68, &H6D, &H6E, &H6F
                 r.ReadByte()
                 Dim length As Integer = r.ReadByte()
                 If length = 0 Then Return DBNull.Value
@@ -395,17 +389,13 @@ Public Class TdsSession
                             Case Else : Return r.ReadInt64()
                         End Select
                     Case &H68 : Return r.ReadByte() <> 0
-                    Case &H6D : Return If(length = 4, CDbl(r.ReadSingle()), r.ReadDouble())
+                    Case &H6D : Return r.ReadDouble()
                     Case &H6E
-                        If length = 4 Then Return r.ReadInt32() / 10000D
                         Dim high As Long = r.ReadInt32()
                         Return ((high << 32) Or r.ReadUInt32()) / 10000D
-                    Case &H24 : Return New Guid(r.ReadBytes(16))
-                    Case Else
-                        If length = 4 Then Return BaseDate.AddDays(r.ReadUInt16()).AddMinutes(r.ReadUInt16())
-                        Return ReadDateTime(r)
+                    Case Else : Return ReadDateTime(r)
                 End Select
-            Case &H6A, &H6C
+            Case &H6C
                 r.ReadByte()
                 r.ReadByte()
                 Dim scale As Integer = r.ReadByte()
@@ -416,21 +406,9 @@ Public Class TdsSession
                 Dim number As New Numerics.BigInteger(magnitude.Concat({CByte(0)}).ToArray())
                 Dim value As Decimal = CDec(number) / CDec(Math.Pow(10, scale))
                 Return If(positive, value, -value)
-            Case &H28
-                Dim length As Integer = r.ReadByte()
-                If length = 0 Then Return DBNull.Value
-                Return Date.MinValue.AddDays(ReadUInt24(r))
-            Case &H2A
-                Dim scale As Integer = r.ReadByte()
-                Dim length As Integer = r.ReadByte()
-                If length = 0 Then Return DBNull.Value
-                Dim timeBytes() As Byte = r.ReadBytes(length - 3)
-                Dim ticks As Long = New Numerics.BigInteger(timeBytes.Concat({CByte(0)}).ToArray()) * CLng(Math.Pow(10, 7 - scale))
-                Return Date.MinValue.AddDays(ReadUInt24(r)).AddTicks(ticks)
-            Case &HE7, &HEF, &HA7, &HAF, &HA5, &HAD
+            Case &HE7
                 Dim maxLength As Integer = r.ReadUInt16()
-                Dim isText As Boolean = type <> &HA5 AndAlso type <> &HAD
-                If isText Then r.ReadBytes(5)
+                r.ReadBytes(5)
                 Dim data() As Byte
                 If maxLength = &HFFFF Then
                     If r.ReadUInt64() = ULong.MaxValue Then Return DBNull.Value
@@ -446,16 +424,10 @@ Public Class TdsSession
                     If length = &HFFFF Then Return DBNull.Value
                     data = r.ReadBytes(length)
                 End If
-                If Not isText Then Return data
-                Return If(type = &HE7 OrElse type = &HEF, Encoding.Unicode.GetString(data), Encoding.Latin1.GetString(data))
+                Return Encoding.Unicode.GetString(data)
             Case Else
                 Throw New NotSupportedException("TDS type 0x" & type.ToString("X2"))
         End Select
-    End Function
-
-    Private Shared Function ReadUInt24(ByVal r As BinaryReader) As Integer
-        Dim b() As Byte = r.ReadBytes(3)
-        Return b(0) Or (b(1) << 8) Or (b(2) << 16)
     End Function
 
     Private Shared Function ReadDateTime(ByVal r As BinaryReader) As Date
@@ -478,13 +450,11 @@ Public Class TdsSession
             Select Case Type.GetTypeCode(type)
                 Case TypeCode.Boolean
                     kinds(i) = "b"c : WriteBytes(&H68, 1)
-                Case TypeCode.Byte, TypeCode.SByte, TypeCode.Int16
-                    kinds(i) = "s"c : WriteBytes(&H26, 2)
-                Case TypeCode.UInt16, TypeCode.Int32
+                Case TypeCode.Int32
                     kinds(i) = "i"c : WriteBytes(&H26, 4)
-                Case TypeCode.UInt32, TypeCode.Int64, TypeCode.UInt64
+                Case TypeCode.Int64, TypeCode.UInt64
                     kinds(i) = "l"c : WriteBytes(&H26, 8)
-                Case TypeCode.Single, TypeCode.Double
+                Case TypeCode.Double
                     kinds(i) = "f"c : WriteBytes(&H6D, 8)
                 Case TypeCode.Decimal
                     kinds(i) = "m"c
@@ -493,11 +463,7 @@ Public Class TdsSession
                 Case TypeCode.DateTime
                     kinds(i) = "d"c : WriteBytes(&H6F, 8)
                 Case Else
-                    If type Is GetType(Byte()) Then
-                        kinds(i) = "x"c : WriteBytes(&HA5) : WriteUShort(&HFFFF)
-                    Else
-                        kinds(i) = "t"c : WriteBytes(&HE7) : WriteUShort(&HFFFF) : WriteBytes(Collation)
-                    End If
+                    kinds(i) = "t"c : WriteBytes(&HE7) : WriteUShort(&HFFFF) : WriteBytes(Collation)
             End Select
             WriteBVarChar(reader.GetName(i))
         Next
@@ -515,12 +481,11 @@ Public Class TdsSession
 
     Private Sub WriteColumnValue(ByVal kind As Char, ByVal scale As Integer, ByVal value As Object)
         If value Is Nothing Then
-            If kind = "t"c OrElse kind = "x"c Then WriteLong(-1) Else WriteBytes(0)
+            If kind = "t"c Then WriteLong(-1) Else WriteBytes(0)
             Return
         End If
         Select Case kind
             Case "b"c : WriteBytes(1, CByte(If(CBool(value), 1, 0)))
-            Case "s"c : WriteBytes(2) : WriteUShort(Convert.ToInt16(value))
             Case "i"c : WriteBytes(4) : WriteInt(Convert.ToInt32(value))
             Case "l"c : WriteBytes(8) : WriteLong(Convert.ToInt64(value))
             Case "f"c : WriteBytes(8) : m_Out.Write(BitConverter.GetBytes(Convert.ToDouble(value)), 0, 8)
@@ -538,7 +503,7 @@ Public Class TdsSession
                 WriteInt(CInt((d.Date - BaseDate).TotalDays))
                 m_Out.Write(BitConverter.GetBytes(CUInt(Math.Round(d.TimeOfDay.TotalMilliseconds * 0.3))), 0, 4)
             Case Else
-                Dim data() As Byte = If(kind = "x"c, CType(value, Byte()), Encoding.Unicode.GetBytes(Convert.ToString(value, Globalization.CultureInfo.InvariantCulture)))
+                Dim data() As Byte = Encoding.Unicode.GetBytes(Convert.ToString(value, Globalization.CultureInfo.InvariantCulture))
                 WriteLong(data.Length)
                 If data.Length > 0 Then
                     WriteInt(data.Length)
