@@ -850,17 +850,20 @@ END //
 
 -- A deal as the posting marks it to market on the date: its open contracts (closures by deals not
 -- posted yet count), the customer's margin a contract (the product's default when none), the
--- last closing price, and the contracts closed by deals not posted yet with their value at the
--- closing deals' prices.
+-- last closing price, and the contracts of its closure rows closed in this posting (either deal
+-- not posted yet), on either side, with their value at the row's closing deal's price.
 CREATE PROCEDURE GetFuturesDealForPosting(ID INT, Date DATETIME)
 BEGIN
   SELECT t.Account, t.FutureID, t.OrderType, t.Price, a.AccountType, IFNULL(p.ContractSize, 0) AS ContractSize,
     FuturesOpenContracts(t.ID, Date, 1) AS OpenContracts,
     IFNULL((SELECT cd.Margin FROM cmnFuturesCustomerDetails cd WHERE cd.CustomerCommissionID = t.Account AND cd.FutureID = p.ID LIMIT 1), IFNULL(p.DefaultMargin, 0)) AS ContractMargin,
     (SELECT cp.Price FROM prtFuturesClosingPrices cp WHERE cp.Future = t.FutureID AND cp.Date <= Date ORDER BY cp.Date DESC LIMIT 1) AS ClosingPrice,
-    (SELECT IFNULL(SUM(r.closeContracts), 0) FROM prtFuturesDealsClosureDetails r INNER JOIN prtFuturesPortfolioTransactions c ON r.closeDeal = c.ID WHERE r.openDeal = t.ID AND c.Status = 0) AS ClosedContracts,
-    (SELECT IFNULL(SUM(r.closeContracts * c.Price), 0) FROM prtFuturesDealsClosureDetails r INNER JOIN prtFuturesPortfolioTransactions c ON r.closeDeal = c.ID WHERE r.openDeal = t.ID AND c.Status = 0) AS ClosedValue
-  FROM prtFuturesPortfolioTransactions t INNER JOIN cmnInternationalMarketCustomersDetails a ON t.Account = a.ID
+    closed.Contracts AS ClosedContracts, closed.Value AS ClosedValue
+  FROM (SELECT IFNULL(SUM(r.closeContracts), 0) AS Contracts, IFNULL(SUM(r.closeContracts * c.Price), 0) AS Value
+      FROM prtFuturesDealsClosureDetails r INNER JOIN prtFuturesPortfolioTransactions o ON r.openDeal = o.ID
+        INNER JOIN prtFuturesPortfolioTransactions c ON r.closeDeal = c.ID
+      WHERE ID IN (r.openDeal, r.closeDeal) AND (o.Status = 0 OR c.Status = 0)) closed,
+    prtFuturesPortfolioTransactions t INNER JOIN cmnInternationalMarketCustomersDetails a ON t.Account = a.ID
     INNER JOIN cmnFutures f ON t.FutureID = f.ID INNER JOIN cmnFuturesProducts p ON f.FutureID = p.ID WHERE t.ID = ID;
 END //
 

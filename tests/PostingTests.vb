@@ -57,6 +57,24 @@ Public Class PostingTests
     End Sub
 
     <Fact>
+    Public Sub AnEarlierDealClosedByTheDaysSaleIsMarkedToTheSalesPrice()
+        Dim ids() As Integer = Setup("ALZ26", 7006, 1)
+        Dim earlier As Integer = Deal("E-1", ids, 0, 3, 100)
+        Dim sale As Integer = Deal("E-2", ids, 1, 2, 104)
+        ' E-1 was posted yesterday at 101; manual closing left the sale's 2 contracts open.
+        Rows("UPDATE prtFuturesPortfolioTransactions SET Status = 2, Date = @Y, TradeDate = @Y WHERE ID = @E; " &
+            "INSERT INTO prtFuturesDealsEvaluation (dealId, contracts, lastClosingDate, lastClosingPrice, LastMargin) VALUES (@E, 3, @Y, 101, 3000); " &
+            "INSERT INTO prtFuturesDealsClosure (date, status) VALUES (@Y, 2); INSERT INTO prtFuturesDealsClosureDetails (closureId, openDeal, openContracts) VALUES (@@IDENTITY, @E, 3); " &
+            "INSERT INTO prtFuturesDealsClosure (date, status) VALUES (@T, 0); INSERT INTO prtFuturesDealsClosureDetails (closureId, openDeal, openContracts) VALUES (@@IDENTITY, @S, 2); SELECT 1",
+            "@Y", Today.AddDays(-1), "@T", Today, "@E", earlier, "@S", sale)
+        Dim frm As Form = Open("frmFutursPost")
+        Assert.Equal({"يوجد حركات مقفلة مسبقأ هل تريد الغائها؟", "Done"}, Post(frm, Nothing, {DialogResult.No}))
+        ' Variation 100 × 2 × (104 − 101) = 600; the margin falls from 3000 to 1000.
+        Assert.Equal(New Object() {600.0, 0.0, 2000.0}, Column(Entries(ids(2)), "Credit"))
+        frm.Close()
+    End Sub
+
+    <Fact>
     Public Sub ALifoCustomersSaleClosesTheNewestBuy()
         Dim ids() As Integer = Setup("PLZ26", 7004, 2)
         Dim older As Integer = Deal("L-1", ids, 0, 2, 10)
