@@ -624,13 +624,13 @@ BEGIN
 END //
 
 -- Profit or loss of the closed contracts per unit of the contract: the closures that count on the date.
-CREATE PROCEDURE FuturesRealizedPL(account INT, future INT, asOf DATETIME, isVirtual INT, broker INT)
+CREATE FUNCTION FuturesRealizedPL(account INT, future INT, asOf DATETIME, isVirtual INT, broker INT) RETURNS DOUBLE READS SQL DATA
 BEGIN
-  SELECT IFNULL(SUM(d.closeContracts * CASE WHEN o.OrderType = 0 THEN c.Price - o.Price ELSE o.Price - c.Price END), 0) AS PL
+  RETURN (SELECT IFNULL(SUM(d.closeContracts * CASE WHEN o.OrderType = 0 THEN c.Price - o.Price ELSE o.Price - c.Price END), 0)
   FROM prtFuturesDealsClosureDetails d
     INNER JOIN prtFuturesPortfolioTransactions o ON d.openDeal = o.ID
     INNER JOIN prtFuturesPortfolioTransactions c ON d.closeDeal = c.ID
-  WHERE o.Account = account AND o.FutureID = future AND FuturesClosureCounts(d.id, asOf, isVirtual) AND (broker IS NULL OR o.Broker = broker);
+  WHERE o.Account = account AND o.FutureID = future AND FuturesClosureCounts(d.id, asOf, isVirtual) AND (broker IS NULL OR o.Broker = broker));
 END //
 
 CREATE PROCEDURE FuturesPositionEvaluation(account INT, future INT, asOf DATETIME, isVirtual INT, broker INT)
@@ -641,10 +641,7 @@ BEGIN
     (SELECT MAX(cp.Date) FROM prtFuturesClosingPrices cp WHERE cp.Future = future AND cp.Date <= asOf) AS Date,
     SUM(t.Commission) AS Commission, SUM(t.BrokerCommission) AS BrokerCommission,
     SUM(CASE WHEN t.OrderType = 0 THEN 1 ELSE -1 END * FuturesOpenContracts(t.ID, asOf, isVirtual) * t.Price) * p.ContractSize AS Cost,
-    (SELECT IFNULL(SUM(d.closeContracts * CASE WHEN o.OrderType = 0 THEN c.Price - o.Price ELSE o.Price - c.Price END), 0)
-     FROM prtFuturesDealsClosureDetails d INNER JOIN prtFuturesPortfolioTransactions o ON d.openDeal = o.ID
-       INNER JOIN prtFuturesPortfolioTransactions c ON d.closeDeal = c.ID
-     WHERE o.Account = account AND o.FutureID = future AND FuturesClosureCounts(d.id, asOf, isVirtual) AND (broker IS NULL OR o.Broker = broker)) * p.ContractSize AS RealizedPL,
+    FuturesRealizedPL(account, future, asOf, isVirtual, broker) * p.ContractSize AS RealizedPL,
     p.DefaultMargin,
     IFNULL((SELECT cd.Margin FROM cmnFuturesCustomerDetails cd WHERE cd.CustomerCommissionID = account AND cd.FutureID = p.ID LIMIT 1), p.DefaultMargin) AS Margin
   FROM prtFuturesPortfolioTransactions t
@@ -682,11 +679,11 @@ BEGIN
 END //
 CREATE PROCEDURE rptFutureRealizedPL(future INT, account INT, date DATETIME)
 BEGIN
-  CALL FuturesRealizedPL(account, future, date, 0, NULL);
+  SELECT FuturesRealizedPL(account, future, date, 0, NULL) AS PL;
 END //
 CREATE PROCEDURE rptFutureRealizedPL_Virtual(future INT, account INT, date DATETIME)
 BEGIN
-  CALL FuturesRealizedPL(account, future, date, 1, NULL);
+  SELECT FuturesRealizedPL(account, future, date, 1, NULL) AS PL;
 END //
 
 -- The open and close legs of a customer's deals in a contract traded between the dates.
