@@ -81,6 +81,16 @@ Friend Module FormDriver
         Return shown
     End Function
 
+    ''' <summary>For Answering: the handler that chooses, in frmBrowser, the row whose second column holds text.</summary>
+    Public Function Picking(ByVal text As String) As Dictionary(Of Type, Action(Of Form))
+        Return New Dictionary(Of Type, Action(Of Form)) From {{GetType(Common.frmBrowser),
+            Sub(browser)
+                Dim grid As DataGridView = Part(Of DataGridView)(browser, "grdRows")
+                grid.CurrentCell = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells(1).Value.Equals(text)).Cells(1)
+                Click(browser, "btnOK")
+            End Sub}}
+    End Function
+
     Private ReadOnly ConnectionString As String = Configuration.ConfigurationManager.AppSettings("cnPririnor.ConnectionString") &
         ";password=" & Configuration.ConfigurationManager.AppSettings("DataSourcePassword")
 

@@ -42,13 +42,7 @@ Public Class ListingReportsTests
         Part(Of CheckBox)(frm, "chkCustomer").Checked = True
         Dim box As TextBox = Part(Of TextBox)(frm, "txtPortfolio")
         box.Focus()
-        Answering(Sub() GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(box, {New KeyEventArgs(Keys.Control Or Keys.F)}), {},
-            New Dictionary(Of System.Type, Action(Of Form)) From {{GetType(Common.frmBrowser),
-            Sub(browser)
-                Dim grid As DataGridView = Part(Of DataGridView)(browser, "grdRows")
-                grid.CurrentCell = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells(1).Value.Equals("TR5002")).Cells(1)
-                Click(browser, "btnOK")
-            End Sub}})
+        Answering(Sub() GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(box, {New KeyEventArgs(Keys.Control Or Keys.F)}), {}, Picking("TR5002"))
         Assert.Equal({"5002", "سارة"}, {box.Text, Part(Of Label)(frm, "lblPrfName").Text})
         Assert.Empty(Answering(Sub() frm.SelectNextControl(box, True, True, True, True), {}))
         Assert.Empty(RunReport(frm))

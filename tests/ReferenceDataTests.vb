@@ -74,12 +74,7 @@ Public Class ReferenceDataTests
         Assert.Equal(New Object() {5000.0, 12.5, 10.0}, file.ItemArray)
         Assert.True(Part(Of Button)(frm, "btnMonth").Enabled)
         Click(frm, "btnNew")
-        Answering(Sub() Click(frm, "btnBrowse"), {}, New Dictionary(Of System.Type, Action(Of Form)) From {{GetType(Common.frmBrowser),
-            Sub(browser)
-                Dim grid As DataGridView = Part(Of DataGridView)(browser, "grdRows")
-                grid.CurrentCell = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells(1).Value.Equals("CL")).Cells(1)
-                Click(browser, "btnOK")
-            End Sub}})
+        Answering(Sub() Click(frm, "btnBrowse"), {}, Picking("CL"))
         Assert.Equal("Crude Oil", Part(Of TextBox)(frm, "txtName").Text)
         frm.Close()
     End Sub
