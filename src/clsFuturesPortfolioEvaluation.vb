@@ -127,10 +127,11 @@ Partial Public Class clsFuturesPortfolioEvaluation
             Dim contractSize As Double
             objFuture.Connection = m_Connection
             Try
-                ' If the product lookup fails or returns no rows, contractSize stays 0 and the
-                ' cost returned is 0.
+                ' A failed product lookup, or one with no rows, is passed on to the caller, so
+                ' nothing is valued with a contract size of 0.
                 contractSize = objFuture.GetFutureProductDetails(Future, Transaction).Rows(0).Item("ContractSize")
             Catch ex As Exception
+                Throw ex
             End Try
             If Virtual Then
                 Cmd.CommandText = "rptFutureCost_Virtual"
@@ -169,10 +170,11 @@ Partial Public Class clsFuturesPortfolioEvaluation
             Dim contractSize As Double
             objFuture.Connection = m_Connection
             Try
-                ' If the product lookup fails or returns no rows, contractSize stays 0 and the
-                ' profit or loss returned is 0.
+                ' A failed product lookup, or one with no rows, is passed on to the caller, so
+                ' nothing is valued with a contract size of 0.
                 contractSize = objFuture.GetFutureProductDetails(Future, Transaction).Rows(0).Item("ContractSize")
             Catch ex As Exception
+                Throw ex
             End Try
             If Virtual Then
                 Cmd.CommandText = "rptFutureRealizedPL_Virtual"

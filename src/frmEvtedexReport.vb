@@ -109,6 +109,7 @@ Public Class frmEvtedexReport
             rpt.DataDefinition.FormulaFields.Item("UserID").Text = "'" & CommonUser.UserId & "'"
 
             CrystalReportViewer1.DisplayGroupTree = False
+            If CrystalReportViewer1.ReportSource IsNot Nothing Then CrystalReportViewer1.ReportSource.Dispose()
             CrystalReportViewer1.ReportSource = rpt
 
         Catch ex1 As Exception

@@ -62,6 +62,7 @@ Public Class frmExpiredContracts
             ' throws and the error is shown in a message box.
             rptDoc.DataDefinition.FormulaFields("UserID").Text = "'" & CommonUser.UserId & "'"
             CrystalReportViewer1.DisplayGroupTree = False
+            If CrystalReportViewer1.ReportSource IsNot Nothing Then CrystalReportViewer1.ReportSource.Dispose()
             CrystalReportViewer1.ReportSource = rptDoc
         Catch ex As Exception
             MessageBox.Show(ex.Message)

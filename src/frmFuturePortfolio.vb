@@ -126,7 +126,7 @@ Public Class frmFuturePortfolio
             ' Formula fields hold Crystal formula text, so string values are wrapped in single
             ' quotes to become literals, while Balance is the number 0.
             rpt.DataDefinition.FormulaFields("Balance").Text = CStr(0)
-            rpt.DataDefinition.FormulaFields("PrfType").Text = "'" & cmbPortfolioType.Text & "'"
+            rpt.DataDefinition.FormulaFields("PrfType").Text = "'" & cmbPortfolioType.Text.Replace("'", "''") & "'"
             rpt.DataDefinition.FormulaFields("UserID").Text = "'" & CommonUser.UserId & "'"
             rpt.DataDefinition.FormulaFields("ReportTitle").Text = "'محفظة عقد مستقبلي " & dtUpToDate.Value.Date & "'"
 
@@ -137,6 +137,7 @@ Public Class frmFuturePortfolio
                 rpt.DataDefinition.FormulaFields("Firm").Text = "'" & clsCommon.SystemSettings.FirmEn & "'"
             End If
             CrystalReportViewer1.DisplayGroupTree = False
+            If CrystalReportViewer1.ReportSource IsNot Nothing Then CrystalReportViewer1.ReportSource.Dispose()
             CrystalReportViewer1.ReportSource = rpt
         Catch ex As Exception
             MessageBox.Show(ex.Message)

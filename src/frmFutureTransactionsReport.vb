@@ -171,7 +171,7 @@ Public Class frmFutureTransactionsReport
             ' Formula text is Crystal formula syntax, so the single quotes make each value a
             ' string literal.
             FutureTransactions.DataDefinition.FormulaFields("ReportTitle").Text = "'حركات العقود المستقبلية " & dtFromDate.Value.Date & " الى تاريخ " & dtUpToDate.Value.Date & "'"
-            FutureTransactions.DataDefinition.FormulaFields("PrfType").Text = "'" & cmbPortfolioType.Text & "'"
+            FutureTransactions.DataDefinition.FormulaFields("PrfType").Text = "'" & cmbPortfolioType.Text.Replace("'", "''") & "'"
             ' Firm follows the same Arabic or English language setting as the messages.
             If Common.clsCommon.SystemSettings.CurentLanguage = Utilities.clsLanguage.Language.Arabic Then
                 FutureTransactions.DataDefinition.FormulaFields("Firm").Text = "'" & Common.clsCommon.SystemSettings.Firm & "'"
@@ -179,6 +179,7 @@ Public Class frmFutureTransactionsReport
                 FutureTransactions.DataDefinition.FormulaFields("Firm").Text = "'" & Common.clsCommon.SystemSettings.FirmEn & "'"
             End If
             CrystalReportViewer1.DisplayGroupTree = False
+            If CrystalReportViewer1.ReportSource IsNot Nothing Then CrystalReportViewer1.ReportSource.Dispose()
             CrystalReportViewer1.ReportSource = FutureTransactions
 
 

@@ -144,8 +144,8 @@ Partial Public Class frmFuturesBrokerEvaluation
             ' number. This relies on the numeric check above.
             rep.DataDefinition.FormulaFields("Broker").Text = Me.txtBroker.Text
             ' Text values are wrapped in single quotes so Crystal treats them as string literals.
-            rep.DataDefinition.FormulaFields("BrokerName").Text = "'" & Me.lblBrokerName.Text & "'"
-            rep.DataDefinition.FormulaFields("PrfType").Text = "'" & Me.cmbPortfolioType.Text & "'"
+            rep.DataDefinition.FormulaFields("BrokerName").Text = "'" & Me.lblBrokerName.Text.Replace("'", "''") & "'"
+            rep.DataDefinition.FormulaFields("PrfType").Text = "'" & Me.cmbPortfolioType.Text.Replace("'", "''") & "'"
             rep.DataDefinition.FormulaFields("UserID").Text = "'" & CommonUser.UserId & "'"
             ' The title is Arabic in either language. The date follows the current culture's
             ' format.
@@ -156,6 +156,7 @@ Partial Public Class frmFuturesBrokerEvaluation
                 rep.DataDefinition.FormulaFields("Firm").Text = "'" & Common.clsCommon.SystemSettings.FirmEn & "'"
             End If
             Me.CrystalReportViewer1.DisplayGroupTree = False
+            If Me.CrystalReportViewer1.ReportSource IsNot Nothing Then Me.CrystalReportViewer1.ReportSource.Dispose()
             Me.CrystalReportViewer1.ReportSource = rep
 
 

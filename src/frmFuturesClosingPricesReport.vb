@@ -73,10 +73,9 @@ Public Class frmFuturesClosingPricesReport
             strSQL += "cmnFuturesProducts ON cmnFutures.FutureID = cmnFuturesProducts.ID "
             If Not chkAll.Checked Then
                 ' This condition joins the ON clause of the products join, so contracts whose
-                ' DeliveryDate is on or before the system's current date drop out. It uses the
-                ' system date, not the chosen report date.
+                ' DeliveryDate is on or before the chosen report date drop out.
                 strSQL += "AND DeliveryDate>@DeliveryDate "
-                cmCommand.Parameters.Add("@DeliveryDate", clsCommon.SystemSettings.CurrentDate)
+                cmCommand.Parameters.Add("@DeliveryDate", dtDate.Value.Date)
             End If
             strSQL += ") b ON a.LastDate = b.[Date] AND a.Future = b.Future"
 
@@ -106,6 +105,7 @@ Public Class frmFuturesClosingPricesReport
             myReportClass.DataDefinition.FormulaFields("UserID").Text = "'" & CommonUser.UserId & "'"
             'Display
             CrystalReportViewer1.DisplayGroupTree = False
+            If CrystalReportViewer1.ReportSource IsNot Nothing Then CrystalReportViewer1.ReportSource.Dispose()
             CrystalReportViewer1.ReportSource = myReportClass
 
         Catch ex As Exception

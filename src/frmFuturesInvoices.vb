@@ -114,8 +114,8 @@ Public Class frmFuturesInvoices
 
             If chkTicker.Checked = True Then
                 str &= "AND (prtFuturesPortfolioTransactions.FutureID = @FutureID) "
-                ' FutureID keeps the value from the last lookup; the only assignment shown is at
-                ' 261, and unticking chkTicker clears the text but not FutureID.
+                ' FutureID holds the last lookup or pick; unticking chkTicker clears it with the
+                ' text.
                 cmdSelect.Parameters.Add("@FutureID", FutureID)
             End If
             If chkPortfolioType.Checked = True Then
@@ -160,8 +160,10 @@ Public Class frmFuturesInvoices
             Delegation2 = "I may be caaled upon by " & SystemSettings.FirmEn & " to deposit a substantial amount of additional margin funds on short notice in order " & _
             "to maintain my position if i do not provide the required funds within the prescribed time period i authorize " & SystemSettings.FirmEn & _
             " to liquidate my position at market rates and will be obligated for any resulting defict in my account(s)"
-            ' The report is replaced by a concrete invoice report in the branches below.
-            Dim rptInvoice As New ReportClass
+            ' Grouped invoices have their own report only on the regular market for broker 12;
+            ' elsewhere they print one a deal with the bar codes grouping forces on. The branches
+            ' below replace this report where another applies.
+            Dim rptInvoice As ReportClass = New rptFuturesInvoicesWithBarCode
 
             If SystemSettings.GroupInternationalInvoices = True Then
                 If SystemSettings.CurrentMarketSettings = CurrentMarket.RegularMarket Then
@@ -181,7 +183,7 @@ Public Class frmFuturesInvoices
             rptInvoice.Database.Tables("prtFuturesInvoices").SetDataSource(dsReports.prtFuturesInvoices)
             ' Only the per-invoice reports get the authorisation text, so those reports must
             ' define formula fields named Delegation and Delegation2.
-            If SystemSettings.GroupInternationalInvoices = False Then
+            If Not TypeOf rptInvoice Is rptFuturesInvoices_All Then
                 ' The text is wrapped in single quotes so that Crystal reads the formula as a
                 ' string literal.
                 rptInvoice.DataDefinition.FormulaFields("Delegation").Text = "'" & Delegation & "'"
@@ -189,6 +191,7 @@ Public Class frmFuturesInvoices
             End If
 
             CrystalReportViewer1.DisplayGroupTree = False
+            If CrystalReportViewer1.ReportSource IsNot Nothing Then CrystalReportViewer1.ReportSource.Dispose()
             CrystalReportViewer1.ReportSource = rptInvoice
 
         Catch ex As Exception
@@ -256,6 +259,7 @@ Public Class frmFuturesInvoices
     Private Sub txtTicker_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtTicker.Leave
         Try
             lblSecName.Text = ""
+            FutureID = 0
             If txtTicker.Text <> "" Then
                 lblSecName.Text = clsInt.GetFutureName(txtTicker.Text, FutureID, Nothing)
             End If
@@ -330,6 +334,7 @@ Public Class frmFuturesInvoices
             txtTicker.Enabled = False
             txtTicker.Text = ""
             lblSecName.Text = ""
+            FutureID = 0
         End If
     End Sub
 

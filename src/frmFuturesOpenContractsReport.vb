@@ -199,6 +199,7 @@ Public Class frmFuturesOpenContractsReport
                 m_rptReport.DataDefinition.FormulaFields("Firm").Text = "'" & Common.clsCommon.SystemSettings.FirmEn & "'"
             End If
             CrystalReportViewer1.DisplayGroupTree = False
+            If CrystalReportViewer1.ReportSource IsNot Nothing Then CrystalReportViewer1.ReportSource.Dispose()
             CrystalReportViewer1.ReportSource = m_rptReport
         Catch ex As Exception
             MessageBox.Show(ex.Message)
@@ -207,9 +208,10 @@ Public Class frmFuturesOpenContractsReport
 
     Private Sub txtPortfolio_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtPortfolio.Leave
         Try
-            ' CustId is reset first so an empty or unknown entry cannot keep the previous
-            ' customer's ID.
+            ' CustId and the name are reset first so an empty, unknown or non-numeric entry cannot
+            ' keep the previous customer.
             CustId = 0
+            lblPrfName.Text = ""
             If txtPortfolio.Text <> "" Then
                 Dim dt As New DataTable
                 dt = clsCust.GetCustomerDetails(CInt(txtPortfolio.Text), Nothing)

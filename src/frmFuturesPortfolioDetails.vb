@@ -92,10 +92,10 @@ Public Class frmFuturesPortfolioDetails
             cr = New rptFuturesPortfolioDetails
             cr.Database.Tables("rptFuturesPortfolioDetails").SetDataSource(dsReports.rptFuturesPortfolioDetails)
             ' Portfolio is left unquoted so Crystal reads it as a number. The other formulas are
-            ' wrapped in single quotes to make them string literals.
+            ' wrapped in single quotes to make them string literals; a quote inside a name is doubled.
             cr.DataDefinition.FormulaFields.Item("Portfolio").Text = txtPortfolio.Text
-            cr.DataDefinition.FormulaFields.Item("PortfolioName").Text = "'" & lblPrfName.Text & "'"
-            cr.DataDefinition.FormulaFields.Item("PrfType").Text = "'" & cmbPortfolioType.Text & "'"
+            cr.DataDefinition.FormulaFields.Item("PortfolioName").Text = "'" & lblPrfName.Text.Replace("'", "''") & "'"
+            cr.DataDefinition.FormulaFields.Item("PrfType").Text = "'" & cmbPortfolioType.Text.Replace("'", "''") & "'"
             cr.DataDefinition.FormulaFields.Item("UserID").Text = "'" & CommonUser.UserId & "'"
             ' The dates are turned into text with the current culture's date format.
             cr.DataDefinition.FormulaFields("ReportTitle").Text = "'" & "كشف تفصيلي من تاريخ " & dtFromDate.Value.Date & " الى تاريخ " & dtUpToDate.Value.Date & "'"
@@ -105,6 +105,7 @@ Public Class frmFuturesPortfolioDetails
                 cr.DataDefinition.FormulaFields.Item("Firm").Text = "'" & Common.clsCommon.SystemSettings.FirmEn & "'"
             End If
             CrystalReportViewer1.DisplayGroupTree = False
+            If CrystalReportViewer1.ReportSource IsNot Nothing Then CrystalReportViewer1.ReportSource.Dispose()
             CrystalReportViewer1.ReportSource = cr
 
         Catch ex As Exception

@@ -204,7 +204,7 @@ Public Class frmFuturesPortfolioEvaluation
                 dm = cls_Accounting.GetAccountBalance(Marginsint, dtUpToDate.Value.Date.AddDays(-1), chkVirtual.Checked, Common.clsAccounting.DueDate.Settlement, Nothing, False, 0, 0, Common.clsCommon.AddingTradingBalanceType.None, 0)
                 im = cls_Accounting.GetAccountBalance(Marginsint, dtUpToDate.Value.Date, chkVirtual.Checked, Common.clsAccounting.DueDate.Settlement, Nothing, False, 0, 0, Common.clsCommon.AddingTradingBalanceType.None, 0)
                 mm = cls_Accounting.GetAccountBalance(Marginsmargin, dtUpToDate.Value.Date, chkVirtual.Checked, Common.clsAccounting.DueDate.Settlement, Nothing, False, 0, 0, Common.clsCommon.AddingTradingBalanceType.None, 0)
-                Marginsvm = CInt(cls_Accounting.GetAccountBalance(Marginsvm, dtUpToDate.Value.Date, chkVirtual.Checked, Common.clsAccounting.DueDate.Settlement, Nothing, False, 0, 0, Common.clsCommon.AddingTradingBalanceType.None, 0))
+                vm = cls_Accounting.GetAccountBalance(Marginsvm, dtUpToDate.Value.Date, chkVirtual.Checked, Common.clsAccounting.DueDate.Settlement, Nothing, False, 0, 0, Common.clsCommon.AddingTradingBalanceType.None, 0)
                 vml = cls_Accounting.GetAccountBalance(Marginsvmloss, dtUpToDate.Value.Date, chkVirtual.Checked, Common.clsAccounting.DueDate.Settlement, Nothing, False, 0, 0, Common.clsCommon.AddingTradingBalanceType.None, 0)
 
                 ten = clsReg.GetFuturesPortfolioParameters(im, dm, mm, vm, vml, Common.clsInternationalMarkets.PortfolioParameters.TenVariation)
@@ -240,9 +240,9 @@ Public Class frmFuturesPortfolioEvaluation
             rpt.DataDefinition.FormulaFields.Item("Balance").Text = Balance
             rpt.DataDefinition.FormulaFields.Item("Portfolio").Text = txtPortfolio.Text
             ' String values are wrapped in single quotes so the report formula reads them as text
-            ' literals. Numeric fields such as Balance are set bare.
-            rpt.DataDefinition.FormulaFields.Item("PortfolioName").Text = "'" & lblPrfName.Text & "'"
-            rpt.DataDefinition.FormulaFields.Item("PrfType").Text = "'" & cmbPortfolioType.Text & "'"
+            ' literals, with a quote inside a name doubled. Numeric fields such as Balance are set bare.
+            rpt.DataDefinition.FormulaFields.Item("PortfolioName").Text = "'" & lblPrfName.Text.Replace("'", "''") & "'"
+            rpt.DataDefinition.FormulaFields.Item("PrfType").Text = "'" & cmbPortfolioType.Text.Replace("'", "''") & "'"
             ' CurrentUser must be set before the report is run, because this line reads
             ' CommonUser.UserId.
             rpt.DataDefinition.FormulaFields.Item("UserID").Text = "'" & CommonUser.UserId & "'"
@@ -255,6 +255,7 @@ Public Class frmFuturesPortfolioEvaluation
             End If
 
             CrystalReportViewer1.DisplayGroupTree = False
+            If CrystalReportViewer1.ReportSource IsNot Nothing Then CrystalReportViewer1.ReportSource.Dispose()
             CrystalReportViewer1.ReportSource = rpt
 
         Catch ex As Exception

@@ -156,6 +156,7 @@ Public Class frmRequiredMarginReport
                 rptViewer.DataDefinition.FormulaFields("Firm").Text = "'" & Common.clsCommon.SystemSettings.FirmEn & "'"
             End If
             CrystalReportViewer1.DisplayGroupTree = False
+            If CrystalReportViewer1.ReportSource IsNot Nothing Then CrystalReportViewer1.ReportSource.Dispose()
             CrystalReportViewer1.ReportSource = rptViewer
 
         Catch ex As Exception

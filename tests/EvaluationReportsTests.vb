@@ -45,6 +45,7 @@ Public Class EvaluationReportsTests
         Assert.Empty(RunReport(frm))
         Assert.Equal(New Object() {5, 355000.0, 0.0, 74.0}, Figures(Reported(frm, "rptFuturesPortfolioEvaluation").Rows(0)))
         Assert.Equal("-1500", Formula(frm, "Balance"))
+        Assert.Equal("'D''Souza'", Formula(frm, "PortfolioName"))
         Part(Of CheckBox)(frm, "chkVirtual").Checked = True
         Assert.Empty(RunReport(frm))
         Assert.Equal(New Object() {3, 213000.0, 4000.0, 74.0}, Figures(Reported(frm, "rptFuturesPortfolioEvaluation").Rows(0)))
@@ -85,6 +86,7 @@ Public Class EvaluationReportsTests
         Assert.Equal(New Object() {4, 6}, Column(legs, "openContracts"))
         Assert.Equal(New Object() {ids(1), 0}, Column(legs, "closeDeal"))
         Assert.Equal(72.0, legs.Rows(0)("ClosingPrice"))
+        Assert.Equal("'O''Brien'", Formula(frm, "PortfolioName"))
         frm.Close()
     End Sub
 

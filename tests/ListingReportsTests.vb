@@ -20,6 +20,10 @@ Public Class ListingReportsTests
         Assert.Equal(New Object() {"CLH25"}, Column(prices, "Ticker"))
         Assert.Equal(New Object() {71.5}, Column(prices, "Price"))
         Assert.Equal("'شركة الوساطة'", Formula(frm, "Firm"))
+        ' Without all contracts, those delivered after the chosen date stay, though delivered since.
+        Part(Of CheckBox)(frm, "chkAll").Checked = False
+        Assert.Empty(RunReport(frm))
+        Assert.Equal(New Object() {"CLH25"}, Column(Reported(frm, "rptFuturesClosingPrices"), "Ticker"))
         frm.Close()
     End Sub
 
@@ -43,7 +47,7 @@ Public Class ListingReportsTests
         Dim box As TextBox = Part(Of TextBox)(frm, "txtPortfolio")
         box.Focus()
         Answering(Sub() GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(box, {New KeyEventArgs(Keys.Control Or Keys.F)}), {}, Picking("TR5002"))
-        Assert.Equal({"5002", "سارة"}, {box.Text, Part(Of Label)(frm, "lblPrfName").Text})
+        Assert.Equal({"5002", "D'Souza"}, {box.Text, Part(Of Label)(frm, "lblPrfName").Text})
         Assert.Empty(Answering(Sub() frm.SelectNextControl(box, True, True, True, True), {}))
         Assert.Empty(RunReport(frm))
         Assert.Equal(New Object() {ids(2)}, Column(Reported(frm, "rptFuturesOpenPosition"), "openDeal"))
@@ -110,6 +114,20 @@ Public Class ListingReportsTests
         Assert.Equal("*2" & If(ids(0) < 100, "00", "") & ids(0) & "*", invoices.Rows(0)("BarCode"))
         Assert.StartsWith("'I hereby approve", Formula(frm, "Delegation"))
         frm.Close()
+        ' Grouped invoices for a broker with no grouped report print one a deal.
+        frm = Open("frmFuturesInvoices")
+        Common.clsCommon.SystemSettings.GroupInternationalInvoices = True
+        Try
+            Part(Of DateTimePicker)(frm, "dtFromDate").Value = March2025
+            Part(Of DateTimePicker)(frm, "dtUpToDate").Value = New Date(2025, 3, 31)
+            Part(Of CheckBox)(frm, "chkPortfolio").Checked = True
+            Enter(frm, "txtPortfolio", "5001")
+            Assert.Empty(RunReport(frm))
+            Assert.Equal(New Object() {ids(0), ids(1)}, Column(Reported(frm, "prtFuturesInvoices"), "ID"))
+            frm.Close()
+        Finally
+            Common.clsCommon.SystemSettings.GroupInternationalInvoices = False
+        End Try
     End Sub
 
 End Class

@@ -20,7 +20,7 @@ Friend Module ReportData
         Insert("INSERT INTO brkInternalBrokers (AccountNumber, IntBrokerNameAr) VALUES (31, 'وسيط داخلي')")
         Dim accounts As New List(Of Integer)
         For Each number As Integer In {5001, 5002}
-            Dim customer As Integer = Insert("INSERT INTO brkCustomers (AccountNumber, CustomerNameAr, CustomerNameEn) VALUES (@N, @A, 'Customer')", "@N", number, "@A", If(number = 5001, "أحمد", "سارة"))
+            Dim customer As Integer = Insert("INSERT INTO brkCustomers (AccountNumber, CustomerNameAr, CustomerNameEn) VALUES (@N, @A, 'Customer')", "@N", number, "@A", If(number = 5001, "O'Brien", "D'Souza"))
             Dim link As Integer = Insert("INSERT INTO cmnInternationalMarketCustomers (Customer) VALUES (@C)", "@C", customer)
             Insert("INSERT INTO cmnFuturesCustomersLink (TradeNumber, CustomerID) VALUES (@T, @C)", "@T", "TR" & number, "@C", link)
             accounts.Add(Insert("INSERT INTO cmnInternationalMarketCustomersDetails (Customer, AccountType, InternalBroker) VALUES (@C, 1, @B)", "@C", link, "@B", If(number = 5001, 31, 0)))

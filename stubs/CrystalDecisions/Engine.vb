@@ -18,8 +18,10 @@ Namespace CrystalDecisions.CrystalReports.Engine
             End Get
         End Property
 
+        ''' <summary>The report's tables; a bare ReportClass has no layout loaded, so it has none.</summary>
         Public ReadOnly Property Database() As Database
             Get
+                If Me.GetType() Is GetType(ReportClass) Then Throw New InvalidOperationException("No report layout is loaded.")
                 Return m_Database
             End Get
         End Property
