@@ -150,9 +150,9 @@ Public Class frmFutureTransactions
 
             If Not (myrow Is Nothing) Then
                 ' Indexes follow the column order of the SELECT above, where column 0 is the
-                ' ticker.
+                ' ticker and column 4 the product name.
                 Me.txtTicker.Text = myrow(0)
-                Me.lblFutureName.Text = myrow(1)
+                Me.lblFutureName.Text = myrow(4)
             End If
         End If
 
@@ -172,6 +172,8 @@ Public Class frmFutureTransactions
                 Exit Sub
             End If
 
+            ' Text that is not a number leaves the name empty, which the save check refuses.
+            Me.lblBrokerName.Text = ""
             If IsNumeric(txtBroker.Text) Then
 
                 ' txtBroker holds the broker's account number. The ID stored in the record (Broker
@@ -301,7 +303,7 @@ Public Class frmFutureTransactions
 
                 Me.lblAccount.Text = CStr(intAcc)
 
-                If Me.lblAccount.Text <> "0" Or Me.lblFutureID.Text <> "0" Or Me.cmbMarkets.Text <> "" Then
+                If Me.lblAccount.Text <> "0" And Me.lblFutureID.Text <> "0" And Me.cmbMarkets.Text <> "" Then
                     Dim dtCheckComm As New DataTable
                     dtCheckComm = Me.clsF.CheckCustomerCommission(CInt(Me.lblAccount.Text), CInt(Me.clsF.GetFutureProductIDByFutureID(CInt(Me.lblFutureID.Text), Nothing)), CInt(Me.cmbMarkets.SelectedValue), CInt(Me.cmbMarkets.SelectedValue), False)
                     If dtCheckComm.Rows.Count > 0 Then
@@ -398,6 +400,7 @@ Public Class frmFutureTransactions
         Me.lblStatus.Text = 0
         Me.lblFutureID.Text = 0
         Me.lblAccount.Text = 0
+        Me.lblBrkID.Text = 0
 
     End Sub
 
@@ -457,14 +460,15 @@ Public Class frmFutureTransactions
     ''' </summary>
     Private Sub txtQuantity_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtQuantity.Leave
         Try
-            If (Me.lblBrkID.Text <> "0" Or Me.lblFutureID.Text <> "0" Or Me.cmbMarkets.Text <> "") Then
+            If (Me.lblBrkID.Text <> "0" And Me.lblFutureID.Text <> "0" And Me.cmbMarkets.Text <> "") Then
                 BrokerCommission = clsF.GetFutureBrokerCommission(Me.cmbMarkets.SelectedValue, _
                                                              BrokerMinCommission, _
                                                              CInt(Me.lblBrkID.Text), _
                                                              CInt(clsF.GetFutureProductIDByFutureID(CInt(Me.lblFutureID.Text), Nothing)), _
                                                              Nothing, _
                                                              CInt(Me.cmbMarkets.SelectedValue))
-                If IsNumeric(txtQuantity.Text) Then
+                ' As in the broker handler, a rate of -1 (no commission schedule) leaves the box as it was.
+                If BrokerCommission <> -1 And IsNumeric(txtQuantity.Text) Then
                     Dim intComm As Double
                     intComm = Val(txtQuantity.Text) * Me.BrokerCommission
                     If intComm > BrokerMinCommission Then
@@ -475,7 +479,7 @@ Public Class frmFutureTransactions
                 End If
             End If
 
-            If (Me.lblAccount.Text <> "0" Or Me.lblFutureID.Text <> "0" Or Me.cmbMarkets.Text <> "") Then
+            If (Me.lblAccount.Text <> "0" And Me.lblFutureID.Text <> "0" And Me.cmbMarkets.Text <> "") Then
                 Dim dtCheckComm As New DataTable
                 dtCheckComm = Me.clsF.CheckCustomerCommission(CInt(Me.lblAccount.Text), CInt(Me.clsF.GetFutureProductIDByFutureID(CInt(Me.lblFutureID.Text), Nothing)), CInt(Me.cmbMarkets.SelectedValue), CInt(Me.cmbMarkets.SelectedValue), False)
                 If dtCheckComm.Rows.Count > 0 Then
@@ -523,7 +527,7 @@ Public Class frmFutureTransactions
         Try
             If IsNumeric(txtPrice.Text) And IsNumeric(txtQuantity.Text) Then
                 Me.lblAmount.Text = Val(txtPrice.Text) * Val(txtQuantity.Text)
-            Else : Me.lblAmount.Text = ""
+            Else : Me.lblAmount.Text = 0
             End If
             If IsNumeric(txtBrokerPrice.Text) And IsNumeric(txtQuantity.Text) Then
                 Me.lblBrokerAmount.Text = Val(txtBrokerPrice.Text) * Val(txtQuantity.Text)

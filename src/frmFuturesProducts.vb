@@ -265,6 +265,12 @@ Public Class frmFuturesProducts
             End If
         Catch ex As Exception
             MessageBox.Show(ex.Message)
+            ' A failure before the commit, such as an empty commission or margin box, undoes the
+            ' whole save.
+            If Not Transaction.Connection Is Nothing Then
+                Transaction.Rollback()
+                Cancel = True
+            End If
         End Try
     End Sub
 

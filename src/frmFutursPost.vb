@@ -106,6 +106,7 @@ Public Class frmFutursPost
             ' The manual closing dialog and the closure header run before BeginTransaction, so a
             ' later rollback does not undo them.
             MClosing.ShowDialog()
+            MClosing.Dispose()
             Dim ClosureCode As Integer
             ClosureCode = clsF.AddClosureHeader(dtDate.Value.Date)
             Dim CheckFutureVouchers As Boolean = False

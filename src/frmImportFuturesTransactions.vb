@@ -76,6 +76,8 @@ Public Class frmImportFuturesTransactions
         Try
             Dim mStr As String
             If txtBrowse.Text = "" Then Exit Sub
+            ' The checks let clicks through while they run, so the button is off until the import ends.
+            btnImport.Enabled = False
             If chkClosingPrices.Checked Then
                 'Import Closing Prices
                 If Me.ImportClosingPrice() Then MessageBox.Show("DONE")
@@ -107,6 +109,8 @@ Public Class frmImportFuturesTransactions
             End If
         Catch ex As Exception
             MessageBox.Show(ex.Message)
+        Finally
+            btnImport.Enabled = True
         End Try
     End Sub
 
@@ -293,9 +297,8 @@ Public Class frmImportFuturesTransactions
                 dr("RefID") = dr(11)
 
                 If CustomerComm.Rows.Count > 0 Then
-                    ' A commission row with a null rate sets the stop flag without adding to
-                    ' FuturesTable. If that is the only problem, the import ends with no report
-                    ' shown.
+                    ' A commission row with a null rate sets the stop flag and is listed in
+                    ' OrderDetails, which joins FuturesTable's report below.
                     If CustomerComm.Rows(0)("Commission") Is DBNull.Value Then
 
                         CustomerRow = OrderDetails.NewRow
@@ -366,8 +369,8 @@ Public Class frmImportFuturesTransactions
                     UndefinedProducts = True
                 End If
             Next
-            ' Any failed row stops the import before the insert. The report is shown only when
-            ' FuturesTable has rows.
+            ' Any failed row stops the import before the insert, and the report lists them all.
+            FuturesTable.Merge(OrderDetails)
             If UndefinedProducts Then
                 If FuturesTable.Rows.Count <> 0 Then
                     If common.clscommon.SystemSettings.CurentLanguage = Utilities.clsLanguage.Language.Arabic Then
@@ -556,6 +559,7 @@ Public Class frmImportFuturesTransactions
             MessageBox.Show(ex.Message)
         Finally
             cnPririnor.Close()
+            If Not cnOutlook Is Nothing Then cnOutlook.Close()
             Prog.Value = 0
         End Try
     End Function
@@ -612,7 +616,7 @@ Public Class frmImportFuturesTransactions
             Return ShowOnReportTable
 
         Catch ex As Exception
-            MessageBox.Show(ex.Message)
+            Throw ex
         End Try
 
     End Function
@@ -664,7 +668,7 @@ Public Class frmImportFuturesTransactions
             Return ShowOnReportTable
 
         Catch ex As Exception
-            MessageBox.Show(ex.Message)
+            Throw ex
         End Try
 
 
@@ -767,7 +771,7 @@ Public Class frmImportFuturesTransactions
             Return tblShowOnReport
 
         Catch ex As Exception
-            MessageBox.Show(ex.Message)
+            Throw ex
         End Try
     End Function
 
@@ -1089,9 +1093,16 @@ Public Class frmImportFuturesTransactions
             End Try
 
             dataprint = New Common.frmPrintToDefine
-            ' After this call dt holds only known futures, with column 0 as their ID. Repeated
-            ' unknown tickers are dropped as well.
+            ' After this call dt holds only known futures, with column 0 as their ID. The unknown
+            ' tickers are dropped and listed, each once.
             obj = CheckFuturesForPrices(dt)
+            If obj.Rows.Count <> 0 Then
+                MessageBox.Show("يوجد عقود غير معرفة")
+                dataprint.ReportCaption = "الرمز الحرفي"
+                dataprint.ReportHeader = "كشف بالعقود غير المعرفة"
+                dataprint.ReportTable = obj
+                dataprint.ShowDialog()
+            End If
             CurrentTable = New DataTable
             If Common.clsCommon.SystemSettings.FutureClosingPriceChangePercent <> 0 Then
                 ErrorTable = New DataTable
@@ -1203,11 +1214,12 @@ Public Class frmImportFuturesTransactions
 
         Finally
             cnPririnor.Close()
+            If Not cnn Is Nothing Then cnn.Close()
         End Try
     End Function
 
     ''' <summary>
-    ''' Unlike the other checks, this one rethrows its error, so ImportClosingPrice rolls back and
+    ''' Like the other checks, this one rethrows its error, so ImportClosingPrice rolls back and
     ''' shows the message.
     ''' </summary>
     Private Function CheckFuturesForPrices(ByRef dt As DataTable) As DataTable
@@ -1562,7 +1574,7 @@ Public Class frmImportFuturesTransactions
 
 
         Catch ex As Exception
-            trans.Rollback()
+            If Not trans Is Nothing Then trans.Rollback()
             Throw ex
 
         Finally

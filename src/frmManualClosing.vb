@@ -83,7 +83,7 @@ Partial Public Class frmManualClosing
             Dim item As ListViewItem
             For Each row In dtH.Rows
                 item = New ListViewItem(row("OrderID").ToString)
-                item.SubItems.Add(Format(row("TradeDate").ToString(), "Short Date"))
+                item.SubItems.Add(Format(row("TradeDate"), "Short Date"))
                 item.SubItems.Add(row("AccountNumber").ToString)
                 item.SubItems.Add(row("CustomerNameAr").ToString)
                 item.SubItems.Add(row("Ticker").ToString)
@@ -150,7 +150,7 @@ Partial Public Class frmManualClosing
             Dim item As ListViewItem
             For Each row In dtD.Rows
                 item = New ListViewItem(row("OrderID").ToString)
-                item.SubItems.Add(Format(row("TradeDate").ToString(), "Short Date"))
+                item.SubItems.Add(Format(row("TradeDate"), "Short Date"))
                 item.SubItems.Add(row("Ticker").ToString)
                 item.SubItems.Add(row("Quantity").ToString)
                 item.SubItems.Add(row("Price").ToString)
@@ -244,11 +244,17 @@ Partial Public Class frmManualClosing
     End Sub
 
     Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
+        Dim trans As SqlClient.SqlTransaction
         Try
             Dim closureId As Integer
-            ' One closure header is created per save, dated with m_Date, before any detail rows
-            ' are written.
-            closureId = clsF.AddClosureHeader(m_Date, Nothing)
+            ' Nothing is stored unless an open deal and a closing deal are checked.
+            If lstH.CheckedItems.Count = 0 Or lstD.CheckedItems.Count = 0 Then Exit Sub
+            ' The closure header, dated with m_Date, and every detail row are written in one
+            ' transaction, so a save that fails partway leaves nothing behind. The Finally block
+            ' rolls back what is not committed and closes the connection on every exit path.
+            cnPririnor.Open()
+            trans = cnPririnor.BeginTransaction
+            closureId = clsF.AddClosureHeader(m_Date, trans)
             Dim cmdH, cmd As New SqlClient.SqlCommand
             cmd.CommandType = CommandType.StoredProcedure
             cmd.Connection = cnPririnor
@@ -258,9 +264,8 @@ Partial Public Class frmManualClosing
             cmd.Parameters.Add("@closeContracts", GetType(Integer))
             cmdH.CommandText = "INSERT INTO prtFuturesDealsClosureDetails (closureId, openDeal, openContracts, closeDeal, closeContracts) VALUES (@closureId, @openDeal, @openContracts, @closeDeal, @closeContracts)"
             cmdH.Connection = cnPririnor
-            ' ExecuteNonQuery needs an open connection. The Finally block closes it on every exit
-            ' path, including the early Exit Sub calls.
-            cnPririnor.Open()
+            cmd.Transaction = trans
+            cmdH.Transaction = trans
             Dim dt As New DataTable
             Dim x, y As ListViewItem
             Dim Quant As Integer
@@ -282,16 +287,16 @@ Partial Public Class frmManualClosing
                     ' closing deal with 5 open closes 3, and the 2 left over are reopened on the
                     ' closing deal.
                     If Quant <= CInt(y.SubItems(7).Text) Then
-                        If clsF.CheckPosition(y.SubItems(5).Text, Nothing) = False Then
+                        If clsF.CheckPosition(y.SubItems(5).Text, trans) = False Then
                             MessageBox.Show("Error In Closing")
-                            ' The closure header and any earlier rows have already been written by
-                            ' this point, and the list is not refreshed.
+                            ' The Finally block rolls back the header and any earlier rows; the
+                            ' list is not refreshed.
                             Exit Sub
                         End If
                         ' An existing closure row for the open deal is updated through
                         ' CloseFuturesPosition. Without one, a new detail row is inserted under
                         ' this save's closure header.
-                        dt = clsF.GetClosedPositionDetails(x.SubItems(9).Text, Nothing)
+                        dt = clsF.GetClosedPositionDetails(x.SubItems(9).Text, trans)
                         If dt.Rows.Count > 0 Then
                             cmd.Parameters.Item("@id").Value = dt.Rows(0).Item("ID")
                             cmd.Parameters.Item("@closeDeal").Value = CInt(y.SubItems(5).Text)
@@ -320,11 +325,11 @@ Partial Public Class frmManualClosing
                         ' against zero contracts.
                         Quant = 0
                     Else
-                        If clsF.CheckPosition(x.SubItems(9).Text, Nothing) = False Then
+                        If clsF.CheckPosition(x.SubItems(9).Text, trans) = False Then
                             MessageBox.Show("Error In Closing")
                             Exit Sub
                         End If
-                        dt = clsF.GetClosedPositionDetails(y.SubItems(5).Text, Nothing)
+                        dt = clsF.GetClosedPositionDetails(y.SubItems(5).Text, trans)
                         If dt.Rows.Count > 0 Then
                             cmd.Parameters.Item("@id").Value = dt.Rows(0).Item("ID")
                             cmd.Parameters.Item("@closeDeal").Value = CInt(x.SubItems(9).Text)
@@ -351,10 +356,12 @@ Partial Public Class frmManualClosing
                     End If
                 Next
             Next
+            trans.Commit()
             FillListView()
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         Finally
+            If Not trans Is Nothing AndAlso Not trans.Connection Is Nothing Then trans.Rollback()
             cnPririnor.Close()
         End Try
     End Sub
@@ -418,7 +425,7 @@ Partial Public Class frmManualClosing
                 If SystemSettings.CurentLanguage = Utilities.clsLanguage.Language.Arabic Then
                     strSQL = "SELECT  convert(nvarchar,ID), convert(nvarchar,AccountNumber) as [رقم العميل], CustomerNameAr as [اسم العميل] FROM  brkCustomers"
                 Else
-                    strSQL = "SELECT  convert(nvarchar,ID), convert(nvarchar,AccountNumber) as [Account Number], CustomerNameAr as [Customer Name] FROM  brkCustomers"
+                    strSQL = "SELECT  convert(nvarchar,ID), convert(nvarchar,AccountNumber) as [Account Number], CustomerNameEn as [Customer Name] FROM  brkCustomers"
                 End If
                 browserItem.BrowserColumnsWidth = columnsWd
             End If

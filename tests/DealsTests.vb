@@ -66,6 +66,24 @@ Public Class DealsTests
     End Sub
 
     <Fact>
+    Public Sub TheBrokersCommissionWaitsForABrokerAndStaysWhenTheBrokerHasNoFile()
+        Setup("YMZ26", 702, 9003)
+        Insert("INSERT INTO cmnBrokers (AccountNumber, BrokerNameAr, InternationalBroker) VALUES (703, 'وسيط بلا عمولة', 1)")
+        Dim frm As Form = Open("frmFutureTransactions")
+        Click(frm, "btnNew")
+        Part(Of ComboBox)(frm, "cmbMarkets").SelectedValue = 1
+        Enter(frm, "txtTicker", "YMZ26")
+        Enter(frm, "txtQuantity", "10")
+        Type(frm, "txtBrokerPrice", "4499")
+        Type(frm, "txtBroker", "703")
+        Assert.Equal({"لا يوجد ملف عمولة لهذا الوسيط"}, Answering(Sub() frm.SelectNextControl(Part(Of Control)(frm, "txtBroker"), True, True, True, True), {}))
+        Dim commission As String = Part(Of TextBox)(frm, "txtBrokerCommission").Text
+        Enter(frm, "txtQuantity", "12")
+        Assert.Equal(commission, Part(Of TextBox)(frm, "txtBrokerCommission").Text)
+        frm.Close()
+    End Sub
+
+    <Fact>
     Public Sub AWrongTickerIsMarkedAndTheDealIsNotSaved()
         Dim frm As Form = Open("frmFutureTransactions")
         Click(frm, "btnNew")

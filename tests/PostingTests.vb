@@ -99,6 +99,10 @@ Public Class PostingTests
         Part(Of CheckBox)(closing, "chkCustomer").Checked = True
         Enter(closing, "txtCustomer", "7002")
         Click(closing, "btnFill")
+        ' Saving with nothing checked stores no closure.
+        Dim closures As Object = Rows("SELECT COUNT(*) FROM prtFuturesDealsClosure").Rows(0)(0)
+        Assert.Empty(Answering(Sub() Click(closing, "btnSave"), {}))
+        Assert.Equal(closures, Rows("SELECT COUNT(*) FROM prtFuturesDealsClosure").Rows(0)(0))
         Part(Of ListView)(closing, "lstH").Items.Cast(Of ListViewItem).First(Function(i) i.Text = "M-3").Checked = True
         Part(Of ListView)(closing, "lstD").Items.Cast(Of ListViewItem).First(Function(i) i.Text = "M-2").Checked = True
         Assert.Empty(Answering(Sub() Click(closing, "btnSave"), {}))

@@ -80,6 +80,21 @@ Public Class ReferenceDataTests
     End Sub
 
     <Fact>
+    Public Sub AProductWithAnEmptyBrokerCommissionIsNeitherSavedNorShownAsSaved()
+        NewProduct("NGL")
+        Dim frm As Form = Open("frmFuturesProducts")
+        Click(frm, "btnNew")
+        Type(frm, "txtTicker", "NG")
+        Type(frm, "txtName", "Natural Gas")
+        Type(frm, "txtContractSize", "10000")
+        Part(Of ComboBox)(frm, "combCurrency").SelectedValue = 1
+        Assert.Single(Answering(Sub() Click(frm, "btnSave"), {}))
+        Assert.Empty(Rows("SELECT ID FROM cmnFuturesProducts WHERE Ticker = 'NG'").Rows)
+        Assert.False(Part(Of Button)(frm, "btnMonth").Enabled)
+        frm.Close()
+    End Sub
+
+    <Fact>
     Public Sub MonthsAreAddedAndSteppedWithinTheirProduct()
         Dim other As Integer = NewProduct("OTHER")
         Insert("INSERT INTO cmnFuturesMonths (FutureProductID, Month) VALUES (@P, 1)", "@P", other)

@@ -89,6 +89,19 @@ Public Class TransactionImportTests
         Assert.Equal(New Object() {"TR9999"}, Column(listed(2), "FieldToPrint"))
         Assert.Empty(Rows("SELECT ID FROM prtFuturesPortfolioTransactions WHERE OrderID IN ('U-1', 'U-2')").Rows)
         frm.Close()
+        ' A customer's commission file without a rate is listed too.
+        Dim noRate As String = "UPDATE cmnFuturesCustomerDetails SET Commission = @R WHERE CustomerCommissionID IN " &
+            "(SELECT d.ID FROM cmnInternationalMarketCustomersDetails d INNER JOIN cmnFuturesCustomersLink l ON l.CustomerID = d.Customer WHERE l.TradeNumber = 'TR6002'); SELECT 1"
+        Rows(noRate, "@R", DBNull.Value)
+        Try
+            frm = OpenImport("statement.xls")
+            listed.Clear()
+            Assert.Contains("يوجد عملاء غير معرفة عمولاتهم", Import(frm, Function(text) DialogResult.No, listed))
+            Assert.Equal(New Object() {"TR6002 - ZC"}, Column(listed.Last(), "TradeNo"))
+            frm.Close()
+        Finally
+            Rows(noRate, "@R", 2.5)
+        End Try
     End Sub
 
     <Fact>
@@ -100,9 +113,11 @@ Public Class TransactionImportTests
         Part(Of CheckBox)(frm, "chkClosingPrices").Checked = True
         Dim listed As New List(Of DataTable)
         Dim shown As List(Of String) = Import(frm, Function(text) DialogResult.Yes, listed)
+        Assert.Contains("يوجد عقود غير معرفة", shown)
         Assert.Contains("يوجد اسعار خارج الحد المسموح", shown)
         Assert.Equal("DONE", shown.Last())
-        Assert.Equal(New Object() {"ZCH26", 470.0, 420.0}, listed.Single().Rows(0).ItemArray)
+        Assert.Equal(New Object() {"ZCZ99"}, Column(listed(0), "FieldToPrint"))
+        Assert.Equal(New Object() {"ZCH26", 470.0, 420.0}, listed(1).Rows(0).ItemArray)
         Assert.Equal(470.0, Rows("SELECT Price FROM prtFuturesClosingPrices WHERE Future = @F AND Date = '2026-01-15'", "@F", future).Rows(0)(0))
         frm.Close()
     End Sub
