@@ -11,7 +11,7 @@ TDS_PORT=${TDS_PORT:-1433}
 CONFIG=example/App.config
 # The login the forms use, as the example's settings give it.
 DB_NAME=$(grep -o 'Initial Catalog=[^;]*' $CONFIG | head -1 | cut -d= -f2)
-DB_USER=$(grep -o 'User ID=[^;]*' $CONFIG | head -1 | cut -d= -f2)
+DB_USER=$(grep -o 'User ID=[^;"]*' $CONFIG | head -1 | cut -d= -f2)
 DB_PASSWORD=$(grep -o 'key="DataSourcePassword" value="[^"]*"' $CONFIG | sed 's/.*value="//; s/"$//')
 mkdir -p "$DATA"
 
