@@ -15,6 +15,15 @@ Public Class frmGeneralForm
     End Sub
 
     ''' <summary>
+    ''' Mono refuses to close a form while a bound number box is empty; the form closes as it does
+    ''' on .NET, unless a FormClosing handler cancels.
+    ''' </summary>
+    Protected Overrides Sub OnFormClosing(ByVal e As FormClosingEventArgs)
+        e.Cancel = False
+        MyBase.OnFormClosing(e)
+    End Sub
+
+    ''' <summary>
     ''' The designers list a DataSet with "Table.Column" members in their combo boxes; Mono's combo
     ''' cannot find a value through such a path, so each one is pointed at its table. Mono's date
     ''' picker takes only text in the form it shows itself, so bound dates reach it in that form.

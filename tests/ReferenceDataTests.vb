@@ -92,6 +92,7 @@ Public Class ReferenceDataTests
         Assert.Empty(Rows("SELECT ID FROM cmnFuturesProducts WHERE Ticker = 'NG'").Rows)
         Assert.False(Part(Of Button)(frm, "btnMonth").Enabled)
         frm.Close()
+        Assert.True(frm.IsDisposed)
     End Sub
 
     <Fact>
