@@ -63,7 +63,7 @@ case "${1:-}" in
     start_sqlserver
     # A display of its own for the forms: the first free number from 90, no access control.
     display=90
-    while [ -e /tmp/.X$display-lock ]; do display=$((display + 1)); done
+    while [ -e /tmp/.X$display-lock ] || [ -e /tmp/.X11-unix/X$display ]; do display=$((display + 1)); done
     Xvfb :$display -screen 0 1280x1024x24 -ac -nolisten tcp >"$DATA/xvfb.log" 2>&1 &
     xvfb=$!
     trap 'kill $xvfb 2>/dev/null' EXIT
