@@ -76,7 +76,7 @@ Public Class DealsTests
         Enter(frm, "txtQuantity", "10")
         Type(frm, "txtBrokerPrice", "4499")
         Type(frm, "txtBroker", "703")
-        Assert.Equal({"لا يوجد ملف عمولة لهذا الوسيط"}, Answering(Sub() frm.SelectNextControl(Part(Of Control)(frm, "txtBroker"), True, True, True, True), {}))
+        Assert.Equal({"لا يوجد ملف عمولة لهذا الوسيط"}, Leaving(frm, "txtBroker"))
         Dim commission As String = Part(Of TextBox)(frm, "txtBrokerCommission").Text
         Enter(frm, "txtQuantity", "12")
         Assert.Equal(commission, Part(Of TextBox)(frm, "txtBrokerCommission").Text)

@@ -40,9 +40,14 @@ Friend Module FormDriver
     ''' <summary>Types into the box and leaves it for the next one, as the Tab key does.</summary>
     Public Sub Enter(ByVal frm As Form, ByVal name As String, ByVal text As String)
         Type(frm, name, text)
-        Dim shown As List(Of String) = Answering(Sub() frm.SelectNextControl(Part(Of Control)(frm, name), True, True, True, True), {})
+        Dim shown As List(Of String) = Leaving(frm, name)
         Assert.True(shown.Count = 0, String.Join(vbLf, shown))
     End Sub
+
+    ''' <summary>Leaves the box for the next one, as the Tab key does; returns the messages shown.</summary>
+    Public Function Leaving(ByVal frm As Form, ByVal name As String) As List(Of String)
+        Return Answering(Sub() frm.SelectNextControl(Part(Of Control)(frm, name), True, True, True, True), {})
+    End Function
 
     ''' <summary>
     ''' Runs the action; each message box it shows is answered by answer, or with the next of answers

@@ -48,7 +48,7 @@ Public Class ListingReportsTests
         box.Focus()
         Answering(Sub() GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(box, {New KeyEventArgs(Keys.Control Or Keys.F)}), {}, Picking("TR5002"))
         Assert.Equal({"5002", "D'Souza"}, {box.Text, Part(Of Label)(frm, "lblPrfName").Text})
-        Assert.Empty(Answering(Sub() frm.SelectNextControl(box, True, True, True, True), {}))
+        Assert.Empty(Leaving(frm, "txtPortfolio"))
         Assert.Empty(RunReport(frm))
         Assert.Equal(New Object() {ids(2)}, Column(Reported(frm, "rptFuturesOpenPosition"), "openDeal"))
         frm.Close()
