@@ -86,11 +86,11 @@ Public Class frmFuturePortfolio
             SqlTempCustomers.Parameters.Add("@PortfolioType", cmbPortfolioType.SelectedValue)
             ' Taking .Date drops the time, so the parameter is midnight at the start of the chosen
             ' day.
-            SqlTempCustomers.Parameters.Add("@Date", CDate(dtUpToDate.Value.Date))
+            SqlTempCustomers.Parameters.Add("@Date", dtUpToDate.Value.Date)
             SqlDAUnion.Fill(dtTemp)
 
             For Each rowT In dtTemp.Rows
-                rowU = clsP.PrtEvaluation(rowT("AccountNumber"), cmbPortfolioType.SelectedValue, CDate(dtUpToDate.Value.Date), rowT("ID"), IIf(chkVirtual.Checked, True, False), Nothing)
+                rowU = clsP.PrtEvaluation(rowT("AccountNumber"), cmbPortfolioType.SelectedValue, dtUpToDate.Value.Date, rowT("ID"), chkVirtual.Checked, Nothing)
                 ' Customers whose evaluation returns Nothing are left out of the report.
                 If Not rowU Is Nothing Then
                     rowTR = dsReports.rptFuturesPortfolioEvaluation.NewRow
@@ -125,7 +125,7 @@ Public Class frmFuturePortfolio
             rpt.Database.Tables("rptFuturesPortfolioEvaluation").SetDataSource(dsReports.rptFuturesPortfolioEvaluation)
             ' Formula fields hold Crystal formula text, so string values are wrapped in single
             ' quotes to become literals, while Balance is the number 0.
-            rpt.DataDefinition.FormulaFields("Balance").Text = CStr(0)
+            rpt.DataDefinition.FormulaFields("Balance").Text = "0"
             rpt.DataDefinition.FormulaFields("PrfType").Text = "'" & cmbPortfolioType.Text.Replace("'", "''") & "'"
             rpt.DataDefinition.FormulaFields("UserID").Text = "'" & CommonUser.UserId & "'"
             rpt.DataDefinition.FormulaFields("ReportTitle").Text = "'محفظة عقد مستقبلي " & dtUpToDate.Value.Date & "'"

@@ -186,7 +186,7 @@ Public Class frmFutureTransactions
                 BrokerCommission = clsF.GetFutureBrokerCommission(Me.cmbMarkets.SelectedValue, _
                                                              BrokerMinCommission, _
                                                              CInt(Me.lblBrkID.Text), _
-                                                             CInt(clsF.GetFutureProductIDByFutureID(CInt(Me.lblFutureID.Text), Nothing)), _
+                                                             clsF.GetFutureProductIDByFutureID(CInt(Me.lblFutureID.Text), Nothing), _
                                                              Nothing, _
                                                              CInt(Me.cmbMarkets.SelectedValue))
 
@@ -305,7 +305,7 @@ Public Class frmFutureTransactions
 
                 If Me.lblAccount.Text <> "0" And Me.lblFutureID.Text <> "0" And Me.cmbMarkets.Text <> "" Then
                     Dim dtCheckComm As New DataTable
-                    dtCheckComm = Me.clsF.CheckCustomerCommission(CInt(Me.lblAccount.Text), CInt(Me.clsF.GetFutureProductIDByFutureID(CInt(Me.lblFutureID.Text), Nothing)), CInt(Me.cmbMarkets.SelectedValue), CInt(Me.cmbMarkets.SelectedValue), False)
+                    dtCheckComm = Me.clsF.CheckCustomerCommission(CInt(Me.lblAccount.Text), Me.clsF.GetFutureProductIDByFutureID(CInt(Me.lblFutureID.Text), Nothing), CInt(Me.cmbMarkets.SelectedValue), CInt(Me.cmbMarkets.SelectedValue), False)
                     If dtCheckComm.Rows.Count > 0 Then
                         Dim Comm As Double
                         ' Customer commission is quantity × rate plus a fixed addition, floored at
@@ -464,7 +464,7 @@ Public Class frmFutureTransactions
                 BrokerCommission = clsF.GetFutureBrokerCommission(Me.cmbMarkets.SelectedValue, _
                                                              BrokerMinCommission, _
                                                              CInt(Me.lblBrkID.Text), _
-                                                             CInt(clsF.GetFutureProductIDByFutureID(CInt(Me.lblFutureID.Text), Nothing)), _
+                                                             clsF.GetFutureProductIDByFutureID(CInt(Me.lblFutureID.Text), Nothing), _
                                                              Nothing, _
                                                              CInt(Me.cmbMarkets.SelectedValue))
                 ' As in the broker handler, a rate of -1 (no commission schedule) leaves the box as it was.
@@ -481,7 +481,7 @@ Public Class frmFutureTransactions
 
             If (Me.lblAccount.Text <> "0" And Me.lblFutureID.Text <> "0" And Me.cmbMarkets.Text <> "") Then
                 Dim dtCheckComm As New DataTable
-                dtCheckComm = Me.clsF.CheckCustomerCommission(CInt(Me.lblAccount.Text), CInt(Me.clsF.GetFutureProductIDByFutureID(CInt(Me.lblFutureID.Text), Nothing)), CInt(Me.cmbMarkets.SelectedValue), CInt(Me.cmbMarkets.SelectedValue), False)
+                dtCheckComm = Me.clsF.CheckCustomerCommission(CInt(Me.lblAccount.Text), Me.clsF.GetFutureProductIDByFutureID(CInt(Me.lblFutureID.Text), Nothing), CInt(Me.cmbMarkets.SelectedValue), CInt(Me.cmbMarkets.SelectedValue), False)
                 If dtCheckComm.Rows.Count > 0 Then
                     Dim Comm As Double
                     Comm = Val(Me.txtQuantity.Text) * dtCheckComm.Rows(0)("Commission") + dtCheckComm.Rows(0)("AdditionalCommission")

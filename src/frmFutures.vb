@@ -82,7 +82,7 @@ Partial Public Class frmFutures
 
             dr.Close()
             ' Find also runs with -1 when no row came back.
-            Find(CType(currentPosition, Integer))
+            Find(currentPosition)
 
         Catch ex As Exception
             MessageBox.Show(ex.Message)
@@ -133,7 +133,7 @@ Partial Public Class frmFutures
         Try
             ' Val returns 0 for empty or non-numeric text, so only a leading negative number such
             ' as "-5" is rejected here.
-            If Val(txtYear.Text.ToString) < 0 Then
+            If Val(txtYear.Text) < 0 Then
                 Me.errP.SetError(Me.txtYear, "السنة خاطئة")
                 Cancel = True
                 Return

@@ -99,7 +99,7 @@ Partial Public Class frmFuturesBrokerEvaluation
             For Each row In dtBalance.Rows
                 ' This makes one evaluation call per futures contract and account pair. A Nothing
                 ' result means the pair gets no report row.
-                R = Me.clsP.PrtBrokerEvaluation(row("Account"), Me.cmbPortfolioType.SelectedValue, Me.dtUpToDate.Value.Date, row("ID"), BrokerId, row("AccountNumber"), IIf(Me.chkVirtual.Checked, True, False))
+                R = Me.clsP.PrtBrokerEvaluation(row("Account"), Me.cmbPortfolioType.SelectedValue, Me.dtUpToDate.Value.Date, row("ID"), BrokerId, row("AccountNumber"), Me.chkVirtual.Checked)
                 If Not R Is Nothing Then
 
                     Dim row1 As DataRow

@@ -184,7 +184,7 @@ Public Class frmFuturesPortfolioDetails
                 Exit Sub
             Else
                 ' FutureID is passed with the ticker, which is the same ID that 476 sets.
-                lblSecName.Text = clsInt.GetFutureName((txtTicker.Text), FutureID, Nothing)
+                lblSecName.Text = clsInt.GetFutureName(txtTicker.Text, FutureID, Nothing)
             End If
         Catch ex As Exception
             MessageBox.Show(ex.Message)

@@ -113,7 +113,7 @@ Public Class frmFuturesPortfolioEvaluation
 
             For Each row In dt.Rows
 
-                row3 = clsP.PrtEvaluation(CType(txtPortfolio.Text, Integer), CType(cmbPortfolioType.SelectedValue, Integer), dtUpToDate.Value.Date, CType(row("ID"), Integer), CType(IIf(chkVirtual.Checked = True, True, False), Boolean), Nothing)
+                row3 = clsP.PrtEvaluation(CType(txtPortfolio.Text, Integer), CType(cmbPortfolioType.SelectedValue, Integer), dtUpToDate.Value.Date, CType(row("ID"), Integer), chkVirtual.Checked, Nothing)
 
                 ' A future with no evaluation row is left out of the report.
                 If Not row3 Is Nothing Then
@@ -153,9 +153,9 @@ Public Class frmFuturesPortfolioEvaluation
             ' Ticked, the balance is taken by trading date. Unticked, it is taken by settlement
             ' date.
             If chkBalanceType.Checked Then
-                Balance = cls_Accounting.GetAccountBalance(AccountID, dtUpToDate.Value, CType(IIf(chkVirtual.Checked = True, True, False), Boolean), Common.clsAccounting.DueDate.Trading, Nothing, False, 0, 0, Common.clsCommon.AddingTradingBalanceType.None, 0)
+                Balance = cls_Accounting.GetAccountBalance(AccountID, dtUpToDate.Value, chkVirtual.Checked, Common.clsAccounting.DueDate.Trading, Nothing, False, 0, 0, Common.clsCommon.AddingTradingBalanceType.None, 0)
             Else
-                Balance = cls_Accounting.GetAccountBalance(AccountID, dtUpToDate.Value, CType(IIf(chkVirtual.Checked = True, True, False), Boolean), Common.clsAccounting.DueDate.Settlement, Nothing, False, 0, 0, Common.clsCommon.AddingTradingBalanceType.None, 0)
+                Balance = cls_Accounting.GetAccountBalance(AccountID, dtUpToDate.Value, chkVirtual.Checked, Common.clsAccounting.DueDate.Settlement, Nothing, False, 0, 0, Common.clsCommon.AddingTradingBalanceType.None, 0)
             End If
 
             Dim rpt As New CrystalDecisions.CrystalReports.Engine.ReportClass

@@ -100,7 +100,7 @@ Public Class frmRequiredMarginReport
                 For Each dr In dt.Rows
                     ' A row returned as Nothing is skipped and adds nothing to the customer's
                     ' total.
-                    dr2 = clsP.PrtEvaluation(drPortfolio.Item("AccountNumber"), cmbPortfolioType.SelectedValue, dtUpToDate.Value.Date, dr("FutureID"), IIf(chkVirtual.Checked, True, False), Nothing)
+                    dr2 = clsP.PrtEvaluation(drPortfolio.Item("AccountNumber"), cmbPortfolioType.SelectedValue, dtUpToDate.Value.Date, dr("FutureID"), chkVirtual.Checked, Nothing)
                     If Not dr2 Is Nothing Then
 
                         If chkDetails.Checked Then
