@@ -143,7 +143,6 @@ Partial Public Class clsFuturesPortfolioEvaluation
             Cmd.CommandType = CommandType.StoredProcedure
             Cmd.Connection = m_Connection
             Cmd.Transaction = Transaction
-            Cmd.CommandType = CommandType.StoredProcedure
             Cmd.Parameters.Add("@future", Future)
             Cmd.Parameters.Add("@account", account)
             Cmd.Parameters.Add("@date", ToDate)
@@ -187,7 +186,6 @@ Partial Public Class clsFuturesPortfolioEvaluation
             Cmd.CommandType = CommandType.StoredProcedure
             Cmd.Connection = m_Connection
             Cmd.Transaction = Transaction
-            Cmd.CommandType = CommandType.StoredProcedure
             Cmd.Parameters.Add("@future", Future)
             Cmd.Parameters.Add("@account", account)
             Cmd.Parameters.Add("@date", ToDate)
@@ -217,7 +215,6 @@ Partial Public Class clsFuturesPortfolioEvaluation
             Dim da As New SqlDataAdapter
 
             Dim dt As New DataTable
-            Dim dtClose As New DataTable
 
             cmd.Transaction = Transaction
 
@@ -235,7 +232,6 @@ Partial Public Class clsFuturesPortfolioEvaluation
                 closeOpen = True
             End If
 
-            Dim frm As New Common.frmGridShow
             Dim positionTable As New DataTable
             For Each dr As DataRow In dt.Rows
                 ' Loop on the deals that we know if it is open or close
@@ -282,7 +278,6 @@ Partial Public Class clsFuturesPortfolioEvaluation
                     ' and parameters were just set on it.
                     da.Fill(CloseDt)
 
-                    frm.DataTable = CloseDt
                     IsClosedDeal(dr("ID"), Transaction, st)
 
                     Dim remainNumber As Integer
@@ -1070,17 +1065,16 @@ Partial Public Class clsFuturesPortfolioEvaluation
     ''' </summary>
     Public Function GetNetPositionMargin(ByVal dtAsOf As Date, ByVal dtBefore As DataTable, ByVal dtLastB As DataTable, Optional ByVal Transaction As SqlTransaction = Nothing) As Boolean
         Dim drs() As DataRow, drs2() As DataRow
-        Dim drNew, drNew1, drNew2, drNew3, dr As DataRow
-        Dim L, fromL, LO As Integer, CloseMargin As Double
+        Dim drNew, drNew1, drNew3, dr As DataRow
+        Dim L As Integer, CloseMargin As Double
 
-        Dim R As Integer, Z As Integer, i As Integer
+        Dim R As Integer, Z As Integer
 
 
         Dim flagCon As Boolean
         Dim intCustomerAccount As Integer
         Try
 
-            Dim dtLastA As New DataTable
             Dim adp As New SqlDataAdapter
             Dim sqlcmd As New SqlCommand
             Dim dtLast As New DataTable
@@ -1326,7 +1320,7 @@ Partial Public Class clsFuturesPortfolioEvaluation
         Dim drs() As DataRow, drs2() As DataRow
         Dim drNew, drNew1, drNew2, dr As DataRow
 
-        Dim Z As Integer, i As Integer
+        Dim Z As Integer
 
 
         Dim flagCon As Boolean
@@ -1355,7 +1349,7 @@ Partial Public Class clsFuturesPortfolioEvaluation
 
             dtW.Columns.Add("Account", GetType(System.Int32))
             dtW.Columns.Add("Amount", GetType(System.Double))
-            Dim L, fromL As Integer, LO As Integer, CloseMargin As Double
+            Dim L As Integer, CloseMargin As Double
 
             dtLast1 = dt1.Clone
             dtLast1.Columns("OrderType").DataType = GetType(System.Int32)
@@ -1363,7 +1357,6 @@ Partial Public Class clsFuturesPortfolioEvaluation
                 dtLast1.ImportRow(dr)
 
             Next
-            Dim LastD, LastM, LastA As Double
             Dim drAdd() As DataRow
 
             For Each dr In dtLast1.Rows

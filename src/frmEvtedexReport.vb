@@ -88,7 +88,7 @@ Public Class frmEvtedexReport
             dsReports.prtFuturesPortfolioTransactions_Evtedex.Clear()
             Adp.SelectCommand = Cmd
             Adp.Fill(dsReports.prtFuturesPortfolioTransactions_Evtedex)
-            Dim rpt As New CrystalDecisions.CrystalReports.Engine.ReportClass
+            Dim rpt As CrystalDecisions.CrystalReports.Engine.ReportClass
             rpt = New rptEvtedexReport
 
             If clsCommon.SystemSettings.CurentLanguage = Utilities.clsLanguage.Language.Arabic Then

@@ -44,7 +44,7 @@ Public Class frmExpiredContracts
             daGet.SelectCommand = cmdGet
             daGet.Fill(Me.dsReports.GetExpiredOpenContracts)
 
-            Dim rptDoc As New ReportClass
+            Dim rptDoc As ReportClass
             rptDoc = New FuturesLibrary.rptExpeiredFutursContracts
             ' The firm name follows the interface language: Arabic uses Firm, anything else uses
             ' FirmEn.

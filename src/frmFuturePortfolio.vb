@@ -118,7 +118,6 @@ Public Class frmFuturePortfolio
                 End If
             Next
 
-            rpt = New CrystalDecisions.CrystalReports.Engine.ReportClass
             rpt = New rptFuturePortfolio
 
             ' The table name must match the one defined inside the report.

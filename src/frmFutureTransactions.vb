@@ -304,7 +304,7 @@ Public Class frmFutureTransactions
                 Me.lblAccount.Text = CStr(intAcc)
 
                 If Me.lblAccount.Text <> "0" And Me.lblFutureID.Text <> "0" And Me.cmbMarkets.Text <> "" Then
-                    Dim dtCheckComm As New DataTable
+                    Dim dtCheckComm As DataTable
                     dtCheckComm = Me.clsF.CheckCustomerCommission(CInt(Me.lblAccount.Text), Me.clsF.GetFutureProductIDByFutureID(CInt(Me.lblFutureID.Text), Nothing), CInt(Me.cmbMarkets.SelectedValue), CInt(Me.cmbMarkets.SelectedValue), False)
                     If dtCheckComm.Rows.Count > 0 Then
                         Dim Comm As Double
@@ -419,7 +419,7 @@ Public Class frmFutureTransactions
                 Me.lblBrokerName.Text = ""
             End If
 
-            Dim dtCustomerDetails As New DataTable
+            Dim dtCustomerDetails As DataTable
 
             If Me.lblAccount.Text <> "" Then
 
@@ -480,7 +480,7 @@ Public Class frmFutureTransactions
             End If
 
             If (Me.lblAccount.Text <> "0" And Me.lblFutureID.Text <> "0" And Me.cmbMarkets.Text <> "") Then
-                Dim dtCheckComm As New DataTable
+                Dim dtCheckComm As DataTable
                 dtCheckComm = Me.clsF.CheckCustomerCommission(CInt(Me.lblAccount.Text), Me.clsF.GetFutureProductIDByFutureID(CInt(Me.lblFutureID.Text), Nothing), CInt(Me.cmbMarkets.SelectedValue), CInt(Me.cmbMarkets.SelectedValue), False)
                 If dtCheckComm.Rows.Count > 0 Then
                     Dim Comm As Double

@@ -75,7 +75,7 @@ Public Class frmFutureTransactionsReport
                 Exit Sub
             End If
 
-            Dim dtUndefinedCustomers As New DataTable
+            Dim dtUndefinedCustomers As DataTable
 
 
             If chkPortfolio.Checked Then
@@ -158,7 +158,7 @@ Public Class frmFutureTransactionsReport
             dsReports.prtFuturesPortfolioTransactions.Clear()
             daPortfolioTransactions.Fill(dsReports, "prtFuturesPortfolioTransactions")
 
-            Dim FutureTransactions As New CrystalDecisions.CrystalReports.Engine.ReportClass()
+            Dim FutureTransactions As CrystalDecisions.CrystalReports.Engine.ReportClass
             FutureTransactions = New rptFutureTransactionsReport()
 
             ' The table name must match the one defined in rptFutureTransactionsReport.
@@ -196,7 +196,7 @@ Public Class frmFutureTransactionsReport
         Try
 
             If txtPortfolio.Text <> "" Then
-                Dim dtPrfDetails As New DataTable
+                Dim dtPrfDetails As DataTable
                 dtPrfDetails = clsCust.GetCustomerDetails(CInt(txtPortfolio.Text), Nothing)
 
                 If dtPrfDetails.Rows.Count = 0 Then

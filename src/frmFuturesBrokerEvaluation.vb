@@ -136,7 +136,7 @@ Partial Public Class frmFuturesBrokerEvaluation
             Next
 
 
-            Dim rep As New CrystalDecisions.CrystalReports.Engine.ReportClass
+            Dim rep As CrystalDecisions.CrystalReports.Engine.ReportClass
 
             rep = New rptFuturesBrokerPortfolio
             rep.Database.Tables("rptFuturesPortfolioEvaluation").SetDataSource(Me.dsReports.rptFuturesPortfolioEvaluation)

@@ -89,7 +89,7 @@ Public Class frmFuturesClosingPricesReport
             daAdapetr.Fill(Me.dsReports.rptFuturesClosingPrices)
 
             'Report Source 
-            Dim myReportClass As New CrystalDecisions.CrystalReports.Engine.ReportClass
+            Dim myReportClass As CrystalDecisions.CrystalReports.Engine.ReportClass
             myReportClass = New rptFuturesClosingPrices
             myReportClass.Database.Tables("rptFuturesClosingPrices").SetDataSource(Me.dsReports.rptFuturesClosingPrices)
             myReportClass.DataDefinition.FormulaFields("ReportTitle").Text = "'اسعار اغلاق العقود المستقبلية بتاريخ " & dtDate.Value.Date & "'"

@@ -203,7 +203,7 @@ Public Class frmFuturesInvoices
         Try
             ' Empty text skips the lookup and leaves the label unchanged.
             If txtPortfolio.Text <> "" Then
-                Dim dt As New DataTable
+                Dim dt As DataTable
                 dt = clsCust.GetCustomerDetails(txtPortfolio.Text, Nothing)
                 If dt.Rows.Count = 0 Then
                     If SystemSettings.CurentLanguage = Utilities.clsLanguage.Language.Arabic Then

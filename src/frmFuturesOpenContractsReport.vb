@@ -35,7 +35,6 @@ Public Class frmFuturesOpenContractsReport
 
     Private Sub frmFuturesOpenContractsReport_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
-            Dim cmd As SqlCommand
             With cnPririnor
                 ' This appends the password from system settings to the configured connection
                 ' string. It must run before the first Fill or lookup that uses cnPririnor.
@@ -46,17 +45,14 @@ Public Class frmFuturesOpenContractsReport
             clsBrk.Connection = cnPririnor
             With daPortfolioType.SelectCommand
                 .CommandText = "SELECT cmnInternationalAccountTypes.AccountNumber, cmnInternationalAccountTypes.AccountNameAr, cmnInternationalAccountTypes.AccountNameEn,"
-                cmd = daPortfolioType.SelectCommand
-                cmd.CommandText &= "cmnInternationalAccountTypes.Node, cmnInternationalAccountTypes.ID, cmnInternationalAccountTypes.Marginable,"
-                cmd.CommandText &= "cmnInternationalAccountTypes.ShortSelling, prtMarkets.Region "
-                cmd = daPortfolioType.SelectCommand
-                cmd.CommandText &= "FROM prtMarkets INNER JOIN cmnInternationalMarkets ON prtMarkets.market = cmnInternationalMarkets.Market "
-                cmd.CommandText &= "INNER JOIN cmnInternationalAccountTypes ON cmnInternationalMarkets.ID = "
-                cmd.CommandText &= "cmnInternationalAccountTypes.Market "
-                cmd = daPortfolioType.SelectCommand
+                .CommandText &= "cmnInternationalAccountTypes.Node, cmnInternationalAccountTypes.ID, cmnInternationalAccountTypes.Marginable,"
+                .CommandText &= "cmnInternationalAccountTypes.ShortSelling, prtMarkets.Region "
+                .CommandText &= "FROM prtMarkets INNER JOIN cmnInternationalMarkets ON prtMarkets.market = cmnInternationalMarkets.Market "
+                .CommandText &= "INNER JOIN cmnInternationalAccountTypes ON cmnInternationalMarkets.ID = "
+                .CommandText &= "cmnInternationalAccountTypes.Market "
                 ' Region comes from system settings and limits the account types to that market
                 ' region.
-                cmd.CommandText &= "WHERE     (prtMarkets.BrokerageMarket = 0) AND (prtMarkets.ReferenceMarket = 0) " & _
+                .CommandText &= "WHERE     (prtMarkets.BrokerageMarket = 0) AND (prtMarkets.ReferenceMarket = 0) " & _
                     "AND (Region=" & Common.clsCommon.SystemSettings.FuturesMarkets & ") "
             End With
             ' The table name must match the combo's DataSource. The combo's ValueMember ID is what
@@ -121,7 +117,7 @@ Public Class frmFuturesOpenContractsReport
             ' once.
             If blnErr Then Exit Sub
 
-            Dim m_rptReport As New CrystalDecisions.CrystalReports.Engine.ReportClass
+            Dim m_rptReport As CrystalDecisions.CrystalReports.Engine.ReportClass
             m_rptReport = New rptFuturesOpenPosition
             ' Fill adds to what the table already holds, so the previous run's rows are removed
             ' first.
@@ -213,7 +209,7 @@ Public Class frmFuturesOpenContractsReport
             CustId = 0
             lblPrfName.Text = ""
             If txtPortfolio.Text <> "" Then
-                Dim dt As New DataTable
+                Dim dt As DataTable
                 dt = clsCust.GetCustomerDetails(CInt(txtPortfolio.Text), Nothing)
                 If dt.Rows.Count = 0 Then
                     If Common.clsCommon.SystemSettings.CurentLanguage = 0 Then

@@ -88,7 +88,6 @@ Public Class frmFuturesPortfolioDetails
             ' reads.
             dsReports.rptFuturesPortfolioDetails.Clear()
             da.Fill(dsReports.rptFuturesPortfolioDetails)
-            cr = New CrystalDecisions.CrystalReports.Engine.ReportClass
             cr = New rptFuturesPortfolioDetails
             cr.Database.Tables("rptFuturesPortfolioDetails").SetDataSource(dsReports.rptFuturesPortfolioDetails)
             ' Portfolio is left unquoted so Crystal reads it as a number. The other formulas are
@@ -119,7 +118,7 @@ Public Class frmFuturesPortfolioDetails
             If txtPortfolio.Text = "" Then
 
             Else
-                Dim dtCust As New DataTable
+                Dim dtCust As DataTable
 
                 ' Non-numeric text makes CInt throw, and the catch below shows the message.
                 dtCust = clsCust.GetCustomerDetails(CInt(txtPortfolio.Text), Nothing)

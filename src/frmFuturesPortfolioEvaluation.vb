@@ -273,7 +273,7 @@ Public Class frmFuturesPortfolioEvaluation
         Try
             If Not txtPortfolio.Text = "" Then
 
-                Dim dt As New DataTable
+                Dim dt As DataTable
                 ' Non-numeric text fails this conversion, and the error is shown by the Catch
                 ' below.
                 dt = clsCust.GetCustomerDetails(CType(txtPortfolio.Text, Integer), Nothing)

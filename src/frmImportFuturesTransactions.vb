@@ -134,7 +134,6 @@ Public Class frmImportFuturesTransactions
         Dim cnOutlook As System.Data.OleDb.OleDbConnection
         Dim schemaTable As System.Data.DataTable
         Dim sheet As String
-        Dim ds, ds2 As DataTable
         Dim trans As SqlClient.SqlTransaction
         Try
             dt = New DataTable
@@ -142,7 +141,6 @@ Public Class frmImportFuturesTransactions
             ' text. The Jet 4.0 provider reads only the older .xls format and only in a 32-bit
             ' process.
             cnOutlook = New System.Data.OleDb.OleDbConnection("provider=Microsoft.Jet.OLEDB.4.0;data source='" & txtBrowse.Text & "';Extended Properties=""Excel 8.0;HDR=Yes;IMEX=1""")
-            schemaTable = New DataTable
             cnOutlook.Open()
 
             schemaTable = cnOutlook.GetOleDbSchemaTable(System.Data.OleDb.OleDbSchemaGuid.Tables, Nothing)
@@ -173,16 +171,10 @@ Public Class frmImportFuturesTransactions
                 If Not Me.ImportTempFile(dt) Then
                     Return False
                 End If
-                ds = New DataTable
-                ds = dt
-                dt = New DataTable
-                dt = Me.PrepareMorganTable(ds)
+                dt = Me.PrepareMorganTable(dt)
             ElseIf common.clscommon.SystemSettings.FuturesImportingMode = common.clscommon.FututesImportfingMode.Mode3 Then
                 TradeDate = common.clscommon.SystemSettings.CurrentDate
-                ds2 = New DataTable
-                ds2 = dt
-                dt = New DataTable
-                dt = Me.PrepareOtherTable(ds2)
+                dt = Me.PrepareOtherTable(dt)
 
             End If
             'Here We Import New Transactions
@@ -269,7 +261,6 @@ Public Class frmImportFuturesTransactions
             OrderDetails = New DataTable
             FuturesTable.Columns.Add("TradeNo", System.Type.GetType("System.String"))
             Dim str_dalycode1(0) As System.Data.DataColumn
-            Dim NotCommissioned(0) As System.Data.DataColumn
             str_dalycode = FuturesTable.Columns("TradeNo")
             str_dalycode1(0) = str_dalycode
             FuturesTable.PrimaryKey = str_dalycode1
@@ -1061,7 +1052,6 @@ Public Class frmImportFuturesTransactions
         Try
             dt = New DataTable
             cnn = New System.Data.OleDb.OleDbConnection("provider=Microsoft.Jet.OLEDB.4.0;data source='" & txtBrowse.Text & "';Extended Properties=""Excel 8.0;HDR=Yes;IMEX=1""")
-            schemaTable = New DataTable
             cnn.Open()
 
             schemaTable = cnn.GetOleDbSchemaTable(System.Data.OleDb.OleDbSchemaGuid.Tables, Nothing)
@@ -1433,7 +1423,6 @@ Public Class frmImportFuturesTransactions
         Try
             'Get Month Calendar
             dt0 = New DataTable
-            Calendar = New DataTable
             Calendar = Me.GetMonthCalendar()
 
 
@@ -1594,7 +1583,6 @@ Public Class frmImportFuturesTransactions
         Try
 
             dt0 = New DataTable
-            Calendar = New DataTable
 
             'Get Month Calendar
             Calendar = Me.GetMonthCalendar()

@@ -266,7 +266,7 @@ Partial Public Class frmManualClosing
             cmdH.Connection = cnPririnor
             cmd.Transaction = trans
             cmdH.Transaction = trans
-            Dim dt As New DataTable
+            Dim dt As DataTable
             Dim x, y As ListViewItem
             Dim Quant As Integer
             For Each x In lstH.CheckedItems

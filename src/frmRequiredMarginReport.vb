@@ -131,8 +131,7 @@ Public Class frmRequiredMarginReport
                 End If
             Next
 
-            ' Both branches replace this instance with the chosen report.
-            Dim rptViewer As New CrystalDecisions.CrystalReports.Engine.ReportClass
+            Dim rptViewer As CrystalDecisions.CrystalReports.Engine.ReportClass
             If chkDetails.Checked Then
                 rptViewer = New rptRequiredMarginDetialsReport
                 rptViewer.Database.Tables.Item("rptRequiredMarginDetails").SetDataSource(dsReports.rptRequiredMarginDetails)
