@@ -50,9 +50,9 @@ Public Class frmFuturePortfolio
             ' The label is cleared whenever the ticker box is left and is refilled only by the
             ' name lookup or the browser, so an empty label means no contract is chosen.
             If lblSecName.Text = "" Then
-                ' Language 0 gets the Arabic message; any other language falls through to the
+                ' Arabic gets the Arabic message; any other language falls through to the
                 ' English one.
-                If clsCommon.SystemSettings.CurentLanguage = 0 Then
+                If clsCommon.SystemSettings.CurentLanguage = Utilities.clsLanguage.Language.Arabic Then
                     MessageBox.Show("أدخل الرمز الحرفي")
                     Exit Sub
                 End If
@@ -130,7 +130,7 @@ Public Class frmFuturePortfolio
             rpt.DataDefinition.FormulaFields("ReportTitle").Text = "'محفظة عقد مستقبلي " & dtUpToDate.Value.Date & "'"
 
 
-            If clsCommon.SystemSettings.CurentLanguage = 0 Then
+            If clsCommon.SystemSettings.CurentLanguage = Utilities.clsLanguage.Language.Arabic Then
                 rpt.DataDefinition.FormulaFields("Firm").Text = "'" & clsCommon.SystemSettings.Firm & "'"
             Else
                 rpt.DataDefinition.FormulaFields("Firm").Text = "'" & clsCommon.SystemSettings.FirmEn & "'"

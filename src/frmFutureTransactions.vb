@@ -585,11 +585,11 @@ Public Class frmFutureTransactions
         Try
             If Not mode = UpdateMode.Delete Then
                 ' Deletes skip the day-status and date checks, but the value checks below still
-                ' apply to them. A status of 2 is treated as read only. Saving then goes on only
-                ' if settings allow opening a closed day and the user passes the permission check.
-                If clsCom.GetSystemCurrentStatus(clsCommon.SystemSettings.CurrentDate, Nothing) = 2 Then
+                ' apply to them. On a read-only day, saving goes on only if settings allow opening
+                ' a closed day and the user passes the permission check.
+                If clsCom.GetSystemCurrentStatus(clsCommon.SystemSettings.CurrentDate, Nothing) = clsCommon.SystemStatus.[ReadOnly] Then
                     If clsCommon.SystemSettings.CanOpenClosedDay Then
-                        If Not CurrentUser.PassProcedure(524288, 2, "", 0, Nothing) Then
+                        If Not CurrentUser.PassProcedure(524288, clsSecurity.RightsType.Add, "", 0, Nothing) Then
                             MessageBox.Show("The System Is Read Only")
                             Cancel = True
                             Exit Sub

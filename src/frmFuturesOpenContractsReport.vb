@@ -70,7 +70,7 @@ Public Class frmFuturesOpenContractsReport
                 ' The name label, not the text box, marks a resolved customer. It is blank until a
                 ' lookup or browse succeeds.
                 If lblPrfName.Text = "" Then
-                    If Common.clsCommon.SystemSettings.CurentLanguage = 0 Then
+                    If Common.clsCommon.SystemSettings.CurentLanguage = Utilities.clsLanguage.Language.Arabic Then
                         er.SetError(txtPortfolio, "أدخل رقم المحفظة")
                     Else
                         er.SetError(txtPortfolio, "Enter Portfolio Number")
@@ -85,7 +85,7 @@ Public Class frmFuturesOpenContractsReport
 
             If chkTicker.Checked Then
                 If lblSecName.Text = "" Then
-                    If Common.clsCommon.SystemSettings.CurentLanguage = 0 Then
+                    If Common.clsCommon.SystemSettings.CurentLanguage = Utilities.clsLanguage.Language.Arabic Then
                         er.SetError(txtTicker, "أدخل الرمز الحرفي")
                     Else
                         er.SetError(txtTicker, "Enter The Ticker")
@@ -100,7 +100,7 @@ Public Class frmFuturesOpenContractsReport
 
             If chkInternalBroker.Checked Then
                 If lblInternalBroker.Text = "" Then
-                    If Common.clsCommon.SystemSettings.CurentLanguage = 0 Then
+                    If Common.clsCommon.SystemSettings.CurentLanguage = Utilities.clsLanguage.Language.Arabic Then
                         er.SetError(txtInternalBroker, "رقم الوسيط خاطئ")
                     Else
                         er.SetError(txtInternalBroker, "Invalid Broker Number")
@@ -187,9 +187,9 @@ Public Class frmFuturesOpenContractsReport
             ' quotes to become literals.
             m_rptReport.DataDefinition.FormulaFields("ReportTitle").Text = "'" & "Open Positions As of - " & " " & dtUpToDate.Value.Date & "'"
             m_rptReport.DataDefinition.FormulaFields("UserID").Text = "'" & CommonUser.UserId & "'"
-            ' CurentLanguage 0 selects the Arabic texts throughout this form; any other value
+            ' Arabic selects the Arabic texts throughout this form; any other language
             ' selects English.
-            If Common.clsCommon.SystemSettings.CurentLanguage = 0 Then
+            If Common.clsCommon.SystemSettings.CurentLanguage = Utilities.clsLanguage.Language.Arabic Then
                 m_rptReport.DataDefinition.FormulaFields("Firm").Text = "'" & Common.clsCommon.SystemSettings.Firm & "'"
             Else
                 m_rptReport.DataDefinition.FormulaFields("Firm").Text = "'" & Common.clsCommon.SystemSettings.FirmEn & "'"
@@ -212,7 +212,7 @@ Public Class frmFuturesOpenContractsReport
                 Dim dt As DataTable
                 dt = clsCust.GetCustomerDetails(CInt(txtPortfolio.Text), Nothing)
                 If dt.Rows.Count = 0 Then
-                    If Common.clsCommon.SystemSettings.CurentLanguage = 0 Then
+                    If Common.clsCommon.SystemSettings.CurentLanguage = Utilities.clsLanguage.Language.Arabic Then
                         MessageBox.Show("رقم العميل خاطئ")
                     Else
                         MessageBox.Show("Invalid Customer")
@@ -223,7 +223,7 @@ Public Class frmFuturesOpenContractsReport
                 ' The filter uses this ID, matched against
                 ' cmnInternationalMarketCustomers.Customer, not the number typed in the box.
                 CustId = dt.Rows(0)("ID")
-                If Common.clsCommon.SystemSettings.CurentLanguage = 0 Then
+                If Common.clsCommon.SystemSettings.CurentLanguage = Utilities.clsLanguage.Language.Arabic Then
                     lblPrfName.Text = dt.Rows(0)("CustomerNameAr")
                 Else
                     lblPrfName.Text = dt.Rows(0)("CustomerNameEn")
@@ -321,7 +321,7 @@ Public Class frmFuturesOpenContractsReport
             If IsNumeric(txtInternalBroker.Text) Then
                 lblInternalBroker.Text = clsBrk.GetInternalBrokerName(CInt(txtInternalBroker.Text), Nothing)
                 If lblInternalBroker.Text = "" Then
-                    If Common.clsCommon.SystemSettings.CurentLanguage = 0 Then
+                    If Common.clsCommon.SystemSettings.CurentLanguage = Utilities.clsLanguage.Language.Arabic Then
                         er.SetError(txtInternalBroker, "رقم الوسيط خاطئ")
                     Else
                         er.SetError(txtInternalBroker, "Invalid Broker Number")

@@ -194,11 +194,12 @@ Public Class frmFuturesProducts
     Private clsReg As New Common.clsInternationalMarkets
     Private O_Margin, O_Commission, O_BCommission As Double
     ''' <summary>
-    ''' Mode 0 is handled as an insert and mode 1 as an update. Any other mode just commits.
+    ''' An insert adds the product's commission files; an update offers to pass changed defaults on
+    ''' to the customers and brokers. Any other mode just commits.
     ''' </summary>
     Private Sub frmFuturesProducts_RecordUpdatedWithTransaction(ByVal id As Integer, ByVal mode As Common.frmDataEntry.UpdateMode, ByRef Transaction As System.Data.SqlClient.SqlTransaction, ByRef Cancel As Boolean) Handles Me.RecordUpdatedWithTransaction
         Try
-            If mode = 0 Then
+            If mode = Common.frmDataEntry.UpdateMode.Insert Then
                 FutureID = id
                 btnMonth.Enabled = True
                 btnFutures.Enabled = True
@@ -222,7 +223,7 @@ Public Class frmFuturesProducts
                 Else
                     Transaction.Commit()
                 End If
-            ElseIf mode = 1 Then
+            ElseIf mode = Common.frmDataEntry.UpdateMode.Update Then
                 ' Each bulk update is offered only when its field differs from the snapshot. After
                 ' the first failure, Cancel skips the remaining prompts, and the single rollback
                 ' below undoes everything done in this save.

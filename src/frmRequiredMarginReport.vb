@@ -148,8 +148,8 @@ Public Class frmRequiredMarginReport
             ' CurrentUser must be set before the click; otherwise this line fails and the error is
             ' shown in a message box.
             rptViewer.DataDefinition.FormulaFields("UserID").Text = "'" & CommonUser.UserId & "'"
-            ' A CurentLanguage of 0 uses Firm, and any other value uses FirmEn.
-            If Common.clsCommon.SystemSettings.CurentLanguage = 0 Then
+            ' Arabic uses Firm, and any other language uses FirmEn.
+            If Common.clsCommon.SystemSettings.CurentLanguage = Utilities.clsLanguage.Language.Arabic Then
                 rptViewer.DataDefinition.FormulaFields("Firm").Text = "'" & Common.clsCommon.SystemSettings.Firm & "'"
             Else
                 rptViewer.DataDefinition.FormulaFields("Firm").Text = "'" & Common.clsCommon.SystemSettings.FirmEn & "'"
