@@ -333,7 +333,7 @@ Partial Public Class clsFuturesPortfolioEvaluation
                             ' if the open deal wasn't close select the sum of the open deal that was closed to get the total closed deals
                             If drClose("closureId") = 0 Then
                                 cmd.Parameters.Clear()
-                                Dim openCloseTotal As Integer
+                                Dim openPositionID As Integer
                                 If closeType = ClosureType.LIFO Then
                                     Dim openCloseDeal As Integer = GetOpenDealID(dr("ID"), Transaction)
                                     If openCloseDeal = 0 Then
@@ -341,7 +341,7 @@ Partial Public Class clsFuturesPortfolioEvaluation
                                         ' 7 against Quantity 4 opens 4, closes 4 and leaves 3 to
                                         ' match.
                                         If remainNumber >= drClose("Quantity") Then
-                                            openCloseTotal = 0
+                                            openPositionID = 0
                                             cmd.CommandText = "OpenFuturesPosition"
                                             cmd.Parameters.Add("@closureId", closureID)
                                             cmd.Parameters.Add("@openDeal", drClose("ID"))
@@ -351,7 +351,7 @@ Partial Public Class clsFuturesPortfolioEvaluation
                                             ' back, the close below uses ID 0.
                                             Dim drShow As SqlDataReader = cmd.ExecuteReader
                                             If drShow.Read Then
-                                                openCloseTotal = drShow(0)
+                                                openPositionID = drShow(0)
                                             End If
                                             ' The reader must be closed before the next command
                                             ' runs on this connection, because a connection allows
@@ -360,26 +360,26 @@ Partial Public Class clsFuturesPortfolioEvaluation
                                             cmd.Parameters.Clear()
 
                                             cmd.CommandText = "CloseFuturesPosition"
-                                            cmd.Parameters.Add("@ID", openCloseTotal)
+                                            cmd.Parameters.Add("@ID", openPositionID)
                                             cmd.Parameters.Add("@closeDeal", dr("ID"))
                                             cmd.Parameters.Add("@closeContracts", drClose("Quantity"))
                                             cmd.ExecuteNonQuery()
                                             remainNumber = remainNumber - drClose("Quantity")
                                         Else
-                                            openCloseTotal = 0
+                                            openPositionID = 0
                                             cmd.CommandText = "OpenFuturesPosition"
                                             cmd.Parameters.Add("@closureId", closureID)
                                             cmd.Parameters.Add("@openDeal", drClose("ID"))
                                             cmd.Parameters.Add("@openContracts", remainNumber)
                                             Dim drShow As SqlDataReader = cmd.ExecuteReader
                                             If drShow.Read Then
-                                                openCloseTotal = drShow(0)
+                                                openPositionID = drShow(0)
                                             End If
                                             drShow.Close()
                                             cmd.Parameters.Clear()
 
                                             cmd.CommandText = "CloseFuturesPosition"
-                                            cmd.Parameters.Add("@ID", openCloseTotal)
+                                            cmd.Parameters.Add("@ID", openPositionID)
                                             cmd.Parameters.Add("@closeDeal", dr("ID"))
                                             cmd.Parameters.Add("@closeContracts", remainNumber)
                                             cmd.ExecuteNonQuery()
@@ -631,7 +631,7 @@ Partial Public Class clsFuturesPortfolioEvaluation
         End Try
     End Function
 
-    Public Function GetClosedPositionDetails(ByVal Id As Integer, Optional ByVal Tranasction As SqlTransaction = Nothing) As DataTable
+    Public Function GetClosedPositionDetails(ByVal Id As Integer, Optional ByVal Transaction As SqlTransaction = Nothing) As DataTable
         Try
             Dim mCommand As New SqlCommand
             Dim mAdapter As New SqlDataAdapter
@@ -639,7 +639,7 @@ Partial Public Class clsFuturesPortfolioEvaluation
 
             mAdapter.SelectCommand = mCommand
             mCommand.Connection = m_Connection
-            mCommand.Transaction = Tranasction
+            mCommand.Transaction = Transaction
             ' This selects the same rows that CheckPosition deletes. Fill opens the connection
             ' itself if it is closed.
             mCommand.CommandText = "SELECT * FROM prtFuturesDealsClosureDetails WHERE (openDeal = @ID) AND (closeDeal = 0)"
@@ -653,7 +653,7 @@ Partial Public Class clsFuturesPortfolioEvaluation
         End Try
     End Function
 
-    Public Function IsClosedDeal(ByVal Id As Integer, Optional ByVal Tranasction As SqlTransaction = Nothing, Optional ByRef RemDeals As Integer = 0) As Boolean
+    Public Function IsClosedDeal(ByVal Id As Integer, Optional ByVal Transaction As SqlTransaction = Nothing, Optional ByRef RemDeals As Integer = 0) As Boolean
         Try
 
             Dim mCommand As New SqlCommand
@@ -661,7 +661,7 @@ Partial Public Class clsFuturesPortfolioEvaluation
             Dim mTable As New DataTable
             mAdapter.SelectCommand = mCommand
             mCommand.Connection = m_Connection
-            mCommand.Transaction = Tranasction
+            mCommand.Transaction = Transaction
             Dim mEvaluatedDeals As Integer
             Dim mOpenDeals As Integer
 
@@ -924,14 +924,14 @@ Partial Public Class clsFuturesPortfolioEvaluation
             ' The result is True when at least one transaction on the date has Status below 2.
             mCommand.CommandText = "SELECT ID FROM prtFuturesPortfolioTransactions WHERE (Status < 2) AND ([Date] = @Date)"
             mCommand.Parameters.Add("@date", mDate)
-            Dim mID As Boolean
+            Dim mFound As Boolean
 
             Dim mData As SqlDataReader = mCommand.ExecuteReader
             If mData.Read Then
-                mID = True
+                mFound = True
             End If
             mData.Close()
-            Return mID
+            Return mFound
         Catch ex As Exception
             Throw ex
         Finally

@@ -196,13 +196,13 @@ Public Class frmFutureTransactions
                     MessageBox.Show("لا يوجد ملف عمولة لهذا الوسيط")
                 Else
                     If IsNumeric(txtQuantity.Text) Then
-                        Dim intComm As Double
+                        Dim BrokerComm As Double
                         ' Broker commission is quantity × rate, with a floor. Example: 10 × 2.5 =
                         ' 25; with a minimum of 30 the box gets 30. A non-numeric quantity leaves
                         ' the box unchanged.
-                        intComm = Val(txtQuantity.Text) * BrokerCommission
-                        If intComm > BrokerMinCommission Then
-                            Me.txtBrokerCommission.Text = intComm
+                        BrokerComm = Val(txtQuantity.Text) * BrokerCommission
+                        If BrokerComm > BrokerMinCommission Then
+                            Me.txtBrokerCommission.Text = BrokerComm
                         Else
                             Me.txtBrokerCommission.Text = BrokerMinCommission
                         End If
@@ -469,10 +469,10 @@ Public Class frmFutureTransactions
                                                              CInt(Me.cmbMarkets.SelectedValue))
                 ' As in the broker handler, a rate of -1 (no commission schedule) leaves the box as it was.
                 If BrokerCommission <> -1 And IsNumeric(txtQuantity.Text) Then
-                    Dim intComm As Double
-                    intComm = Val(txtQuantity.Text) * Me.BrokerCommission
-                    If intComm > BrokerMinCommission Then
-                        Me.txtBrokerCommission.Text = intComm
+                    Dim BrokerComm As Double
+                    BrokerComm = Val(txtQuantity.Text) * Me.BrokerCommission
+                    If BrokerComm > BrokerMinCommission Then
+                        Me.txtBrokerCommission.Text = BrokerComm
                     Else
                         Me.txtBrokerCommission.Text = BrokerMinCommission
                     End If

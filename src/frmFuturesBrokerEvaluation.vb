@@ -208,12 +208,12 @@ Partial Public Class frmFuturesBrokerEvaluation
                     browseItem.BrowserDataSource = "SELECT  convert(nvarchar,AccountNumber) as [رقم الوسيط],BrokerNameAr as [الوسيط] FROM  cmnBrokers WHERE InternationalBroker=1"
                 End If
                 browseItem.ComboItem = filter
-                Dim SearchProduct As New Common.frmBrowser
+                Dim SearchBroker As New Common.frmBrowser
                 Dim Items(0) As Common.clsBrowserItems
                 Items(0) = browseItem
-                SearchProduct.Connection = Me.cnPririnor
-                SearchProduct.BrowserItems = Items
-                Dim row As DataRow = SearchProduct.Browse()
+                SearchBroker.Connection = Me.cnPririnor
+                SearchBroker.BrowserItems = Items
+                Dim row As DataRow = SearchBroker.Browse()
                 If Not row Is Nothing Then
                     ' Only the text and name are set here. BrokerId is set when focus leaves the
                     ' box.

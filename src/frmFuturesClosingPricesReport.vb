@@ -53,7 +53,7 @@ Public Class frmFuturesClosingPricesReport
                 End If
             End If
             Dim cmCommand As New SqlCommand
-            Dim daAdapetr As New SqlDataAdapter
+            Dim daAdapter As New SqlDataAdapter
             Dim strSQL As String
             strSQL = "SELECT a.LastDate, b.Price, b.Ticker, b.Name, b.ProductTicker "
             ' Per contract, the inner query finds the latest price date on or before the chosen
@@ -81,12 +81,12 @@ Public Class frmFuturesClosingPricesReport
 
             cmCommand.CommandText = strSQL
             cmCommand.Parameters.Add("@Date", dtDate.Value.Date)
-            daAdapetr.SelectCommand = cmCommand
+            daAdapter.SelectCommand = cmCommand
 
             cmCommand.Connection = cnPririnor
             ' Clear first so repeated runs do not add to the previous rows.
             Me.dsReports.rptFuturesClosingPrices.Clear()
-            daAdapetr.Fill(Me.dsReports.rptFuturesClosingPrices)
+            daAdapter.Fill(Me.dsReports.rptFuturesClosingPrices)
 
             'Report Source 
             Dim myReportClass As CrystalDecisions.CrystalReports.Engine.ReportClass

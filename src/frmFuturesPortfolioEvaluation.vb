@@ -314,15 +314,15 @@ Public Class frmFuturesPortfolioEvaluation
 
                 Dim Browser As New Common.clsBrowserItems
                 Dim aBrowserItem() As Common.clsBrowserItems
-                Dim HiddenCols() As Integer
+                Dim ColWidth() As Integer
                 Dim Browse As New Common.frmBrowser
                 Dim ComboChoice As String = ""
-                ReDim HiddenCols(1)
+                ReDim ColWidth(1)
                 Dim row As DataRow
 
                 ' These are column widths for the number and name columns.
-                HiddenCols(0) = 60
-                HiddenCols(1) = 200
+                ColWidth(0) = 60
+                ColWidth(1) = 200
 
                 If Common.clsCommon.SystemSettings.CurentLanguage = Utilities.clsLanguage.Language.English Then
                     Browser.BrowserDataSource = "SELECT convert(nvarchar,Portfolio) as [Number], PortfolioNameEn As [Portfolio Name] FROM  prtPortfolios"
@@ -330,7 +330,7 @@ Public Class frmFuturesPortfolioEvaluation
                     Browser.BrowserDataSource = "SELECT convert(nvarchar,Portfolio) as [رقم المحفظة], PortfolioNameAr As [اسم المحفظة] FROM  prtPortfolios"
                 End If
 
-                Browser.BrowserColumnsWidth = HiddenCols
+                Browser.BrowserColumnsWidth = ColWidth
                 Browser.ComboItem = ComboChoice
                 ReDim aBrowserItem(0)
                 aBrowserItem(0) = Browser

@@ -123,15 +123,15 @@ Public Class frmImportFuturesTransactions
     Private Function ImportData() As Boolean
         Dim da As OleDb.OleDbDataAdapter
         Dim val As SqlClient.SqlCommand
-        Dim dt, FuturesTable, TickerTable, CustomerComm, OrderDetails As DataTable
+        Dim dt, FuturesTable, DuplicateOrders, CustomerComm, OrderDetails As DataTable
         Dim dr, CustomerRow, dr0 As DataRow
-        Dim TranPC, UndefinedProducts As Boolean
+        Dim FoundDuplicates, UndefinedProducts As Boolean
         Dim TradeDate As Date
         Dim AccType, currdigit, CurrencyID As Integer
         Dim dataprint As Common.frmPrintToDefine
         Dim price, BrokerComm As Double
-        Dim str_dalycode As System.Data.DataColumn
-        Dim cnOutlook As System.Data.OleDb.OleDbConnection
+        Dim TradeNoColumn As System.Data.DataColumn
+        Dim cnWorkbook As System.Data.OleDb.OleDbConnection
         Dim schemaTable As System.Data.DataTable
         Dim sheet As String
         Dim trans As SqlClient.SqlTransaction
@@ -140,18 +140,18 @@ Public Class frmImportFuturesTransactions
             ' HDR=Yes takes the first row as column names. IMEX=1 reads mixed-type columns as
             ' text. The Jet 4.0 provider reads only the older .xls format and only in a 32-bit
             ' process.
-            cnOutlook = New System.Data.OleDb.OleDbConnection("provider=Microsoft.Jet.OLEDB.4.0;data source='" & txtBrowse.Text & "';Extended Properties=""Excel 8.0;HDR=Yes;IMEX=1""")
-            cnOutlook.Open()
+            cnWorkbook = New System.Data.OleDb.OleDbConnection("provider=Microsoft.Jet.OLEDB.4.0;data source='" & txtBrowse.Text & "';Extended Properties=""Excel 8.0;HDR=Yes;IMEX=1""")
+            cnWorkbook.Open()
 
-            schemaTable = cnOutlook.GetOleDbSchemaTable(System.Data.OleDb.OleDbSchemaGuid.Tables, Nothing)
+            schemaTable = cnWorkbook.GetOleDbSchemaTable(System.Data.OleDb.OleDbSchemaGuid.Tables, Nothing)
             ' Column 2 of the schema table is TABLE_NAME. Only the first table the provider lists
             ' is read, and other sheets are ignored.
             sheet = schemaTable.Rows(0)(2)
             ' The connection is closed here because Fill opens and closes a closed connection by
             ' itself.
-            cnOutlook.Close()
+            cnWorkbook.Close()
 
-            da = New OleDb.OleDbDataAdapter("Select * From [" & sheet & "] ", cnOutlook)
+            da = New OleDb.OleDbDataAdapter("Select * From [" & sheet & "] ", cnWorkbook)
             da.Fill(dt)
 
             If dt.Rows.Count = 0 Then
@@ -179,8 +179,8 @@ Public Class frmImportFuturesTransactions
             End If
             'Here We Import New Transactions
             dataprint = New Common.frmPrintToDefine
-            TickerTable = New DataTable
-            TickerTable.Columns.Add("OrderID", System.Type.GetType("System.String"))
+            DuplicateOrders = New DataTable
+            DuplicateOrders.Columns.Add("OrderID", System.Type.GetType("System.String"))
 
             'Check Futures Products
             FuturesTable = Me.CheckFuturesProducts(dt)
@@ -260,10 +260,10 @@ Public Class frmImportFuturesTransactions
 
             OrderDetails = New DataTable
             FuturesTable.Columns.Add("TradeNo", System.Type.GetType("System.String"))
-            Dim str_dalycode1(0) As System.Data.DataColumn
-            str_dalycode = FuturesTable.Columns("TradeNo")
-            str_dalycode1(0) = str_dalycode
-            FuturesTable.PrimaryKey = str_dalycode1
+            Dim TradeNoKey(0) As System.Data.DataColumn
+            TradeNoColumn = FuturesTable.Columns("TradeNo")
+            TradeNoKey(0) = TradeNoColumn
+            FuturesTable.PrimaryKey = TradeNoKey
 
             OrderDetails.Columns.Add("TradeNo", System.Type.GetType("System.String"))
             CustomerComm = New DataTable
@@ -509,10 +509,10 @@ Public Class frmImportFuturesTransactions
                         ' every duplicate appears in one report. Any other SQL error is rethrown
                         ' and rolls back in the outer Catch.
                         If ex.Number = 2627 Or ex.Number = 2601 Then
-                            TranPC = True
-                            dr0 = TickerTable.NewRow
+                            FoundDuplicates = True
+                            dr0 = DuplicateOrders.NewRow
                             dr0("OrderID") = dr(0)
-                            TickerTable.Rows.Add(dr0)
+                            DuplicateOrders.Rows.Add(dr0)
                         Else
                             Throw ex
                         End If
@@ -522,7 +522,7 @@ Public Class frmImportFuturesTransactions
 
             ' The rollback happens before the report dialogs, so the transaction and connection
             ' are not held open while the user reads them. No row from this run is kept.
-            If UndefinedProducts Or TranPC Then
+            If UndefinedProducts Or FoundDuplicates Then
                 trans.Rollback()
                 cnPririnor.Close()
                 If UndefinedProducts Then
@@ -532,10 +532,10 @@ Public Class frmImportFuturesTransactions
                     dataprint.ReportTable = FuturesTable
                     dataprint.ShowDialog()
                 End If
-                If TranPC Then
+                If FoundDuplicates Then
                     dataprint.ReportCaption = "رقم العقد"
                     dataprint.ReportHeader = "عقود ذات ارقام مكررة"
-                    dataprint.ReportTable = TickerTable
+                    dataprint.ReportTable = DuplicateOrders
                     dataprint.ShowDialog()
                 End If
                 Return False
@@ -550,7 +550,7 @@ Public Class frmImportFuturesTransactions
             MessageBox.Show(ex.Message)
         Finally
             cnPririnor.Close()
-            If Not cnOutlook Is Nothing Then cnOutlook.Close()
+            If Not cnWorkbook Is Nothing Then cnWorkbook.Close()
             Prog.Value = 0
         End Try
     End Function
@@ -562,38 +562,38 @@ Public Class frmImportFuturesTransactions
     Private Function CheckFutures(ByRef dt As DataTable) As DataTable
         Dim dr As DataRow
         Dim dta As SqlClient.SqlDataAdapter
-        Dim str_daly As System.Data.DataColumn
-        Dim cls_daly(0) As System.Data.DataColumn
-        Dim ShowOnReportTable, CustomersTable As DataTable
+        Dim KeyColumn As System.Data.DataColumn
+        Dim ReportKey(0) As System.Data.DataColumn
+        Dim ShowOnReportTable, FuturesTable As DataTable
         Dim drShow As DataRow
         Try
             ShowOnReportTable = New DataTable
-            CustomersTable = New DataTable
-            Dim dalycode(0) As System.Data.DataColumn
+            FuturesTable = New DataTable
+            Dim LookupKey(0) As System.Data.DataColumn
 
 
-            str_daly = New System.Data.DataColumn("Ticker", GetType(String))
-            CustomersTable.Columns.Add(str_daly)
-            dalycode(0) = str_daly
-            CustomersTable.PrimaryKey = dalycode
+            KeyColumn = New System.Data.DataColumn("Ticker", GetType(String))
+            FuturesTable.Columns.Add(KeyColumn)
+            LookupKey(0) = KeyColumn
+            FuturesTable.PrimaryKey = LookupKey
             dta = New SqlClient.SqlDataAdapter("SELECT Ticker,ID FROM cmnFutures", cnPririnor)
-            dta.Fill(CustomersTable)
+            dta.Fill(FuturesTable)
 
-            str_daly = New System.Data.DataColumn("FieldToPrint", GetType(String))
-            cls_daly(0) = str_daly
-            ShowOnReportTable.Columns.Add(str_daly)
-            ShowOnReportTable.PrimaryKey = cls_daly
+            KeyColumn = New System.Data.DataColumn("FieldToPrint", GetType(String))
+            ReportKey(0) = KeyColumn
+            ShowOnReportTable.Columns.Add(KeyColumn)
+            ShowOnReportTable.PrimaryKey = ReportKey
             Prog.Value = 0
             Prog.Maximum = dt.Rows.Count
             For Each dr In dt.Rows
                 If ShowOnReportTable.Rows.Find(dr(4)) Is Nothing Then
-                    If CustomersTable.Rows.Find(dr(4)) Is Nothing Then
+                    If FuturesTable.Rows.Find(dr(4)) Is Nothing Then
                         drShow = ShowOnReportTable.NewRow
                         drShow("FieldToPrint") = dr(4)
                         ShowOnReportTable.Rows.Add(drShow)
                         ShowOnReportTable.AcceptChanges()
                     Else
-                        dr(4) = CustomersTable.Rows.Find(dr(4))("ID")
+                        dr(4) = FuturesTable.Rows.Find(dr(4))("ID")
                     End If
                 End If
 
@@ -618,37 +618,37 @@ Public Class frmImportFuturesTransactions
     Private Function CheckFuturesProducts(ByRef dt As DataTable) As DataTable
         Dim dr, drShow As DataRow
         Dim dta As SqlClient.SqlDataAdapter
-        Dim ShowOnReportTable, CustomersTable As DataTable
-        Dim str_daly As System.Data.DataColumn
-        Dim cls_daly(0) As System.Data.DataColumn
+        Dim ShowOnReportTable, ProductsTable As DataTable
+        Dim KeyColumn As System.Data.DataColumn
+        Dim ReportKey(0) As System.Data.DataColumn
         Try
             ShowOnReportTable = New DataTable
-            CustomersTable = New DataTable
-            Dim dalycode(0) As System.Data.DataColumn
+            ProductsTable = New DataTable
+            Dim LookupKey(0) As System.Data.DataColumn
 
 
-            str_daly = New System.Data.DataColumn("Ticker", GetType(String))
-            CustomersTable.Columns.Add(str_daly)
-            dalycode(0) = str_daly
-            CustomersTable.PrimaryKey = dalycode
+            KeyColumn = New System.Data.DataColumn("Ticker", GetType(String))
+            ProductsTable.Columns.Add(KeyColumn)
+            LookupKey(0) = KeyColumn
+            ProductsTable.PrimaryKey = LookupKey
             dta = New SqlClient.SqlDataAdapter("SELECT Ticker,ID FROM cmnFuturesProducts", cnPririnor)
-            dta.Fill(CustomersTable)
+            dta.Fill(ProductsTable)
 
-            str_daly = New System.Data.DataColumn("FieldToPrint", GetType(String))
-            cls_daly(0) = str_daly
-            ShowOnReportTable.Columns.Add(str_daly)
-            ShowOnReportTable.PrimaryKey = cls_daly
+            KeyColumn = New System.Data.DataColumn("FieldToPrint", GetType(String))
+            ReportKey(0) = KeyColumn
+            ShowOnReportTable.Columns.Add(KeyColumn)
+            ShowOnReportTable.PrimaryKey = ReportKey
             Prog.Value = 0
             Prog.Maximum = dt.Rows.Count
             For Each dr In dt.Rows
                 If ShowOnReportTable.Rows.Find(dr(6)) Is Nothing Then
-                    If CustomersTable.Rows.Find(dr(6)) Is Nothing Then
+                    If ProductsTable.Rows.Find(dr(6)) Is Nothing Then
                         drShow = ShowOnReportTable.NewRow
                         drShow("FieldToPrint") = dr(6)
                         ShowOnReportTable.Rows.Add(drShow)
                         ShowOnReportTable.AcceptChanges()
                     Else
-                        dr(6) = CustomersTable.Rows.Find(dr(6))("ID")
+                        dr(6) = ProductsTable.Rows.Find(dr(6))("ID")
                     End If
                 End If
 
@@ -673,21 +673,21 @@ Public Class frmImportFuturesTransactions
         Dim dr, drShow As DataRow
         Dim dta As SqlClient.SqlDataAdapter
         Dim tblShowOnReport, CustomersTable, InternationalAccounts As DataTable
-        Dim str_daly As System.Data.DataColumn
-        Dim cls_daly(0) As System.Data.DataColumn
+        Dim KeyColumn As System.Data.DataColumn
+        Dim ReportKey(0) As System.Data.DataColumn
         Dim table() As DataRow
         Dim mstr As String
         Try
             tblShowOnReport = New DataTable
             CustomersTable = New DataTable
             InternationalAccounts = New DataTable
-            Dim dalycode(0) As System.Data.DataColumn
+            Dim LookupKey(0) As System.Data.DataColumn
 
 
-            str_daly = New System.Data.DataColumn("TradeNumber", GetType(String))
-            CustomersTable.Columns.Add(str_daly)
-            dalycode(0) = str_daly
-            CustomersTable.PrimaryKey = dalycode
+            KeyColumn = New System.Data.DataColumn("TradeNumber", GetType(String))
+            CustomersTable.Columns.Add(KeyColumn)
+            LookupKey(0) = KeyColumn
+            CustomersTable.PrimaryKey = LookupKey
             If ByReference Then
                 mstr = "SELECT brkCustomers.AccountNumber AS TradeNumber, cmnInternationalMarketCustomersDetails.ID AS CustomerID,cmnInternationalAccountTypes.AccountNumber "
                 mstr &= "FROM cmnInternationalMarketCustomers INNER JOIN brkCustomers ON cmnInternationalMarketCustomers.Customer = brkCustomers.ID INNER JOIN "
@@ -706,10 +706,10 @@ Public Class frmImportFuturesTransactions
             dta.Fill(CustomersTable)
 
 
-            str_daly = New System.Data.DataColumn("FieldToPrint", GetType(String))
-            cls_daly(0) = str_daly
-            tblShowOnReport.Columns.Add(str_daly)
-            tblShowOnReport.PrimaryKey = cls_daly
+            KeyColumn = New System.Data.DataColumn("FieldToPrint", GetType(String))
+            ReportKey(0) = KeyColumn
+            tblShowOnReport.Columns.Add(KeyColumn)
+            tblShowOnReport.PrimaryKey = ReportKey
             Prog.Value = 0
             Prog.Maximum = dt.Rows.Count
             If ByReference Then
@@ -1036,7 +1036,7 @@ Public Class frmImportFuturesTransactions
         Dim PriceRow As System.Data.DataRow
         Dim ID As Integer
         Dim dataprint As Common.frmPrintToDefine
-        Dim obj As Object
+        Dim UnknownFutures As DataTable
         Dim rd As SqlClient.SqlDataReader
         Dim Update As Boolean
         Dim trans As SqlClient.SqlTransaction
@@ -1085,12 +1085,12 @@ Public Class frmImportFuturesTransactions
             dataprint = New Common.frmPrintToDefine
             ' After this call dt holds only known futures, with column 0 as their ID. The unknown
             ' tickers are dropped and listed, each once.
-            obj = CheckFuturesForPrices(dt)
-            If obj.Rows.Count <> 0 Then
+            UnknownFutures = CheckFuturesForPrices(dt)
+            If UnknownFutures.Rows.Count <> 0 Then
                 MessageBox.Show("يوجد عقود غير معرفة")
                 dataprint.ReportCaption = "الرمز الحرفي"
                 dataprint.ReportHeader = "كشف بالعقود غير المعرفة"
-                dataprint.ReportTable = obj
+                dataprint.ReportTable = UnknownFutures
                 dataprint.ShowDialog()
             End If
             CurrentTable = New DataTable
@@ -1215,30 +1215,30 @@ Public Class frmImportFuturesTransactions
     Private Function CheckFuturesForPrices(ByRef dt As DataTable) As DataTable
         Dim dr, drShow, drFutures As DataRow
         Dim dta As SqlClient.SqlDataAdapter
-        Dim CustomersTable, ShowOnReportTable As DataTable
-        Dim str_daly As System.Data.DataColumn
-        Dim cls_daly(0) As System.Data.DataColumn
+        Dim FuturesTable, ShowOnReportTable As DataTable
+        Dim KeyColumn As System.Data.DataColumn
+        Dim ReportKey(0) As System.Data.DataColumn
         Try
-            CustomersTable = New DataTable
+            FuturesTable = New DataTable
             ShowOnReportTable = New DataTable
-            Dim dalycode(0) As System.Data.DataColumn
+            Dim LookupKey(0) As System.Data.DataColumn
 
-            str_daly = New System.Data.DataColumn("Ticker", GetType(String))
-            CustomersTable.Columns.Add(str_daly)
-            dalycode(0) = str_daly
-            CustomersTable.PrimaryKey = dalycode
+            KeyColumn = New System.Data.DataColumn("Ticker", GetType(String))
+            FuturesTable.Columns.Add(KeyColumn)
+            LookupKey(0) = KeyColumn
+            FuturesTable.PrimaryKey = LookupKey
             dta = New SqlClient.SqlDataAdapter("Select Ticker,ID from cmnFutures", cnPririnor)
             dta.SelectCommand.Parameters.Add("@Market", cmbMarket.SelectedValue)
-            dta.Fill(CustomersTable)
+            dta.Fill(FuturesTable)
 
-            str_daly = New System.Data.DataColumn("FieldToPrint", GetType(String))
-            cls_daly(0) = str_daly
-            ShowOnReportTable.Columns.Add(str_daly)
-            ShowOnReportTable.PrimaryKey = cls_daly
+            KeyColumn = New System.Data.DataColumn("FieldToPrint", GetType(String))
+            ReportKey(0) = KeyColumn
+            ShowOnReportTable.Columns.Add(KeyColumn)
+            ShowOnReportTable.PrimaryKey = ReportKey
             Prog.Value = 0
             Prog.Maximum = dt.Rows.Count
             For Each dr In dt.Rows
-                drFutures = CustomersTable.Rows.Find(dr(0))
+                drFutures = FuturesTable.Rows.Find(dr(0))
                 If ShowOnReportTable.Rows.Find(dr(0)) Is Nothing Then
                     If drFutures Is Nothing Then
                         drShow = ShowOnReportTable.NewRow
