@@ -164,8 +164,8 @@ Public Class frmFutureTransactionsReport
             ' The table name must match the one defined in rptFutureTransactionsReport.
             FutureTransactions.Database.Tables("prtFuturesPortfolioTransactions").SetDataSource(dsReports.prtFuturesPortfolioTransactions)
 
-            ' CommonUser is read here, so CurrentUser must be set before the form is used; no
-            ' other shown code assigns it.
+            ' CommonUser is read here, so CurrentUser must be set before the form is used; nothing
+            ' else assigns it.
             FutureTransactions.DataDefinition.FormulaFields("UserID").Text = "'" & CommonUser.UserId & "'"
 
             ' Formula text is Crystal formula syntax, so the single quotes make each value a
@@ -289,8 +289,8 @@ Public Class frmFutureTransactionsReport
                 TickerBrow.BrowserItems = tmpBrowsers
                 tmpItemRow = TickerBrow.Browse
                 If Not tmpItemRow Is Nothing Then
-                    ' The report filters by ticker text, not by this ID. In the shown code,
-                    ' FutureID is only passed on to GetFutureName.
+                    ' The report filters by ticker text, not by this ID. FutureID is only passed on
+                    ' to GetFutureName.
                     FutureID = tmpItemRow.Item(0)
                     txtTicker.Text = tmpItemRow.Item(1)
                     lblSecName.Text = tmpItemRow.Item(4) & " - " & tmpItemRow.Item(2) & " - " & tmpItemRow.Item(3)

@@ -15,8 +15,7 @@ Public Class frmFuturesPortfolioDetails
     Private clsInt As New Common.clsInternationalMarkets
     Private CommonUser As Common.clsSecurity
     ''' <summary>
-    ''' This must be set before the report runs, because its UserId is printed in the report header
-    ''' at 366.
+    ''' This must be set before the report runs, because its UserId is printed in the report header.
     ''' </summary>
     Public WriteOnly Property CurrentUser() As Common.clsSecurity
         Set(ByVal Value As Common.clsSecurity)
@@ -182,7 +181,7 @@ Public Class frmFuturesPortfolioDetails
             If txtTicker.Text = "" Then
                 Exit Sub
             Else
-                ' FutureID is passed with the ticker, which is the same ID that 476 sets.
+                ' FutureID is passed with the ticker, which is the same ID that a browser pick sets.
                 lblSecName.Text = clsInt.GetFutureName(txtTicker.Text, FutureID, Nothing)
             End If
         Catch ex As Exception
@@ -202,7 +201,7 @@ Public Class frmFuturesPortfolioDetails
             If e.Control = True AndAlso e.KeyCode = Keys.F Then
                 Browse = New Common.clsBrowserItems
                 br = New Common.frmBrowser
-                ' A width of 0 hides the ID column, which is still read back at 476.
+                ' A width of 0 hides the ID column, which is still read back below.
                 ColWidth = New Integer() {0, 60, 60, 60, 200}
 
                 Browse.BrowserDataSource = "SELECT cmnFutures.ID, cmnFutures.Ticker as [الرمز الحرفي], cmnMonthCalendar.NameAr as [الشهر], Convert(nvarchar,cmnFutures.[Year]) as [السنة], cmnFuturesProducts.Name as [الاسم] " & _
