@@ -180,13 +180,13 @@ Public Class frmFuturesPortfolioEvaluation
                     rpt = New rptFuturesPortfolioAcc
                 End If
 
-                ' fut is the customer-details ID for this portfolio number and account type. The
-                ' four account numbers below are all looked up from it.
-                Dim fut As Integer = clsReg.GetCustomerDetailsID(CType(txtPortfolio.Text, Integer), CType(cmbPortfolioType.SelectedValue, Integer), Nothing, False)
-                Dim Marginsint As Integer = clsReg.GetFutureCustomerAccount(fut, Nothing)
-                Dim Marginsmargin As Integer = clsReg.GetFutureCustomerMarginAccount(fut, Nothing)
-                Dim Marginsvm As Integer = clsReg.GetFutureCustomerVariationMarginAccount(fut, Nothing)
-                Dim Marginsvmloss As Integer = clsReg.GetFutureCustomerVariationMarginAccountLoss(fut, Nothing)
+                ' The customer's details for this portfolio number and account type; the four
+                ' account numbers below are all looked up from them.
+                Dim CustomerDetailsID As Integer = clsReg.GetCustomerDetailsID(CType(txtPortfolio.Text, Integer), CType(cmbPortfolioType.SelectedValue, Integer), Nothing, False)
+                Dim Marginsint As Integer = clsReg.GetFutureCustomerAccount(CustomerDetailsID, Nothing)
+                Dim Marginsmargin As Integer = clsReg.GetFutureCustomerMarginAccount(CustomerDetailsID, Nothing)
+                Dim Marginsvm As Integer = clsReg.GetFutureCustomerVariationMarginAccount(CustomerDetailsID, Nothing)
+                Dim Marginsvmloss As Integer = clsReg.GetFutureCustomerVariationMarginAccountLoss(CustomerDetailsID, Nothing)
 
                 Dim dm As Double
                 Dim im As Double

@@ -80,15 +80,15 @@ Public Class frmFutursPost
                 End If
             End If
 
-            Dim CnommandAll As New SqlClient.SqlCommand, TableAll As New DataTable
+            Dim CommandAll As New SqlClient.SqlCommand, TableAll As New DataTable
             Dim Dapt As SqlClient.SqlDataAdapter = New SqlClient.SqlDataAdapter()
-            CnommandAll.Connection = cnPririnor
-            CnommandAll.CommandType = CommandType.StoredProcedure
-            CnommandAll.CommandText = "GetFuturesOpenDealsForEvaluation"
+            CommandAll.Connection = cnPririnor
+            CommandAll.CommandType = CommandType.StoredProcedure
+            CommandAll.CommandText = "GetFuturesOpenDealsForEvaluation"
             ' Open deals are read as of the day before the posting date. Fill opens and closes the
             ' connection itself, before the transaction starts.
-            CnommandAll.Parameters.Add("@date", dtDate.Value.AddDays(-1))
-            Dapt.SelectCommand = CnommandAll
+            CommandAll.Parameters.Add("@date", dtDate.Value.AddDays(-1))
+            Dapt.SelectCommand = CommandAll
             Dapt.Fill(TableAll)
             Dim PostType As clsFuturesPortfolioEvaluation.PostType
             PostType = clsFuturesPortfolioEvaluation.PostType.FinalPost

@@ -122,7 +122,7 @@ Public Class frmImportFuturesTransactions
     ''' </summary>
     Private Function ImportData() As Boolean
         Dim da As OleDb.OleDbDataAdapter
-        Dim val As SqlClient.SqlCommand
+        Dim insertCmd As SqlClient.SqlCommand
         Dim dt, FuturesTable, DuplicateOrders, CustomerComm, OrderDetails As DataTable
         Dim dr, CustomerRow, dr0 As DataRow
         Dim FoundDuplicates, UndefinedProducts As Boolean
@@ -380,10 +380,10 @@ Public Class frmImportFuturesTransactions
                 Return False
             End If
 
-            val = New SqlClient.SqlCommand
-            val.Connection = cnPririnor
-            val.CommandText = "INSERT INTO prtFuturesPortfolioTransactions (OrderID, [Date], TradeDate, DueDate, FutureID, OrderType, positionType, Quantity, Price, Account, Exchange, Commission, Amount, Status,Broker,BrokerCommission,BrokerPrice,BrokerAmount,RefID)"
-            With val
+            insertCmd = New SqlClient.SqlCommand
+            insertCmd.Connection = cnPririnor
+            insertCmd.CommandText = "INSERT INTO prtFuturesPortfolioTransactions (OrderID, [Date], TradeDate, DueDate, FutureID, OrderType, positionType, Quantity, Price, Account, Exchange, Commission, Amount, Status,Broker,BrokerCommission,BrokerPrice,BrokerAmount,RefID)"
+            With insertCmd
                 .CommandText &= "VALUES (@OrderID, @Date, @TradeDate, @DueDate, @FutureID, @OrderType, @positionType, @Quantity, @Price, @Account, @Exchange, @Commission, @Amount, @Status,@Broker,@BrokerCommission,@BrokerPrice,@BrokerAmount,@RefID)"
                 .Parameters.Add("@OrderID", GetType(String))
                 .Parameters.Add("@Date", GetType(Date))
@@ -412,15 +412,15 @@ Public Class frmImportFuturesTransactions
             ' without it would fail while the transaction is open.
             cnPririnor.Open()
             trans = cnPririnor.BeginTransaction
-            val.Transaction = trans
+            insertCmd.Transaction = trans
             Prog.Maximum = dt.Rows.Count
             For Each dr In dt.Rows
                 BrokerComm = 0
-                val.Parameters("@OrderID").Value = dr(0)
-                val.Parameters("@Date").Value = common.clscommon.SystemSettings.CurrentDate
-                val.Parameters("@TradeDate").Value = TradeDate
-                val.Parameters("@DueDate").Value = dtDate.Value.Date
-                val.Parameters("@FutureID").Value = dr(4)
+                insertCmd.Parameters("@OrderID").Value = dr(0)
+                insertCmd.Parameters("@Date").Value = common.clscommon.SystemSettings.CurrentDate
+                insertCmd.Parameters("@TradeDate").Value = TradeDate
+                insertCmd.Parameters("@DueDate").Value = dtDate.Value.Date
+                insertCmd.Parameters("@FutureID").Value = dr(4)
 
                 'Calculate Broker Commission
                 price = clsF.GetFutureBrokerCommission(CType(dr("BrokerMarketID"), Integer), BrokerComm, BrkID, CType(dr(6), Integer), trans, 0)
@@ -436,7 +436,7 @@ Public Class frmImportFuturesTransactions
                 Else
 
                     If chkComm.Checked Then
-                        val.Parameters("@BrokerCommission").Value = dr("BrokerCommission")
+                        insertCmd.Parameters("@BrokerCommission").Value = dr("BrokerCommission")
                     Else
                         Try
                             ' Broker commission is the per-lot price times Quantity, with
@@ -445,10 +445,10 @@ Public Class frmImportFuturesTransactions
                             ' it stays 0 if the call leaves it unset. Math.Round takes
                             ' dr("Currency") as its decimal count, so that value must lie between
                             ' 0 and 15.
-                            val.Parameters("@BrokerCommission").Value = IIf(Math.Round((price * dr("Quantity")), dr("Currency")) < BrokerComm, BrokerComm, Math.Round((price * dr("Quantity")), dr("Currency")))
+                            insertCmd.Parameters("@BrokerCommission").Value = IIf(Math.Round((price * dr("Quantity")), dr("Currency")) < BrokerComm, BrokerComm, Math.Round((price * dr("Quantity")), dr("Currency")))
                         Catch ex As Exception
 
-                            val.Parameters("@BrokerCommission").Value = IIf(Math.Round((price * dr("Quantity")), dr("Currency")) < BrokerComm, BrokerComm, Math.Round((price * dr("Quantity")), dr("Currency")))
+                            insertCmd.Parameters("@BrokerCommission").Value = IIf(Math.Round((price * dr("Quantity")), dr("Currency")) < BrokerComm, BrokerComm, Math.Round((price * dr("Quantity")), dr("Currency")))
                         End Try
 
                     End If
@@ -458,51 +458,51 @@ Public Class frmImportFuturesTransactions
                 ' A side that is neither SELL nor BUY does not set @OrderType, so the value left
                 ' by the previous row is sent.
                 If dr(5).ToString.ToUpper = "SELL" Then
-                    val.Parameters("@OrderType").Value = 1
+                    insertCmd.Parameters("@OrderType").Value = 1
                 ElseIf dr(5).ToString.ToUpper = "BUY" Then
-                    val.Parameters("@OrderType").Value = 0
+                    insertCmd.Parameters("@OrderType").Value = 0
                 End If
                 ' Any value other than "O" is stored as a closing position.
                 If dr(7).ToString.ToUpper = "O" Then
-                    val.Parameters("@positionType").Value = Common.clsFutures.PositionType.Open
+                    insertCmd.Parameters("@positionType").Value = Common.clsFutures.PositionType.Open
                 Else
-                    val.Parameters("@positionType").Value = Common.clsFutures.PositionType.Close
+                    insertCmd.Parameters("@positionType").Value = Common.clsFutures.PositionType.Close
                 End If
-                val.Parameters("@Quantity").Value = dr(9)
-                val.Parameters("@Price").Value = dr(10)
-                val.Parameters("@Account").Value = dr("CustID")
+                insertCmd.Parameters("@Quantity").Value = dr(9)
+                insertCmd.Parameters("@Price").Value = dr(10)
+                insertCmd.Parameters("@Account").Value = dr("CustID")
 
-                val.Parameters("@Exchange").Value = dr(13)
+                insertCmd.Parameters("@Exchange").Value = dr(13)
 
-                val.Parameters("@Commission").Value = dr("Commission")
+                insertCmd.Parameters("@Commission").Value = dr("Commission")
 
-                val.Parameters("@Amount").Value = dr("Amount")
+                insertCmd.Parameters("@Amount").Value = dr("Amount")
                 Try
                     ' BrokerPrice only exists in tables built by the prepare methods. For a sheet
                     ' without it, the broker amount falls back to Amount and the broker price
                     ' falls back to column 10.
-                    val.Parameters("@BrokerAmount").Value = Math.Round((dr("Quantity") * dr("BrokerPrice")), dr("Currency"))
+                    insertCmd.Parameters("@BrokerAmount").Value = Math.Round((dr("Quantity") * dr("BrokerPrice")), dr("Currency"))
                 Catch ex As Exception
 
-                    val.Parameters("@BrokerAmount").Value = dr("Amount")
+                    insertCmd.Parameters("@BrokerAmount").Value = dr("Amount")
                 End Try
                 Try
-                    val.Parameters("@BrokerPrice").Value = dr("BrokerPrice")
+                    insertCmd.Parameters("@BrokerPrice").Value = dr("BrokerPrice")
 
                 Catch ex As Exception
-                    val.Parameters("@BrokerPrice").Value = dr(10)
+                    insertCmd.Parameters("@BrokerPrice").Value = dr(10)
 
                 End Try
 
 
-                val.Parameters("@Status").Value = 0
-                val.Parameters("@RefID").Value = dr("RefID")
+                insertCmd.Parameters("@Status").Value = 0
+                insertCmd.Parameters("@RefID").Value = dr("RefID")
 
                 ' Once a broker rate is missing, the loop keeps going only to collect the
                 ' remaining missing products.
                 If Not UndefinedProducts Then
                     Try
-                        val.ExecuteNonQuery()
+                        insertCmd.ExecuteNonQuery()
                     Catch ex As SqlClient.SqlException
                         ' SQL Server raises 2627 and 2601 for unique key and unique index
                         ' violations. Duplicate order IDs are collected rather than aborting, so
